@@ -1464,7 +1464,7 @@ Public Class frmlabs
     ''' files are deleted using names read before the update below rewrites the rows.
     ''' </summary>
     Private Sub proctodelete_cisco_configfiles()
-        Dim strfilename, strsearch, strtmpfilename As String
+        Dim strfilename, strsearch(), strtmpfilename As String
         Dim mycommand As OleDbCommand
         Dim sdr1 As OleDbDataReader
         Dim conn As OleDbConnection = Nothing
@@ -1512,7 +1512,7 @@ Public Class frmlabs
     ''' user_conf.
     ''' </summary>
     Private Sub proctodelete_juniper_configfiles()
-        Dim strfilename, strsearch, strtmpfilename, strtmptxtfilename, strjunosfilename As String
+        Dim strfilename, strsearch(), strtmpfilename, strtmptxtfilename, strjunosfilename As String
         Dim mycommand As OleDbCommand
         Dim sdr1 As OleDbDataReader
         strtmpfilename = ""
@@ -1911,7 +1911,7 @@ Public Class frmlabs
     ''' The four marker files are sampled before anything else, so a marker created later in this
     ''' call doesn't count as already running.
     ''' </summary>
-    Private Sub mnuloadlab_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuloadlab.Click
+    Friend Sub mnuloadlab_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuloadlab.Click
         Dim strlabpath As String
         Dim labpath(), tmplabpath() As String
         Dim strtmplabextension As String

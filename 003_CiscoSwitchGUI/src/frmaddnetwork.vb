@@ -173,14 +173,14 @@ Public Class frmaddnetwork
         ' answer on an already passed lab therefore leaves it False.
         gblnlabsuccess = False
         Dim cmdsel As OleDb.OleDbCommand
-        cmdsel = New OleDb.OleDbCommand("select * from LabGUI_CorAnswers where labind=? and devname=?", Connection)
+        cmdsel = New OleDb.OleDbCommand("select * from LabDemoGUI_CorAnswers where labind=? and devname=?", Connection)
         cmdsel.Parameters.AddWithValue("@labind", gintlabind)
         cmdsel.Parameters.AddWithValue("@devname", deviceused)
         Dim ansreader As OleDb.OleDbDataReader = cmdsel.ExecuteReader
         Do While ansreader.Read()
             Dim cmdupt As OleDb.OleDbCommand
             ' ansreader(1) and ansreader(3) are read by position from "select *", so this depends
-            ' on the column order of LabGUI_CorAnswers: devname at index 1 and the expected answer
+            ' on the column order of LabDemoGUI_CorAnswers: devname at index 1 and the expected answer
             ' at index 3.
             Dim devname As String = ansreader(1)
             Dim actualans As String = ansreader(3)
@@ -190,7 +190,7 @@ Public Class frmaddnetwork
                 ' exactly as the answers are stored, with octets as typed. For example "010" stays
                 ' "010" and will not equal "10".
                 If strcmdtyped = actualans Then
-                    cmdupt = New OleDb.OleDbCommand("update LabGUI_CorAnswers set userans= true where labind=? and devname=? and corans=?", Connection)
+                    cmdupt = New OleDb.OleDbCommand("update LabDemoGUI_CorAnswers set userans= true where labind=? and devname=? and corans=?", Connection)
                     cmdupt.Parameters.AddWithValue("@labind", gintlabind)
                     cmdupt.Parameters.AddWithValue("@devname", deviceused)
                     cmdupt.Parameters.AddWithValue("@corans", actualans)
@@ -209,14 +209,14 @@ Public Class frmaddnetwork
     End Sub
 
     ''' <summary>
-    ''' True when every LabGUI_CorAnswers row for this lab and device has userans set. It is only
+    ''' True when every LabDemoGUI_CorAnswers row for this lab and device has userans set. It is only
     ''' reached after a row was matched, so the count is at least 1 and the 0 = 0 case does not
     ''' arise from here.
     ''' </summary>
     Private Function checkfor_corans() As Boolean
         'check for completion of corrrect answers
         Dim cmdsel As OleDb.OleDbCommand
-        cmdsel = New OleDb.OleDbCommand("select count(*) from LabGUI_CorAnswers where labind=? and devname=?", Connection)
+        cmdsel = New OleDb.OleDbCommand("select count(*) from LabDemoGUI_CorAnswers where labind=? and devname=?", Connection)
         cmdsel.Parameters.AddWithValue("@labind", gintlabind)
         cmdsel.Parameters.AddWithValue("@devname", deviceused)
         Dim ansreader As OleDb.OleDbDataReader = cmdsel.ExecuteReader
@@ -224,7 +224,7 @@ Public Class frmaddnetwork
         Dim intnoofrows As Integer = ansreader(0)
         ansreader.Close()
 
-        cmdsel = New OleDb.OleDbCommand("SELECT count(*) FROM LabGUI_CorAnswers where labind=? and userans = yes and devname=?", Connection)
+        cmdsel = New OleDb.OleDbCommand("SELECT count(*) FROM LabDemoGUI_CorAnswers where labind=? and userans = yes and devname=?", Connection)
         cmdsel.Parameters.AddWithValue("@labind", gintlabind)
         cmdsel.Parameters.AddWithValue("@devname", deviceused)
         ansreader = cmdsel.ExecuteReader
@@ -240,12 +240,12 @@ Public Class frmaddnetwork
     Private Sub update_labanswerstable()
 
         Dim cmdsel As OleDb.OleDbCommand
-        cmdsel = New OleDb.OleDbCommand("select labsuccess from Lab_GUIAnswers where labind=? and devname=?", Connection)
+        cmdsel = New OleDb.OleDbCommand("select labsuccess from Lab_DemoGUIAnswers where labind=? and devname=?", Connection)
         cmdsel.Parameters.AddWithValue("@labind", gintlabind)
         cmdsel.Parameters.AddWithValue("@devname", deviceused)
         Dim ansreader As OleDb.OleDbDataReader = cmdsel.ExecuteReader
 
-        ' With no Lab_GUIAnswers row this stays False. The flag is then set, and the update
+        ' With no Lab_DemoGUIAnswers row this stays False. The flag is then set, and the update
         ' matches no rows.
         Dim labsuccesstatus As Boolean
         If ansreader.HasRows Then
@@ -258,7 +258,7 @@ Public Class frmaddnetwork
         If labsuccesstatus = False Then
             gblnlabsuccess = True
             Dim cmdupt As OleDb.OleDbCommand
-            cmdupt = New OleDb.OleDbCommand("update Lab_GUIAnswers set labsuccess=yes where labind=? and devname=?", Connection)
+            cmdupt = New OleDb.OleDbCommand("update Lab_DemoGUIAnswers set labsuccess=yes where labind=? and devname=?", Connection)
             cmdupt.Parameters.AddWithValue("@labind", gintlabind)
             cmdupt.Parameters.AddWithValue("@devname", deviceused)
             cmdupt.ExecuteNonQuery()

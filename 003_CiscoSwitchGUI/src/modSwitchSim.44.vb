@@ -5,6 +5,30 @@ Partial Module modswitchsim
     Public swvblestbl, SwitchDeviceTable, swiptbl, osdevtble, osiptbl, eidevtble, EigrpIpTable, frdevtble, friptble, _
            frmaptble, tbl_nat_dev, tbl_nat_inout As String
 
+    ' The form and its dialogs name the connection and two table names con, swdevtbl and eiiptbl.
+    ' They are the same objects as Connection, SwitchDeviceTable and EigrpIpTable.
+    Public ReadOnly Property con As OleDbConnection
+        Get
+            Return Connection
+        End Get
+    End Property
+    Public Property swdevtbl As String
+        Get
+            Return SwitchDeviceTable
+        End Get
+        Set(value As String)
+            SwitchDeviceTable = value
+        End Set
+    End Property
+    Public Property eiiptbl As String
+        Get
+            Return EigrpIpTable
+        End Get
+        Set(value As String)
+            EigrpIpTable = value
+        End Set
+    End Property
+
     Private Sub insertinto_routervariablestable()
         Dim cmdinstnewtable, cmdins As OleDbCommand
         Dim dr As OleDbDataReader

@@ -16,8 +16,6 @@ Module modswitchsim
     Public ifacetype As String
     Dim rval As Integer
     Dim cmdtypedsplit() As String
-    Public CommandWords() As String
-    Dim tblind() As Integer
 
     Private Sub ApplyMatchedCommand()
         Dim cmd As OleDbCommand

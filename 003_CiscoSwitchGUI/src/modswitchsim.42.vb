@@ -654,7 +654,7 @@ Partial Module modswitchsim
         Dim actual_validity, expected_validity As Integer
         Dim labst, rptbool As Boolean
         If gintlabind <> 0 And expfilepath <> "" Then
-            cmd = New OleDbCommand("select * from Lab_GUIExercises where labind=" & gintlabind, Connection)
+            cmd = New OleDbCommand("select * from Lab_DemoGUIExercises where labind=" & gintlabind, Connection)
             rd = cmd.ExecuteReader()
             If rd.HasRows Then
                 rd.Read()
@@ -664,14 +664,14 @@ Partial Module modswitchsim
             ' When column 6 of the exercise row is true, the only action is to clear lab_reset on
             ' every exercise row. No configuration file is written in that branch.
             If rptbool = False Then
-                cmd = New OleDbCommand("select count(*) from Lab_GUIAnswers where labind=" & gintlabind, Connection)
+                cmd = New OleDbCommand("select count(*) from Lab_DemoGUIAnswers where labind=" & gintlabind, Connection)
                 rd = cmd.ExecuteReader()
                 If rd.HasRows Then
                     rd.Read()
                     expected_validity = rd(0)
                 End If
                 rd.Close()
-                cmd = New OleDbCommand("select count(*) from Lab_GUIAnswers where labind=" & gintlabind & " and labsuccess=yes", Connection)
+                cmd = New OleDbCommand("select count(*) from Lab_DemoGUIAnswers where labind=" & gintlabind & " and labsuccess=yes", Connection)
                 rd = cmd.ExecuteReader()
                 If rd.HasRows Then
                     rd.Read()
@@ -687,17 +687,17 @@ Partial Module modswitchsim
                     End If
                 End If
                 If labst = True Then
-                    Cmd = New OleDbCommand("update Lab_GUIExercises set last_attempted=yes,lab_completed=yes where labind=" & gintlabind, Connection)
+                    Cmd = New OleDbCommand("update Lab_DemoGUIExercises set last_attempted=yes,lab_completed=yes where labind=" & gintlabind, Connection)
                     Cmd.ExecuteNonQuery()
 
                 Else
-                    Cmd = New OleDbCommand("update Lab_GUIExercises set last_attempted=yes,lab_completed=No where labind=" & gintlabind, Connection)
+                    Cmd = New OleDbCommand("update Lab_DemoGUIExercises set last_attempted=yes,lab_completed=No where labind=" & gintlabind, Connection)
                     Cmd.ExecuteNonQuery()
                 End If
                 save_labattempted_configurationfile()
             Else
 
-                Cmd = New OleDbCommand("update Lab_GUIExercises set lab_reset=no", Connection)
+                Cmd = New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no", Connection)
                 Cmd.ExecuteNonQuery()
 
             End If
@@ -724,7 +724,7 @@ Partial Module modswitchsim
             Dim Cmd As OleDbCommand
             Dim conffilepath As String
 
-            Cmd = New OleDbCommand("update Lab_GUIExercises set lab_conf_filename=? where labind=" & gintlabind, Connection)
+            Cmd = New OleDbCommand("update Lab_DemoGUIExercises set lab_conf_filename=? where labind=" & gintlabind, Connection)
             Cmd.Parameters.AddWithValue("?", If(tempfilename, ""))
             Cmd.ExecuteNonQuery()
 

@@ -4,17 +4,6 @@ Imports System.Text.RegularExpressions
 Partial Module modswitchsim
     Public CommandWords(10) As String
     Public gstrpath As String
-    Public SwitchDeviceTable As String
-    Public swiptbl As String
-    Public osdevtble As String
-    Public osiptbl As String
-    Public eidevtble As String
-    Public EigrpIpTable As String
-    Public frdevtble As String
-    Public friptble As String
-    Public frmaptble As String
-    Public tbl_nat_dev As String
-    Public tbl_nat_inout As String
     Public outputdisp As Boolean
     Private routvalues(6) As String
     Public buffer1 As String
@@ -245,7 +234,7 @@ Partial Module modswitchsim
         Dim blnsucess As Boolean
         Dim strfname As String = ""
         Dim strfname1 As String
-        query = New OleDbCommand("select * from Lab_GUIExercises where labind=" & gintlabind, Connection)
+        query = New OleDbCommand("select * from Lab_DemoGUIExercises where labind=" & gintlabind, Connection)
         hdr_rec = query.ExecuteReader
         If hdr_rec.HasRows Then
             hdr_rec.Read()
@@ -290,7 +279,7 @@ Partial Module modswitchsim
         Dim query As OleDbCommand
         Dim hdr_rec As OleDbDataReader
         Dim labind As Integer
-        query = New OleDbCommand("select labind from Lab_GUIExercises where labname = ?", Connection)
+        query = New OleDbCommand("select labind from Lab_DemoGUIExercises where labname = ?", Connection)
         query.Parameters.AddWithValue("@labname", If(lab_name, ""))
         hdr_rec = query.ExecuteReader
         If hdr_rec.HasRows = True Then

@@ -1,10 +1,6 @@
 Partial Module modswitchsim
 
 
-    Public query_rec1 As String
-    Public device_cat As String
-    Public dev_select As Boolean
-    Public conf_Rev, versno As Integer
 
 
     ''' <summary>

@@ -2,7 +2,6 @@ Imports System.Data.OleDb
 Imports System.Math
 
 Partial Module modswitchsim
-    Private rvbles() As String
 
     ''' <summary>
     ''' Builds the running-config text from the variables table. Each setting is read from the

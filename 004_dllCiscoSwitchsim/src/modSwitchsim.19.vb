@@ -3,9 +3,7 @@ Partial Module modswitchsim
 
 
 
-    Public prot_used As String
 
-    Public int_prot_range() As String
 
     Private Sub update_stptbl(ByVal stpquery As String)
         ''this sub is used to update stp table

@@ -1,6 +1,5 @@
 Partial Module modswitchsim
 
-    Dim cmd As String
 
     ''' <summary>
     ''' Resolves the eighth typed word against the rows of strsql and acts on the first row whose

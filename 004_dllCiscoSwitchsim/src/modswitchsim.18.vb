@@ -489,6 +489,7 @@ Partial Module modswitchsim
         If sqlrdr2.HasRows = True Then
             incompcmd = False
             If sqlrdr2.Item(2) = True Then
+                rvbles_cnt = sqlrdr2.Item(3)
                 ReDim rvbles(rvbles_cnt - 1)
                 i = 4
                 j = 0

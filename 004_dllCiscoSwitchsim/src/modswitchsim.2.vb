@@ -3,18 +3,7 @@ Imports System.Data.OleDb
 Partial Module modswitchsim
 
 
-    Public outputdisp As Boolean
-    Public prompt As String
-    Public dev_used_ind As Integer
-    Public cont_help1 As Boolean
     Public cmds() As String
-    Public cmdlevel As Integer
-    Public cmd_help As String
-    ''' <summary>
-    ''' Slots 0 to 9 are indexed directly by the level routines, so the array needs at least ten
-    ''' elements before proctolist_availablecmds1 runs.
-    ''' </summary>
-    Private tblind() As Integer
 
     ''' <summary>
     ''' Processes the list of available commands at each level of command typed by the user.

@@ -4,20 +4,9 @@ Partial Module modswitchsim
 
     'Table names
 
-    Public ping_success As Boolean
     '(for holding the physical interface matched from the phys  interf. table)
 
-    Private src_dev As String
-    Private start_dev As String
 
-    Private area_id As Integer
-    Private network_num As String
-    Private wild_mask As String
-    ''' <summary>
-    ''' intvlan_num holds the vlan that the next name command applies to. It is 0 after a rejected
-    ''' vlan command.
-    ''' </summary>
-    Public intvlan_num As Integer
 
 #Region "vlan add"
     Private Sub vlan_add1(ByVal vlancmd As String, ByVal vlancmd1 As String, ByVal vlancmd2 As String)

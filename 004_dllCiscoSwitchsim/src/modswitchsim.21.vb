@@ -5,21 +5,8 @@ Imports System.Math
 Imports System.Threading
 Imports System.Windows.Forms
 Partial Module modswitchsim
-    Public tbl_nat_dev As String
-    Public tbl_nat_inout As String
 
-    Private currentip_index As Integer
-    Private path_intiindex As Integer
-    Private source_ip As String
     Private DestinationIpAddress As String
-    Private DestinationIp As String
-    Private ip_next As String
-    Private ip_prev As String
-    Private ip_current As String
-    Private pvt_net_dev As String
-    Private source_dev_int() As String
-    Private all_paths() As String
-    Private all_paths_ind() As String
 
 
     Private Sub condfor_telnetwhen_devind_istwo(ByVal host_name As String)

@@ -4,7 +4,6 @@ Imports System.Data.OleDb
 
 Partial Module modswitchsim
 
-    Public CommandHistory() As String
 
     ''' <summary>
     ''' Builds the port/VLAN/membership table for ports Fa0/1 to Fa0/12. Every row is reported as

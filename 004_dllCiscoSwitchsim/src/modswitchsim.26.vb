@@ -272,7 +272,7 @@ Partial Module modswitchsim
                                     Dim tmpstr As String
                                     tmpstr = rembuff(deviceid) & "#" & oledbdrtemp1(0)
                                     next1 = local1 & "#" & oledbdrtemp1(2)
-                                    Call insertupdatestptblforpvst(tmpstr, next1, vlannum)
+                                    Call InsertUpdateStpTableForPvst(tmpstr, next1, vlannum)
                                     continueflag = True
                                     Exit For
                                 End If

@@ -7,17 +7,7 @@ Imports System.Data.OleDb
 ''' </summary>
 Module modswitchsim
 
-    Public Connection As OleDbConnection
-    ''' <summary>
-    ''' This name is concatenated into SQL as a table name. The table needs a Config_Variable column
-    ''' plus one column per device.
-    ''' </summary>
-    Public swvblestbl As String
-    Public buffer1 As String
 
-    Public deviceused As String
-    Public min
-    Public int_port As String
 
     ''' <summary>
     ''' Builds the per-VLAN spanning-tree block for deviceused. When no root name is found,

@@ -1,27 +1,6 @@
 Imports System.Data.OleDb
 
 Partial Module modswitchsim
-    Public ndgmpath As String
-    Public dest_nat As Boolean
-    Public src_nat As Boolean
-    Public out_glob_des As Boolean
-    Private path() As String
-    Private current_dev_int() As String
-    Private src_prot As String
-    Private rout_tabl As String
-    Private in_check As Boolean
-    Private in_check1 As Boolean
-    Private incheckforname As Boolean
-    Private int_area_num As Integer
-    Private int_area_type As String
-    Private con_to_backbone As Boolean
-    Private nxt_int_area_type As String
-    Private nxt_con_to_backbone As Boolean
-    Private nxt_int_area_num As Integer
-    Private nexthop_ip As String
-    Private nexthop_mask As String
-    Private current_dev As String
-    Private next_hop_devid As Integer
 
     Private Function func_tofindfwdandblkedports(ByVal spvlannum As Integer) As String
         Dim spports As String

@@ -1,8 +1,6 @@
 Imports System.Data.OleDb
 
 Partial Module modswitchsim
-    Public cmd_left As String
-    Private cmdtypedsplit() As String
 
     ''' <summary>
     ''' Each value binds to one positional "?" in the order given, because OleDb ignores parameter

@@ -3,13 +3,6 @@ Imports System.Data.OleDb
 Partial Module modswitchsim
 
     Public DeviceTable As String
-    Public swiptbl As String
-    Public frmaptble As String
-    Public response As String
-    Public loopback_int_num As Integer
-    Public ipaddarr() As String
-    Public CommandFound As Boolean
-    Public strconsoleres1 As String
 
     ''' <summary>
     ''' Resolves a typed word at the tenth command level against the entries under the chosen

@@ -4,8 +4,6 @@ Partial Module modswitchsim
 
     '/// This part of the module contains the variables that are commonly used throught 
     '/// the program  
-    Public frdevtble As String
-    Public friptble As String
 
     Private Sub update_tablefor_encapis_framerelay(ByVal frame_ip_index As Integer, ByVal dev_index As Integer, ByVal routvbles() As String)
         Dim encapfrCmd As OleDbCommand

@@ -2,11 +2,8 @@ Imports System.Data.OleDb
 
 Partial Module modswitchsim
 
-    Public device As String
-    Public ifacetype As String
     Private _rangeStart As Integer
     Private _rangeEnd As Integer
-    Public ifacetype_range() As String
 
     Private Sub ConfigureDevice(ByVal routvbles() As String, ByVal strCmdTyped As String)
 

@@ -1,9 +1,5 @@
 Imports System.Data.OleDb
 Partial Module modswitchsim
-    Public rcommand As String
-    Public AmbiguousCommand As Boolean
-    Public cmdstatus As Boolean
-    Public incompcmd As Boolean
 
     ''' <summary>
     ''' sets the trunk admin mode of each interface in the current range to trunk

@@ -3,17 +3,7 @@ Imports System.Data.OleDb
 Partial Module modswitchsim
 
 #Region "GLOBALVARIABLES"
-Public query_rec As String
-Public interface_type As String
-Public int_num As String
-''' <summary>
-''' Next free index in routvalues, advanced by each accepted value.
-''' </summary>
-Private rval As Integer
-Public subint_num As String
 Private CurrentCommandValue As String
-Public CommandWords() As String
-Private routvalues() As String
 #End Region
 
 #Region "Condition Checking for Given Values"

@@ -191,7 +191,7 @@ Partial Public Class frmswitchsim
             End If
         ElseIf commands(1) <> "" And commands(2) = "l3-interface" Then
             If check_vlanname_exists(commands(1)) = False Then
-                Dim vlancmd As New OleDbCommand("insert into vlan_details_temp(vlan_name,l3_interface,dev_ref)values(?,?," & dev_num & ")", con)
+                Dim vlancmd As New OleDbCommand("insert into vlan_details_temp(vlan_name,l3interface,dev_ref)values(?,?," & dev_num & ")", con)
                 vlancmd.Parameters.AddWithValue("?", commands(1))
                 vlancmd.Parameters.AddWithValue("?", commands(3))
                 vlancmd.ExecuteNonQuery()

@@ -711,10 +711,10 @@ Partial Public Class frmswitchsim
         q_set3.ExecuteNonQuery()
 
         poe_int_det = "poe_intdetails_temp"
-        ' Interface rows are kept, with int_satus true, max_power 0 and priority 'UA', while the
+        ' Interface rows are kept, with int_status true, max_power 0 and priority 'UA', while the
         ' details rows are deleted.
         q_set3 = New System.Data.OleDb.OleDbCommand("update " & poe_int_det + _
-                                                    " set int_satus=true, max_power=0, priority='UA' where dev_num=" & dev_num, con)
+                                                    " set int_status=true, max_power=0, priority='UA' where dev_num=" & dev_num, con)
         q_set3.ExecuteNonQuery()
     End Sub
 #End Region

@@ -112,7 +112,7 @@ Partial Public Class frmswitchsim
             Dim del_poedet As New OleDbCommand("delete * from poe_details_temp where dev_ref=" & dev_num, con)
             del_poedet.ExecuteNonQuery()
             ' PoE interface rows are kept and reset to enabled, zero power and priority 'UA'.
-            Dim update_poedet As New OleDbCommand("update poe_intdetails_temp set int_satus=true, max_power=0, priority='UA' where dev_num=" & dev_num, con)
+            Dim update_poedet As New OleDbCommand("update poe_intdetails_temp set int_status=true, max_power=0, priority='UA' where dev_num=" & dev_num, con)
             update_poedet.ExecuteNonQuery()
             Dim del_stp As New OleDbCommand("delete * from stp_interfacedet_temp where dev_num=" & dev_num, con)
             del_stp.ExecuteNonQuery()
@@ -268,6 +268,7 @@ start:
             End If
         Next
         z = z + 1
+        If str_new = "[edit]" Then Return str_new
         GoTo start
     End Function
 

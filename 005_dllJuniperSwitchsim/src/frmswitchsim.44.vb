@@ -559,9 +559,8 @@ Partial Public Class frmswitchsim
     Private Sub procfor_keyascii8()
         Dim intcmpstrarylen As String()
         Dim strcmpstrlen As String
-        ' Needs at least one "\par" in the RTF. The segment before the last one is taken as the
-        ' current line.
-        intcmpstrarylen = Split(txtconsole.Rtf, "\par")
+        ' The segment before the last one is taken as the current line.
+        intcmpstrarylen = Split(txtconsole.Text & vbLf, vbLf)
         If intcmpstrarylen(UBound(intcmpstrarylen)) <> "" Then
             strcmpstrlen = intcmpstrarylen.GetValue(UBound(intcmpstrarylen) - 1)
         Else

@@ -25,9 +25,8 @@ Partial Public Class frmswitchsim
 				txtconsole.SelectedText = txtconsole.Text & Chr(13) & Chr(10) & cmd_status
 			End If
 		Else
-			' The Rtf holds one \par per line break. The element before the last is the text of
-			' the last console line, so at least one \par must be present.
-			Dim v() As String = Split(txtconsole.Rtf, "\par", -1)
+			' The element before the last is the text of the last console line.
+			Dim v() As String = Split(txtconsole.Text & vbLf, vbLf, -1)
 			cmd = v(UBound(v, 1) - 1)
 			
 			' Everything before the first prompt occurrence is cut off. With prompt "abc> ", the
@@ -266,8 +265,8 @@ Partial Public Class frmswitchsim
 		last_arg = ""
 		
 		Dim v() As String
-		'converting rtf txt to get the last line from the command prompt.
-		v = Split(txtconsole.Rtf, "\par", -1)
+		'converting the console text to get the last line from the command prompt.
+		v = Split(txtconsole.Text & vbLf, vbLf, -1)
 		cmd = v(UBound(v, 1) - 1)
 		cmd = cmd.Trim
 		If InStr(cmd, cli_prompt) <> 0 Then

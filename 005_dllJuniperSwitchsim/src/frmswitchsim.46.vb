@@ -10,9 +10,9 @@ Partial Public Class frmswitchsim
 
 
         Dim lastline1() As String
-        ' The typed line is taken as the third piece from the end of the RTF split on paragraph
-        ' marks. With fewer than three pieces the index drops below zero and raises an error.
-        lastline1 = Split(Trim(Me.txtconsole.Rtf), "\par")
+        ' The typed line is taken as the third piece from the end of the text split on line ends
+        ' (Mono's Rtf has no final paragraph mark after the text is rewritten).
+        lastline1 = Split(Trim(Me.txtconsole.Text & vbLf), vbLf)
         Dim lastline As String = lastline1(UBound(lastline1) - 2)
         lastline = Trim_spaces(lastline)
 
@@ -507,11 +507,11 @@ Partial Public Class frmswitchsim
     Private Sub procto_restoreformsettings()
         ' Read from the VB settings area of the current user's registry, under the sections named
         ' here. A missing value comes back as "".
-        Dim form_left As String = GetSetting("Juniper", "frmRoutsim", "Left", "")
-        Dim form_top As String = GetSetting("Juniper", "frmRoutsim", "Top", "")
-        Dim form_width As String = GetSetting("Juniper", "frmRoutsim", "Width", "")
-        Dim form_height As String = GetSetting("Juniper", "frmRoutsim", "Height", "")
-        Dim form_max As String = GetSetting("Juniper", "frmRoutsim", "Max", "")
+        Dim form_left As String = GetSetting("CiscoJunos_SwitchSim", "frmswitchsim", "Left", "")
+        Dim form_top As String = GetSetting("CiscoJunos_SwitchSim", "frmswitchsim", "Top", "")
+        Dim form_width As String = GetSetting("CiscoJunos_SwitchSim", "frmswitchsim", "Width", "")
+        Dim form_height As String = GetSetting("CiscoJunos_SwitchSim", "frmswitchsim", "Height", "")
+        Dim form_max As String = GetSetting("CiscoJunos_SwitchSim", "frmswitchsim", "Max", "")
 
         If form_max <> "" Then
             ' 2 is the Maximized value of FormWindowState and 1 the Minimized value. A saved 1 is

@@ -164,6 +164,8 @@ Partial Public Class frmswitchsim
     Private Sub txtconsole_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtconsole.KeyDown
 
         Dim prevstcmd As String
+        ' Mono's RichTextBox inserts the Tab at key down; the Tab handler below expects it after key press.
+        If e.KeyCode = Keys.Tab Then e.Handled = True
 
         ' Lab progress is checked on every key down, before the response flags below can exit.
         Call condition_progressbarcheckfor_consolelab()
@@ -187,7 +189,7 @@ Partial Public Class frmswitchsim
         If InStr(txtconsole.Rtf, "\par") = 0 Then
             Exit Sub
         End If
-        txtlines = Split(Trim(txtconsole.Rtf), "\par")
+        txtlines = Split(Trim(txtconsole.Text & vbLf), vbLf)
         If txtlines(UBound(txtlines)) <> "" Then
             prevstcmd = txtlines(UBound(txtlines) - 1)
             prevstcmd = prevstcmd.Trim
@@ -636,11 +638,14 @@ Partial Public Class frmswitchsim
         ' Enter (13), Tab (9), space (32) and ? (63) are processed only when no ping or telnet
         ' output is active.
         If keycode1 = 13 And ping_res_display = False And telnet_res_display = False Then
+            ' Mono's RichTextBox adds the Enter newline after key press; the handler reads the line above it.
+            e.Handled = True : txtconsole.AppendText(vbLf)
             Call procfor_keyascii13()
             Exit Sub
         End If
         If (keycode1 = 9 Or keycode1 = 32) And ping_res_display = False And telnet_res_display = False Then
             Call procfor_keyascii9and32(keycode1)
+            If keycode1 = 9 Then txtconsole.AppendText(vbTab)
             Exit Sub
         End If
         If keycode1 = 63 And ping_res_display = False And telnet_res_display = False Then '63 is ascii for question (?)

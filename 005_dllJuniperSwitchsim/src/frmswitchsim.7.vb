@@ -32,7 +32,7 @@ Partial Public Class frmswitchsim
         Try
             intCtr = FreeFile()
             ' ".jcf" is appended, so the name is typed without an extension.
-            FileOpen(intCtr, (gstrpath & "\" & filename & ".jcf"), OpenMode.Input)
+            FileOpen(intCtr, (gstrpath & "\config\" & filename & ".jcf"), OpenMode.Input)
             intcount = FreeFile()
             ' Output mode truncates, so every load replaces both temp files with identical copies
             ' of the loaded file.

@@ -290,6 +290,7 @@ Partial Public Class frmswitchsim
         Me.ProgressBar1.Style = System.Windows.Forms.ProgressBarStyle.Continuous
         Me.ProgressBar1.TabIndex = 3
         'txtconsole
+        Me.txtconsole.AcceptsTab = True
         Me.txtconsole.Dock = System.Windows.Forms.DockStyle.Fill
         Me.txtconsole.Font = New System.Drawing.Font("Courier New", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.txtconsole.Location = New System.Drawing.Point(3, 197)

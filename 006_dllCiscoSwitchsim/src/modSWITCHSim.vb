@@ -441,56 +441,6 @@ line_exit:
             objstreamreader.Close()
         End If
     End Sub
-    Private Sub port_security_fromfile(ByVal fname As String)
-        Dim strline As String
-        Dim strfilds As String = ""
-        Dim rsporsec As OleDbDataReader
-        Dim strfldslist As String = ""
-        Dim strconfigvariable As String = ""
-        If File.Exists(fname) Then
-            Dim objfstream As FileStream = New FileStream(fname, FileMode.Open, FileAccess.Read)
-            Dim objstreamreader As StreamReader = New StreamReader(objfstream)
-            While objstreamreader.Peek <> -1
-                strline = objstreamreader.ReadLine
-                strline = Trim(strline)
-                If strline = "<port security>" Then
-                    Exit While
-                End If
-            End While
-            Dim cmdporsec As OleDbCommand = New OleDbCommand("select * from port_security", Connection)
-            rsporsec = cmdporsec.ExecuteReader
-            Dim strfldtypes(rsporsec.FieldCount - 1) As String
-            Dim intfldcnter As Integer
-            rsporsec.Read()
-            For intfldcnter = 0 To rsporsec.FieldCount - 1
-                strfilds = rsporsec.GetName(intfldcnter)
-                strfldslist = strfldslist + strfilds & ","
-                strfldtypes(intfldcnter) = rsporsec.GetFieldType(intfldcnter).ToString
-            Next
-            rsporsec.Close()
-            strfldslist = Left(strfldslist, Len(strfldslist) - 1)
-            Dim intfieldstart As Integer = 0
-            Dim strInsert As String
-            Dim strtcic As String
-            While objstreamreader.Peek <> -1
-                strline = objstreamreader.ReadLine
-                strline = Trim(strline)
-                If strline = "intdevice" Then
-                    Exit While
-                ElseIf InStr(strline, "EOR") = 1 Then
-                    strconfigvariable = Left(strconfigvariable, Len(strconfigvariable) - 1)
-                    Call New OleDbCommand("insert into port_security(" & strfldslist & ") values(" & strconfigvariable & ")", Connection).ExecuteNonQuery()
-                    strconfigvariable = ""
-                    intfieldstart = 0
-                Else
-                    strtcic = configstr(strline, strfldtypes(intfieldstart))
-                    strconfigvariable = strconfigvariable + strtcic + ","
-                    intfieldstart = intfieldstart + 1
-                End If
-            End While
-            objstreamreader.Close()
-        End If
-    End Sub
     Private Sub macadd_fromfile(ByVal fname As String)
         Dim strline As String
         Dim strfilds As String = ""
@@ -640,6 +590,7 @@ line_exit:
     Private Sub assigntblnameto_variable()
         swvblestbl = "switchvariables"
         SwitchDeviceTable = "switch_dev"
+        DeviceTable = "switch_dev"
         swiptbl = "switch_ip"
         frdevtble = "frame_device"
         friptble = "frame_ip"

@@ -583,10 +583,11 @@ Partial Module modswitchsim
                 scmd = New OleDbCommand("delete from temppvst where devname=? and ports=? and vlannum = " & vlannum, Connection)
                 scmd.Parameters.AddWithValue("?", rootswtch1)
                 scmd.Parameters.AddWithValue("?", rootport1)
-
+                scmd.ExecuteNonQuery()
                 scmd = New OleDbCommand("insert into temppvst(devname,ports,desport,vlannum) values(?,?," & True & "," & vlannum & ")", Connection)
                 scmd.Parameters.AddWithValue("?", rootswtch1)
                 scmd.Parameters.AddWithValue("?", rootport1)
+                scmd.ExecuteNonQuery()
 
             Else
                 scmd = New OleDbCommand("delete from temppvst where devname=? and ports=? and vlannum=" & vlannum, Connection)

@@ -2,61 +2,6 @@ Imports System.Data.OleDb
 Partial Module modswitchsim
 
     '===============================================start of code for trace route===============================
-    Private Sub procfor_tracerout_whenipaddresstyped(ByVal ip_add As String)
-        Dim int_dev_names As OleDbDataReader
-        Dim rip_mast(0), int_ips(0) As String
-        ' With dev_used_ind 1 the trace starts from deviceused; otherwise each device from
-        ' mast_rout_lookup is tried as the source in turn.
-        If dev_used_ind <> 1 Then
-            rip_mast = mast_rout_lookup()
-            If UBound(rip_mast) > 0 Then
-                ' Results of mast_rout_lookup and mast_lookup are read from index 1; an upper
-                ' bound of 0 means no entries.
-                For i As Integer = 1 To UBound(rip_mast)
-                    src_dev = rip_mast(i)
-                    start_dev = rip_mast(i)
-                    Dim ip_add_actual As String
-                    ' ip_add_actual keeps the address as typed, so the reply can name it after
-                    ' ip_add is replaced by an alternate address.
-                    ip_add_actual = ip_add
-                    int_ips = mast_lookup(ip_add)
-                    If UBound(int_ips) > 0 Then
-                        For j As Integer = 1 To UBound(int_ips)
-                            ip_add = int_ips(j)
-                            ping_success = route_trace(ip_add, ip_add_actual)
-                            If ping_success = True Then
-                                Exit For
-                            End If
-                        Next
-                    Else
-                        ping_success = route_trace(ip_add, ip_add_actual)
-                    End If
-                    If ping_success = True Then
-                        ' The ping summary is prepended only when the route began on a device
-                        ' other than deviceused and the destination was not on the start device
-                        ' itself.
-                        If src_dev <> deviceused And ping_same = False Then
-                            Dim com_int_dev_names As New OleDbCommand("select mast_ip from sw_riplist where mast_dev = ?", Connection)
-                            ' OLE DB binds "?" by position, not by name, so parameters must be
-                            ' added in placeholder order. Nothing is replaced by an empty string
-                            ' so the parameter always carries a value.
-                            com_int_dev_names.Parameters.AddWithValue("?", If(src_dev, ""))
-                            int_dev_names = com_int_dev_names.ExecuteReader()
-                            If int_dev_names.HasRows Then
-                                int_dev_names.Read()
-                                int_ips = int_dev_names.Item(0)
-                            End If
-                            int_dev_names.Close()
-                            response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & UBound(int_ips) & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
-                        End If
-                    End If
-                Next
-            End If
-        Else
-            procfor_traceroute_whenipaddresstyped_forrouter(ip_add:=ip_add)
-        End If
-
-    End Sub
     Private Sub procfor_traceroute_whenipaddresstyped_forrouter(ByVal ip_add As String)
         src_dev = deviceused
         start_dev = deviceused
@@ -552,41 +497,5 @@ Partial Module modswitchsim
             Return start_rec
         End If
 
-    End Function
-
-    Public Function functocheck_waninterfaces(ByVal strtmpinterfacetype As String) As String
-        Dim lintnewwanpos As Integer
-        Dim strwaninterface, strfirstwanelement, strfirstwanelementvalue As String
-        Dim strlastwanelement() As String
-        If InStr(strtmpinterfacetype, "WAN Slot") > 0 Then
-
-            lintnewwanpos = InStrRev(strtmpinterfacetype, "/")
-
-            ' Only the one character just before the last slash is moved, and the text after the
-            ' slash is split off. For example, "WAN Slot 1/S0" splits into "1" and "S0", and the
-            ' result is "S1/0". If a name contains "WAN Slot" but no slash, InStrRev returns 0 and
-            ' Mid raises an error for start position -1.
-            strlastwanelement = Split(Mid(strtmpinterfacetype, lintnewwanpos - 1), "/")
-
-            strfirstwanelement = strlastwanelement(0)
-            strfirstwanelementvalue = strlastwanelement(1)
-            Dim strlastwanelementvalue, strlastwanelementtyperes As String
-            ' When there is a dot, the last three characters are kept together, so "WAN Slot
-            ' 1/S0.1" gives "S" and "0.1" and the result is "S1/0.1". The text after the slash
-            ' needs at least three characters here, and at least one in the other branch.
-            ' Otherwise Left gets a negative length and fails.
-            If InStr(strfirstwanelementvalue, ".") > 0 Then
-                strlastwanelementvalue = Left(strfirstwanelementvalue, Len(strfirstwanelementvalue) - 3)
-                strlastwanelementtyperes = Right(strfirstwanelementvalue, 3)
-            Else
-                strlastwanelementvalue = Left(strfirstwanelementvalue, Len(strfirstwanelementvalue) - 1)
-                strlastwanelementtyperes = Right(strfirstwanelementvalue, 1)
-            End If
-            strwaninterface = strlastwanelementvalue & strfirstwanelement & "/" & strlastwanelementtyperes
-            strtmpinterfacetype = strwaninterface
-            Return strtmpinterfacetype
-        Else
-            Return strtmpinterfacetype
-        End If
     End Function
 End Module

@@ -487,6 +487,7 @@ Partial Module modswitchsim
 
         swvblestbl = "switchvariables"
         SwitchDeviceTable = "switch_dev"
+        DeviceTable = "switch_dev"
         swiptbl = "switch_ip"
 
 

@@ -1,8 +1,29 @@
 Public Class StpConfigurationForm
     ''' <summary>
-    ''' In this edition OK applies nothing; it only shows the notice and closes the form.
+    ''' In this edition OK applies nothing; it checks the filled fields, then shows the notice and
+    ''' closes the form.
     ''' </summary>
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
+        If txtforwarddelay.Text <> "" AndAlso forwarddelay_checking(txtforwarddelay.Text) = False Then
+            MsgBox("Invalid forward-delay (value must be between 4-30)")
+            Exit Sub
+        End If
+        If txthellotime.Text <> "" AndAlso hellotime_checking(txthellotime.Text) = False Then
+            MsgBox("Invalid Hello-Time (value must be between 1-10)")
+            Exit Sub
+        End If
+        If txtmaxage.Text <> "" AndAlso maxage_checking(txtmaxage.Text) = False Then
+            MsgBox("Invalid Max-Age (value must be between 6 - 40)")
+            Exit Sub
+        End If
+        If txtbridgepriority.Text <> "" AndAlso bridgepriority_checking(txtbridgepriority.Text) = False Then
+            MsgBox("Invalid Bridge priority (value must be between 0 to 61440 multiples of 4096 default is 32768)")
+            Exit Sub
+        End If
+        If txtportpriority.Text <> "" AndAlso stpinterface_priority_checking(txtportpriority.Text) = False Then
+            MsgBox("Invalid Port Priority (value must be between 0-240 increments of 16 default is 128)")
+            Exit Sub
+        End If
 
         MsgBox("You must have full version to run this feature")
         Me.Close()

@@ -163,6 +163,8 @@ Public Class frmcliterminal
         txtconsole.SelectionLength = Len(txtconsole.Text)
         txtconsole.SelectedText = strwel
         txtconsole.TabIndex = 1
+        ' Mono moves the focus on Tab unless the box accepts it; Tab is the completion key.
+        txtconsole.AcceptsTab = True
         txtconsole.Focus()
         mode = "om"
         config_modified = False
@@ -724,6 +726,10 @@ Public Class frmcliterminal
         eAsciiChar = Convert.ToInt32(e.KeyChar)
 
         If eAsciiChar = 13 And (ping_res_display = False And telnet_res_display = False) Then
+            ' Mono's RichTextBox adds the newline after this event; it is put in here, as the
+            ' line reading below expects, and the key's own newline is dropped.
+            txtconsole.SelectedText = vbLf
+            e.Handled = True
             procfor_keyascii13()
 
         ElseIf (eAsciiChar = 9 Or eAsciiChar = 32) And (ping_res_display = False And telnet_res_display = False) Then
@@ -1503,7 +1509,7 @@ Public Class frmcliterminal
                     If mousey >= locY And mousey <= locY + sizeY Then
                         '   ticket: 20160311114334
                         strsysdev = olecomdread(6)
-                        For i = 0 To UBound(user_System_devices_map) - 1
+                        For i = 0 To UBound(user_System_devices_map)
                             If user_System_devices_map(i, 0) = strsysdev Then
                                 strsysdev = user_System_devices_map(i, 1)
                                 Exit For
@@ -1539,7 +1545,7 @@ Public Class frmcliterminal
             If clickx >= locX And clickx <= locX + sizeX Then
                 If clicky >= locY And clicky <= locY + sizeY Then
                     strsysdev = olecomdread(1)
-                    For i = 0 To UBound(user_System_devices_map) - 1
+                    For i = 0 To UBound(user_System_devices_map)
                         If user_System_devices_map(i, 0) = strsysdev Then
                             strsysdev = user_System_devices_map(i, 1)
                             Exit For
@@ -1577,7 +1583,7 @@ Public Class frmcliterminal
 
         'selecting sysdevice based on useruserdevice
 
-        For i = 0 To UBound(user_System_devices_map) - 1
+        For i = 0 To UBound(user_System_devices_map)
             If user_System_devices_map(i, 1) = user_device Then
                 system_device = user_System_devices_map(i, 0)
                 Exit For

@@ -406,6 +406,7 @@ Public Class frminterfaceconfiguration
         delete_config(strcommand, stredit)
 
         procto_commit()
+        prompt = ">"
 
         display_interfacedetails()
     End Sub

@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports System.String
 Imports System.Net.Sockets
 Public Class frminterfaceipconfiguration
     Private strinterfacetype As String

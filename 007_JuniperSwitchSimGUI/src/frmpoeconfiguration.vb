@@ -73,7 +73,15 @@ Public Class frmpoeconfiguration
         End Select
     End Sub
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
-        ' OK applies no settings.
+        ' OK applies no settings; it checks the filled fields, then shows the notice.
+        If txtguardband.Text <> "" AndAlso guardband_check(txtguardband.Text) = False Then
+            MsgBox("Enter valid guard band (value must be between 0-19")
+            Exit Sub
+        End If
+        If txtmaxpower.Text <> "" AndAlso maxpowerwatt_checking(txtmaxpower.Text) = False Then
+            MsgBox("Invalid Maximum-Power(value must be 0.0-18.6 for EX3200-24T,EX3200-24P and" & vbCrLf & "0.0-30.0 for EX2200-24T-4G,EX2200-24P-4G")
+            Exit Sub
+        End If
         MsgBox("You must have full version to run this feature")
         Me.Close()
     End Sub

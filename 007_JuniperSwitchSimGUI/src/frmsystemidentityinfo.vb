@@ -72,7 +72,7 @@ Public Class frmsystemidentityinfo
     ''' </summary>
     Private Sub proctofetch_hostname(ByVal strnewline As String)
         Dim strparts As String() = Split(strnewline, "=")
-        Dim strhostname As String = strparts(1)
+        Dim strhostname As String = Trim(strparts(1))
         lblhostname.Text = strhostname
     End Sub
 

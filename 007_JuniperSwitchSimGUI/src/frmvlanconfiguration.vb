@@ -483,6 +483,7 @@ Public Class frmvlanconfiguration
                         dgvlandet.Rows.Remove(dgvlandet.CurrentRow) 'this line will delete the row from datagrid
 
                         procto_commit()
+                        prompt = ">"
 
                         ' Only the first selected row is deleted per click.
                         Exit For

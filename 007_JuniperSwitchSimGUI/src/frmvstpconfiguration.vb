@@ -82,7 +82,33 @@ Public Class frmvstpconfiguration
     End Sub
 
     Private Sub butok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butok.Click
-        ' Nothing is validated or saved. OK only shows the notice and closes the form.
+        ' Nothing is saved. OK checks the VLAN choice and the filled fields, then shows the notice
+        ' and closes the form.
+        If check_vlan_selected() = False Then Exit Sub
+        If txtforwarddelay.Text <> "" AndAlso forwarddelay_checking(txtforwarddelay.Text) = False Then
+            MsgBox("Invalid forward-delay (value must be between 4-30)")
+            Exit Sub
+        End If
+        If txtbridgepriority.Text <> "" AndAlso bridgepriority_checking(txtbridgepriority.Text) = False Then
+            MsgBox("Invalid Bridge priority (value must be between 0 to 61440 multiples of 4096 default is 32768)")
+            Exit Sub
+        End If
+        If txthellotime.Text <> "" AndAlso hellotime_checking(txthellotime.Text) = False Then
+            MsgBox("Invalid Hello-Time (value must be between 1-10)")
+            Exit Sub
+        End If
+        If txtmaxage.Text <> "" AndAlso maxage_checking(txtmaxage.Text) = False Then
+            MsgBox("Invalid Max-Age (value must be between 6 - 40)")
+            Exit Sub
+        End If
+        If txtcost.Text <> "" AndAlso check_cost(txtcost.Text) = False Then
+            MsgBox("Please check the cost value must be between 1-65535")
+            Exit Sub
+        End If
+        If txtportpriority.Text <> "" AndAlso stpinterface_priority_checking(txtportpriority.Text) = False Then
+            MsgBox("Invalid port priority")
+            Exit Sub
+        End If
         MsgBox("You must have full version to run this feature")
         Me.Close()
     End Sub

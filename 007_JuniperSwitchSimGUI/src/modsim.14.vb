@@ -376,7 +376,7 @@ Partial Module modsim
             End If
         ElseIf commands(1) <> "" And commands(2) = "l3-interface" Then
             If Not (check_vlanname_exists(commands(1))) Then
-                rcmd = New OleDbCommand("insert into vlan_details_temp(vlan_name,l3_interface,dev_ref)values(?,?," & str_devnum & ")", Connection)
+                rcmd = New OleDbCommand("insert into vlan_details_temp(vlan_name,l3interface,dev_ref)values(?,?," & str_devnum & ")", Connection)
                 add_textparam(rcmd, commands(1))
                 add_textparam(rcmd, commands(3))
                 rcmd.ExecuteNonQuery()

@@ -251,7 +251,7 @@ Partial Module modsim
         tempcomm = New OleDb.OleDbCommand("delete * from poe_details_temp where dev_ref=" & dev_num, Connection)
         tempcomm.ExecuteNonQuery()
         ' PoE port rows are reset rather than deleted, so each interface keeps its row.
-        tempcomm = New OleDb.OleDbCommand("update poe_intdetails_temp set int_satus=true, max_power=0, priority='UA' where dev_num=" & dev_num, Connection)
+        tempcomm = New OleDb.OleDbCommand("update poe_intdetails_temp set int_status=true, max_power=0, priority='UA' where dev_num=" & dev_num, Connection)
         tempcomm.ExecuteNonQuery()
 
     End Sub
@@ -369,8 +369,8 @@ Partial Module modsim
         Dim tempcomm As OleDb.OleDbCommand
         Dim comm_set As OleDb.OleDbDataReader
         Dim i As Integer
-        ' Clears rows 0 through UBound - 1 of the first dimension.
-        For i = 0 To UBound(user_System_devices_map) - 1
+        ' Clears every row of the first dimension.
+        For i = 0 To UBound(user_System_devices_map)
             user_System_devices_map(i, 0) = ""
             user_System_devices_map(i, 1) = ""
         Next

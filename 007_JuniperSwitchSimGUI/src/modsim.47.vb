@@ -71,7 +71,7 @@ Partial Module modsim
             cmd_remove.ExecuteNonQuery()
             ' PoE and STP settings are reset rather than deleted, so each row remains.
             ' bridge_priority returns to 32768 and the timers go to zero.
-            cmd_remove = New OleDbCommand("update poe_intdetails_temp set int_satus=true, max_power=0, priority='UA' where dev_num=" & dev_number, Connection)
+            cmd_remove = New OleDbCommand("update poe_intdetails_temp set int_status=true, max_power=0, priority='UA' where dev_num=" & dev_number, Connection)
             cmd_remove.ExecuteNonQuery()
             cmd_remove = New OleDbCommand("delete * from stp_interfacedet_temp where dev_num=" & dev_number, Connection)
             cmd_remove.ExecuteNonQuery()

@@ -5,7 +5,7 @@ Partial Module modsim
 
     Sub fetch_devicenames()
         Dim i As Integer
-        For i = 0 To UBound(user_System_devices_map) - 1
+        For i = 0 To UBound(user_System_devices_map)
             user_System_devices_map(i, 0) = ""
             user_System_devices_map(i, 1) = ""
         Next

@@ -608,7 +608,7 @@ Partial Module modsim
             ' FreeFile returns the lowest unused number, so each file must be opened before the
             ' next FreeFile call, or two handles would get the same number.
             Dim Filenum As Integer = FreeFile()
-            FileOpen(Filenum, App_path() & "\" & configfilename & ".jcf", OpenMode.Input)
+            FileOpen(Filenum, App_path() & "\config\" & configfilename & ".jcf", OpenMode.Input)
             Dim Filenum1 As Integer = FreeFile()
             ' Both working copies are overwritten with the loaded file, line for line.
             FileOpen(Filenum1, App_path() & "\" & "jconfig_tmp.jcf", OpenMode.Output)

@@ -334,7 +334,7 @@ Partial Public Class CiscoSwitchSimForm
 
     End Sub
 
-  Private Sub frmciscoswsimgui_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub frmciscoswsimgui_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     blnisfrunning = False
     ProgressBar1.Visible = False
     blnbutendis = False

@@ -121,7 +121,7 @@ Partial Public Class CiscoSwitchSimForm
 
 
     End Function
-    Private Sub frmciscoswsimgui_Activated(sender As Object, e As EventArgs)
+    Private Sub frmciscoswsimgui_Activated(sender As Object, e As EventArgs) Handles Me.Activated
 
         fetchdevice_detailsincommunity()
         filldevin_combobox()

@@ -1,0 +1,21 @@
+Namespace My.Resources
+    ' The project's resources (My Project/Resources.resx): the hand cursor shown over a device of the network diagram.
+    Friend Module Resources
+        Private resourceMan As Global.System.Resources.ResourceManager
+
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If resourceMan Is Nothing Then
+                    resourceMan = New Global.System.Resources.ResourceManager("dllCiscoSwitchsim.Resources", GetType(Resources).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        Friend ReadOnly Property Hand() As Byte()
+            Get
+                Return CType(ResourceManager.GetObject("Hand"), Byte())
+            End Get
+        End Property
+    End Module
+End Namespace

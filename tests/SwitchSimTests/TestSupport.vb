@@ -1,0 +1,83 @@
+Imports System.IO
+Imports Mono.Data.Sqlite
+
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: the program folder, fresh data, and answering the message boxes a job
+''' shows so that no test waits on a modal dialog.
+''' </summary>
+Public Module TestSupport
+    Public ReadOnly AppDir As String = Path.GetDirectoryName(GetType(TestSupport).Assembly.Location)
+    Private ReadOnly RepoDir As String = Path.GetFullPath(Path.Combine(AppDir, "..", "..", "..", ".."))
+
+    ''' <summary>Rebuilds both databases from their SQL text and clears markers and saved labs.</summary>
+    Public Sub ResetData()
+        For Each dbname In {"switch_simulator_db", "junos_switchsim"}
+            Using cn As New SqliteConnection("Data Source=" & Path.Combine(AppDir, dbname & ".mdb"))
+                cn.Open()
+                Dim tables As New List(Of String)
+                Using cmd As New SqliteCommand("select name from sqlite_master where type='table'", cn)
+                    Using rd = cmd.ExecuteReader()
+                        While rd.Read()
+                            tables.Add(rd.GetString(0))
+                        End While
+                    End Using
+                End Using
+                Dim script As New Text.StringBuilder
+                For Each t In tables
+                    script.AppendLine("DROP TABLE [" & t & "];")
+                Next
+                For Each f In Directory.GetFiles(Path.Combine(RepoDir, "db", dbname), "*.sql").OrderBy(Function(x) x, StringComparer.Ordinal)
+                    script.AppendLine(File.ReadAllText(f))
+                Next
+                Using cmd As New SqliteCommand(script.ToString(), cn)
+                    cmd.ExecuteNonQuery()
+                End Using
+            End Using
+        Next
+        For Each marker In {"cisco_switchsim", "juniper_switchsim", "cisco_switchsimgui", "juniper_switchsimgui"}
+            File.Delete(Path.Combine(AppDir, "labs", marker & ".txt"))
+        Next
+        For Each folder In {"user_conf", "user_guiconf"}
+            For Each f In Directory.GetFiles(Path.Combine(AppDir, folder))
+                If Path.GetFileName(f) <> ".gitkeep" Then File.Delete(f)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Runs action; every message box shown meanwhile is answered with answer. Returns their texts.
+    ''' </summary>
+    Public Function Messages(ByVal answer As MsgBoxResult, ByVal action As Action) As List(Of String)
+        Dim texts As New List(Of String)
+        Dim t As New Timer() With {.Interval = 30}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None Then
+                                       Dim fi = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                       texts.Add(CStr(fi.GetValue(f)))
+                                       f.DialogResult = CType(answer, DialogResult)
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            action()
+            Pump()
+        Finally
+            t.Stop()
+            t.Dispose()
+        End Try
+        Return texts
+    End Function
+
+    ''' <summary>Lets queued window messages run.</summary>
+    Public Sub Pump()
+        For i = 1 To 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
+    End Sub
+End Module
