@@ -18,7 +18,7 @@ Public Class clsciscoswitchgui
     ''' </summary>
     Public Sub callingmainform()
         procto_accdatabase()
-        procto_loadlab("\def_switchsimgui.exp", "")
+        procto_loadlab("\def_switchsim.exp", "")
         Dim frmmain As New CiscoSwitchSimForm
         frmmain.Show()
     End Sub

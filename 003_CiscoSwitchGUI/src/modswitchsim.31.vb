@@ -527,23 +527,6 @@ Partial Module modswitchsim
         readdet.Close()
         checkfor_priorityandmacaddress(devprior, adde, tmpdevname1, tmpdevind, tmpnxthopdevname)
     End Sub
-    ''' <summary>
-    ''' Returns Nothing when the device has no MAC row.
-    ''' </summary>
-    Private Function functofndmacadd(ByVal tmpdevname As String) As String
-        Dim cmddet As OleDbCommand
-        Dim readdet As OleDbDataReader
-        Dim tmprtnstrg As String
-        cmddet = New OleDbCommand("select mac_addr from switch_macaddr where dev_name=?", Connection)
-        cmddet.Parameters.AddWithValue("@dev_name", If(tmpdevname, ""))
-        readdet = cmddet.ExecuteReader
-        If readdet.HasRows Then
-            readdet.Read()
-            tmprtnstrg = readdet(0)
-        End If
-        readdet.Close()
-        functofndmacadd = tmprtnstrg
-    End Function
 
 #End Region
 End Module

@@ -74,7 +74,6 @@ Partial Module modswitchsim
     Public subint_num As String
     Dim objread As StreamReader
     Dim deviceinfoarr() As String
-    Public gblnnetdgmclose As Boolean
     Public current_configfile As String
     Public cmd_left As String
     Public cmd_help As String

@@ -45,7 +45,8 @@ Public Class NetworkDiagramForm
         ' Restoring bounds during Load applies them before the form is first shown.
         procto_restoreformsettings()
         inde = InStrRev(ndgmpath, ".")
-        DiagramPictureBox.Load(ndgmpath)
+        ' The path is built with "\"; the picture is opened with the separator of the system.
+        DiagramPictureBox.Load(Replace(ndgmpath, "\", IO.Path.DirectorySeparatorChar))
 
         proctoload_defconf()
         'Adding coordinates to networkdiagrams

@@ -589,6 +589,7 @@ Partial Module modswitchsim
                     If UBound(con_devfromip) > 0 Then
                         For j = 1 To UBound(con_devfromip)
                             ip_add = con_devfromip(j)
+                            ping_success = route_ping(ip_add)
                             If ping_success Then
                                 Exit For
                             End If

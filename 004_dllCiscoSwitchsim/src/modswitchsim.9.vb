@@ -220,6 +220,8 @@ loopexit1:      'Step1
         Dim ttemp() As String
 
         rval = 0
+        ' Values of an earlier command are cleared too; the range update reads routvalues(0).
+        ReDim routvalues(UBound(routvalues))
         For ulmt = 0 To UBound(CommandWords)
             CommandWords(ulmt) = ""
         Next

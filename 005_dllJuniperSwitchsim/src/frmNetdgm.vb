@@ -235,7 +235,8 @@ Public Class frmNetdgm
         'DEBUGMODE('frmNetdgm_Load (frmnetdgm)') -begin
         'NOTIFYTRACE(('picturebox is loaded with the netdgm image present in the stored path location'))
         'DEBUGMODE('frmNetdgm_Load (frmnetdgm)') -end
-        picnetdgm.Load(ndgmpath)
+        ' GDI+ opens the file itself, so on Mono the path needs the system's separator.
+        picnetdgm.Load(ndgmpath.Replace("\"c, IO.Path.DirectorySeparatorChar))
         'DEBUGMODE('frmNetdgm_Load (frmnetdgm)') -begin
         'NOTIFYTRACE(('if the f iletath is not equala to "" then we call the fetchdevcoord_savetotable subroutine to fetch the device coordinates and save onto the table'))
         'DEBUGMODE('frmNetdgm_Load (frmnetdgm)') -end

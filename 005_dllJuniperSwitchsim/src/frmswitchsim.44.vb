@@ -45,6 +45,7 @@ Partial Public Class frmswitchsim
             cmd_banner = "[" & cmd_banner & "]"
             cmd_status = ""
             not_bkspace = True
+            cmd_banner_backup = cmd_banner
         End If
         'code to check the up command
         Return flg

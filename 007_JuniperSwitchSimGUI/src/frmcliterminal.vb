@@ -190,7 +190,7 @@ Public Class frmcliterminal
             strgrfileloc = strgrfileloc & "jpeg"
             NetworkDiagramPicture.Load(strgrfileloc)
         Else
-            NetworkDiagramPicture.Load(ndgmpath)
+            NetworkDiagramPicture.Load(Replace(ndgmpath, "\", "/"))
         End If
 
         ' Coordinates are imported only when gblnopenexp is off and strjfilepath is set. Otherwise
@@ -621,6 +621,8 @@ Public Class frmcliterminal
     ''' </summary>
     Private Sub txtconsole_KeyDown(sender As Object, e As KeyEventArgs) Handles txtconsole.KeyDown
         Dim strarrowcmd As String
+        ' Mono's RichTextBox inserts the Tab at key down; the Tab handling expects it after key press.
+        If e.KeyCode = Keys.Tab Then e.Handled = True
         txtconsole.ReadOnly = False
         ' Ticket: 20160623104726
         If del_response = True Or ping_res_display = True Or telnet_res_display Then
@@ -632,15 +634,15 @@ Public Class frmcliterminal
         End If
 
         Dim strafterarrowcmds() As String
-        strafterarrowcmds = Split(Trim(txtconsole.Rtf), "\par")
+        strafterarrowcmds = Split(Trim(txtconsole.Text & vbLf), vbLf)
 
         '   Condition for Displaying Uparrow commands in cli window - ticket: 20150915083009
         '   The arrow cmds are displayed without options  - To fix this we need the command which is being typed inside the current mode         
         '   rtf is concatenating, so the command need to be splitted and taken the last part - ticket: 20160127100237
         Dim strargumentres As String
 
-        ' Both branches take the segment before the last "\par". It is trimmed only when text
-        ' follows that last mark.
+        ' Both branches take the segment before the last line end (the text is split: Mono's Rtf
+        ' has no final "\par"). It is trimmed only when text follows that last line end.
         If strafterarrowcmds(UBound(strafterarrowcmds)) <> "" Then
             strargumentres = strafterarrowcmds(UBound(strafterarrowcmds) - 1)
             strargumentres = strargumentres.Trim()
@@ -734,6 +736,7 @@ Public Class frmcliterminal
 
         ElseIf (eAsciiChar = 9 Or eAsciiChar = 32) And (ping_res_display = False And telnet_res_display = False) Then
             procfor_keyascii9and32(eAsciiChar)
+            If eAsciiChar = 9 Then txtconsole.AppendText(vbTab)
 
         ElseIf eAsciiChar = 63 And (ping_res_display = False And telnet_res_display = False) Then
             procfor_keyascii63()
@@ -767,7 +770,7 @@ Public Class frmcliterminal
 
         '   Rtf is taking multiple strings
 
-        strafterpath1 = Split(txtconsole.Rtf, "\par")
+        strafterpath1 = Split(txtconsole.Text & vbLf, vbLf)
         strpathuparrow = strafterpath1(UBound(strafterpath1) - 1)
         strpathuparrow = strpathuparrow.Trim()
 
@@ -973,7 +976,7 @@ Public Class frmcliterminal
     Private Sub procfor_keyascii8()
         '   condition for backspace key before prompt
         Dim strlast() As String, strline As String
-        strlast = Split(txtconsole.Rtf, "\par")
+        strlast = Split(txtconsole.Text & vbLf, vbLf)
 
         If strlast(UBound(strlast)) <> "" Then
             strline = strlast(UBound(strlast) - 1)
@@ -1011,7 +1014,7 @@ Public Class frmcliterminal
 
 
         consolertftext = txtconsole.Rtf
-        struseraftercmd = Split(Trim(txtconsole.Rtf), "\par")
+        struseraftercmd = Split(Trim(txtconsole.Text & vbLf), vbLf)
 
         Dim strfortm As String
         strfortm = struseraftercmd(UBound(struseraftercmd) - 2)
@@ -1207,13 +1210,13 @@ Public Class frmcliterminal
 
             'condition to check command space question mark
 
-            strafterq = Split(txtconsole.Rtf, "\par")
+            strafterq = Split(txtconsole.Text & vbLf, vbLf)
 
 
             strline = strafterq(UBound(strafterq) - 1)
 
             If InStr(strline, cli_prompt) <> 0 Then
-                ' Cutting from the prompt's position drops any text before it on the RTF line.
+                ' Cutting from the prompt's position drops any text before it on the line.
                 intmidspce = InStr(strline, cli_prompt)
                 strline = Mid(strline, intmidspce)
                 strprompthquesfirst = Strings.Right(strline, Len(strline) - Len(cli_prompt))

@@ -56,7 +56,7 @@ Partial Module modsim
             End If
 			If InStr(strnew, "<") = 0 Then
                 If (StrComp(strnew, "[EOR]") = 0) Then
-                    tbl_fieldnames = VB.Left(tbl_fieldnames, Len(tbl_fieldnames) - 1)
+                    sval = VB.Left(sval, Len(sval) - 1)
                     rs = New OleDbCommand("insert into " & tblname & "(" & tbl_fieldnames & ") values(" & sval & ")", Connection)
                     For Each pval As Object In svalues
                         rs.Parameters.AddWithValue("?", pval)

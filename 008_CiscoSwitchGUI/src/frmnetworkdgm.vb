@@ -19,7 +19,7 @@ Public Class frmnetworkdgm
         Dim strfilename As String = ""
         Dim pos As Integer = InStrRev(ndgmpath, ".")
 
-        picnetdgm.Load(ndgmpath)
+        picnetdgm.Load(Replace(ndgmpath, "\", IO.Path.DirectorySeparatorChar))
 
         proctoload_defconf()
         If expfilepath <> "" Then

@@ -1,12 +1,10 @@
 Imports System.Data.OleDb
-' Members this library calls that stand in CiscoSwitchGUI's copy of the module (003_CiscoSwitchGUI/src),
-' in files whose other members this library already holds: copied from there unchanged.
+' Members of the module that both CiscoSwitchGUI and dllCiscoSwitchsim compile, whose other
+' members in their files of origin (modswitchsim.vb, .31.vb, .33.vb) dllCiscoSwitchsim holds itself.
 Partial Module modswitchsim
 
-    ' 003_CiscoSwitchGUI/src/modswitchsim.vb
     Public gblnnetdgmclose As Boolean
 
-    ' 003_CiscoSwitchGUI/src/modswitchsim.31.vb
     ''' <summary>
     ''' Returns Nothing when the device has no MAC row.
     ''' </summary>
@@ -25,7 +23,6 @@ Partial Module modswitchsim
         functofndmacadd = tmprtnstrg
     End Function
 
-    ' 003_CiscoSwitchGUI/src/modswitchsim.33.vb
     ''' <summary>
     ''' With l above 0, gathers other interfaces of nexthop_dev that pass the protocol,
     ''' interface-up, area, inbound and vasnum tests into check_add. Otherwise it tries the default

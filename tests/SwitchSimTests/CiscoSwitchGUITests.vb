@@ -1,0 +1,299 @@
+Imports System.IO
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+Imports Xunit
+Imports CiscoSwitchGUI
+
+''' <summary>
+''' The Cisco GUI simulator, opened through its entry class as the main window does.
+''' </summary>
+Public Class CiscoSwitchGUITests
+    Private Const LabPath As String = "\labs\gui_hostname.exp"
+    Private Const LabName As String = "Hostname and Banner"
+
+    Private Shared Function Marker() As String
+        Return Path.Combine(TestSupport.AppDir, "labs", "cisco_switchsimgui.txt")
+    End Function
+
+    Private Shared Function Scalar(sql As String) As Object
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "switch_simulator_db.mdb"))
+            cn.Open()
+            Using cmd As New SqliteCommand(sql, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Function Num(sql As String) As Integer
+        Return Convert.ToInt32(Scalar(sql))
+    End Function
+
+    Private Shared Sub CloseAll()
+        For Each f In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+            TestSupport.Messages(MsgBoxResult.Ok, Sub() f.Dispose())
+        Next
+        blnisfrunning = False : blnbutendis = False : gblnconsole = False : gblnaddnetclose = False
+    End Sub
+
+    ''' <summary>Fresh data and the window opened as frmciscojunosmain opens it, optionally with the GUI lab.</summary>
+    Private Shared Function OpenGui(Optional withlab As Boolean = False) As CiscoSwitchSimForm
+        CloseAll()
+        TestSupport.ResetData()
+        File.WriteAllText(Marker(), "")
+        Dim sim As New clsciscoswitchgui
+        sim.getdatabase_path = TestSupport.AppDir
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() sim.callingmainform())
+        If withlab Then sim.loadthelab(LabPath, LabName)
+        Dim f = Application.OpenForms.OfType(Of CiscoSwitchSimForm)().Single()
+        ChooseDevice(f, "SW1")
+        Return f
+    End Function
+
+    Private Shared Sub ChooseDevice(f As CiscoSwitchSimForm, devname As String)
+        Activate(f)
+        f.cbocomumember.SelectedItem = Scalar("select " & devname & " from switchvariables where Config_Variable='hostname'")
+        f.butconfigure.PerformClick()
+    End Sub
+
+    Private Shared Sub Activate(f As Form)
+        f.GetType().GetMethod("On" & "Activated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks a task node and returns the dialog it opened, if any.</summary>
+    Private Shared Function ClickTask(f As CiscoSwitchSimForm, text As String) As Form
+        Dim before = Application.OpenForms.Cast(Of Form)().ToList()
+        Dim node = f.trdevconf.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = text)
+        Dim m = GetType(CiscoSwitchSimForm).GetMethod("trdevconf_NodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() m.Invoke(f, {f.trdevconf, New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)}))
+        Return Application.OpenForms.Cast(Of Form)().Except(before).SingleOrDefault()
+    End Function
+
+    <Fact>
+    Public Sub LoadShowsDateDevicesAndNoLabStrip()
+        Dim f = OpenGui()
+        Assert.Contains(CStr(Now.Year), f.lbldate.Text)
+        Assert.Equal("[SELECT]", f.cbocomumember.Items(0))
+        Assert.Equal(Num("select count(*) from device") + 1, f.cbocomumember.Items.Count)
+        Assert.False(f.lbllabsteps.Visible)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingADeviceAndConfigureEnablesTheTree()
+        Dim f = OpenGui()
+        Assert.Equal("SW1", deviceused)
+        Assert.Equal(2, dev_used_ind)
+        Assert.True(f.trdevconf.Enabled)
+        Assert.Null(ClickTask(f, "Static Routing"))
+        CloseAll()
+    End Sub
+
+    <Theory>
+    <InlineData("Interface and Connections", "frminterfacesandconnections")>
+    <InlineData("Dynamic Routing", "frmdynamicrouting")>
+    <InlineData("Ping and Traceroute", "frmtestconnectivity")>
+    <InlineData("IOS show commands", "frmiosshowcommands")>
+    <InlineData("Router/Switch Options", "frmadditionaltask")>
+    <InlineData("Switch Fundamentals", "frmswitchfundamentals")>
+    <InlineData("STP", "frmstpconfiguration")>
+    <InlineData("VLAN Database", "frmvlanconfiguration")>
+    <InlineData("PVSTP", "frmvstpconfiguration")>
+    Public Sub ATaskOpensItsDialogAndClosingGivesTheTreeBack(task As String, dialog As String)
+        Dim f = OpenGui()
+        Dim d = ClickTask(f, task)
+        Assert.Equal(dialog, d.Name)
+        Assert.False(f.trdevconf.Enabled)
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() d.Close())
+        Activate(f)
+        Assert.True(f.trdevconf.Enabled)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub InterfaceAndConnectionsOpensTheFeatureEditOfTheChosenInterface()
+        Dim f = OpenGui()
+        Dim d = CType(ClickTask(f, "Interface and Connections"), frminterfacesandconnections)
+        d.dginterfaces.Rows(1).Selected = True
+        d.butedit.PerformClick()
+        Dim edit = Application.OpenForms.OfType(Of frminterfacefeatureedit)().Single()
+        Assert.EndsWith("FastEthernet0/2", edit.Text)
+        Assert.False(d.butedit.Enabled)
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() edit.Close())
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub RouterSwitchOptionsSetsHostnameAndBannerAndGradesTheLab()
+        Dim f = OpenGui(True)
+        Assert.True(f.lbllabsteps.Visible)
+        CType(ClickTask(f, "Router/Switch Options"), frmadditionaltask).butdevproperties.PerformClick()
+        Dim p = Application.OpenForms.OfType(Of frmdevproperties)().Single()
+        p.txthostname.Text = "GuiSW"
+        p.txtbanner.Text = "Welcome"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() p.butsave.PerformClick())
+        Assert.Equal("Welcome", Scalar("select SW1 from switchvariables where Config_Variable='banner'"))
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() p.butdevclose.PerformClick())
+        Assert.Equal("GuiSW", Scalar("select SW1 from switchvariables where Config_Variable='hostname'"))
+        Assert.Equal(2, Num("select count(*) from LabDemoGUI_CorAnswers where labind=1 and userans=1"))
+        Dim msgs = TestSupport.Messages(MsgBoxResult.Ok, Sub() ClickTask(f, "Save Running config to PC"))
+        Assert.Contains("Configuration has been saved to NVRAM", msgs)
+        Assert.Equal(1, Num("select labsuccess from Lab_DemoGUIAnswers where labind=1"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub AnInvalidHostnameGetsTheMessage()
+        Dim f = OpenGui()
+        CType(ClickTask(f, "Router/Switch Options"), frmadditionaltask).butdevproperties.PerformClick()
+        Dim p = Application.OpenForms.OfType(Of frmdevproperties)().Single()
+        p.txthostname.Text = "SW-1"
+        Dim msgs = TestSupport.Messages(MsgBoxResult.Ok, Sub() p.butdevclose.PerformClick())
+        Assert.Contains(msgs, Function(m) m.StartsWith("Enter the valid hostname"))
+        CloseAll()
+    End Sub
+
+    <Theory>
+    <InlineData("RIP", "rip#10.0.0.0")>
+    <InlineData("EIGRP", "eigrp#0#10.0.0.0")>
+    <InlineData("OSPF", "ospf#0#10.0.0.0#0.0.0.255#0")>
+    <InlineData("BGP", "bgp#0#10.0.0.0")>
+    Public Sub AddNetworkSendsTheCommandsAndGradesTheTag(protocol As String, tag As String)
+        Dim f = OpenGui(True)
+        Scalar("insert into LabDemoGUI_CorAnswers (ansind, devname, labind, corans) values (9, 'SW1', 1, '" & tag & "')")
+        Dim a As New frmaddnetwork(protocol, 0)
+        a.Show()
+        a.txtipadd1.Text = "10" : a.txtipadd2.Text = "0" : a.txtipadd3.Text = "0" : a.txtipadd4.Text = "0"
+        a.WildcardOctet1Box.Text = "0" : a.WildcardOctet2Box.Text = "0" : a.WildcardOctet3Box.Text = "0" : a.WildcardOctet4Box.Text = "255"
+        a.txtospfarea.Text = "0"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() a.butok.PerformClick())
+        Assert.Equal(1, Num("select userans from LabDemoGUI_CorAnswers where ansind=9"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub PingChecksTheAddressAndShowsTheResponse()
+        Dim f = OpenGui()
+        Dim d = CType(ClickTask(f, "Ping and Traceroute"), frmtestconnectivity)
+        d.txtdestination.Text = "300.1.1.1"
+        Assert.Contains("Enter the valid ip address or Destination host name", TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butping.PerformClick()))
+        d.txtdestination.Text = ""
+        Assert.Contains("Enter destination IP address or hostname", TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butping.PerformClick()))
+        d.txtdestination.Text = "192.168.1.1"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butping.PerformClick())
+        Assert.NotEqual("", d.txtpingresponse.Text)
+        d.txtdestination.Text = "nohost"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() d.buttraceroute.PerformClick())
+        Assert.NotEqual("", d.txtpingresponse.Text)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub IosShowCommandsShowTheOutput()
+        Dim f = OpenGui()
+        Dim d = CType(ClickTask(f, "IOS show commands"), frmiosshowcommands)
+        d.cboshowcmd.SelectedItem = "show version"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butshowcmd.PerformClick())
+        Assert.StartsWith(device & "#", d.txtshowcmd.Text)
+        Assert.True(d.txtshowcmd.Text.Length > device.Length + 3)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub SwitchFundamentalsShowsShowVersion()
+        Dim f = OpenGui()
+        Dim d = CType(ClickTask(f, "Switch Fundamentals"), frmswitchfundamentals)
+        Assert.NotEqual("", d.txtfundamentals.Text)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub VlanDatabaseListsAndDeletesAndAddAnswersTheDemoGate()
+        Dim f = OpenGui()
+        Scalar("insert into vlan_info (vlan_num, vlan_name, ref_dev) select 10, 'lab', dev_no from switch_dev where dev_name='SW1'")
+        Dim d = CType(ClickTask(f, "VLAN Database"), frmvlanconfiguration)
+        Assert.Contains("This feature is not available in demo version", TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butadd.PerformClick()))
+        d.dgvlandet.CurrentCell = d.dgvlandet.Rows(0).Cells(0)
+        d.dgvlandet.Rows(0).Selected = True
+        d.butdelete.PerformClick()
+        Assert.Equal(0, Num("select count(*) from vlan_info"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub StpRootAndPvstpUplinkfastAreSentAndGraded()
+        Dim f = OpenGui(True)
+        Scalar("insert into LabDemoGUI_CorAnswers (ansind, devname, labind, corans) values (8, 'SW1', 1, 'vlan1#root'), (9, 'SW1', 1, 'enable#uplinkfast')")
+        Dim s = CType(ClickTask(f, "STP"), frmstpconfiguration)
+        s.chkrootswitch.Checked = True
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() s.butok.PerformClick())
+        Activate(f)
+        Dim v = CType(ClickTask(f, "PVSTP"), frmvstpconfiguration)
+        v.chkuplinkfast.Checked = True
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() v.butok.PerformClick())
+        Assert.Equal(2, Num("select count(*) from LabDemoGUI_CorAnswers where ansind in (8, 9) and userans=1"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub DiagramAndConsoleEachOpenAndGiveTheWindowBack()
+        Dim f = OpenGui()
+        Dim t As New Timer() With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.OfType(Of frmnetworkdgm)().ToList()
+                                   t.Stop()
+                                   d.butclose.PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        f.cmdnetwdgm.PerformClick()
+        t.Dispose()
+        Assert.False(gblnnetdgmclose)
+        f.butconsole.PerformClick()
+        Dim c = Application.OpenForms.OfType(Of frmconsole)().Single()
+        Assert.False(f.trdevconf.Enabled)
+        Assert.Contains("Please close the opened form", TestSupport.Messages(MsgBoxResult.Ok, Sub() f.cmdnetwdgm.PerformClick()))
+        c.Close()
+        Activate(f)
+        Assert.False(gblnconsole)
+        Assert.True(f.trdevconf.Enabled)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub ExitSavesTheLabAndRemovesTheMarker()
+        Dim f = OpenGui(True)
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() f.butexit.PerformClick())
+        Assert.False(File.Exists(Marker()))
+        Assert.Equal(1, Num("select last_attempted from Lab_DemoGUIExercises where labind=1"))
+        Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_guiconf", "gui_hostname_cguitemp_1.con")))
+    End Sub
+
+    <Fact>
+    Public Sub ASavedLabConfigurationLoadsBack()
+        Dim f = OpenGui(True)
+        Scalar("update switchvariables set SW1='Saved' where Config_Variable='hostname'")
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() f.Close())
+        Scalar("update switchvariables set SW1='Other' where Config_Variable='hostname'")
+        Dim sim As New clsciscoswitchgui
+        Assert.Contains("Configuration file loaded successfully into the simulator", TestSupport.Messages(MsgBoxResult.Ok, Sub() sim.loadthelab(LabPath, LabName)))
+        Assert.Equal("Saved", Scalar("select SW1 from switchvariables where Config_Variable='hostname'"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub TheLabStripCountsTheAnswersOfEachDevice()
+        Dim f = OpenGui(True)
+        Scalar("update LabDemoGUI_CorAnswers set userans=1 where ansind=1")
+        Activate(f)
+        Dim counters = CType(GetType(CiscoSwitchSimForm).GetField("txtlabsteps", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Label())
+        Assert.Equal("1/3", counters(0).Text)
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub TheIpValidatorTakesDottedQuadsUpTo255()
+        Assert.True(CheckValidate("192.168.1.254"))
+        Assert.False(CheckValidate("192.168.1.256"))
+        Assert.False(CheckValidate("192.168.1"))
+    End Sub
+End Class

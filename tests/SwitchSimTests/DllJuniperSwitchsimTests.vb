@@ -1,0 +1,265 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports Xunit
+Imports dllJuniperSwitchsim
+
+''' <summary>
+''' The Juniper console simulator, opened through clsjuniperswitchsim as the main window opens it, with
+''' keys sent to the console as a user types them.
+''' </summary>
+Public Class DllJuniperSwitchsimTests
+    Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revert As Integer, ByVal time As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11" (ByVal display As IntPtr) As Integer
+    Private Shared display As IntPtr
+
+    ''' <summary>Opens the console on fresh data and presses Enter at the banner.</summary>
+    Private Shared Function OpenConsole() As frmswitchsim
+        TestSupport.ResetData()
+        Dim sim As New clsjuniperswitchsim
+        sim.getdatabase_path = TestSupport.AppDir
+        sim.callingmainform()
+        Dim f = Application.OpenForms.OfType(Of frmswitchsim)().Last()
+        Keys(f, "~")
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Types keys one at a time (SendKeys syntax). Under Xvfb there is no window manager, so the
+    ''' console's window gets the X input focus first; '?' and '"' (which SendKeys maps to other
+    ''' characters on Mono) and Tab are raised as the key events they are.
+    ''' </summary>
+    Private Shared Sub Keys(ByVal f As frmswitchsim, ByVal typed As String)
+        If display = IntPtr.Zero Then display = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(display, f.Handle, 1, IntPtr.Zero)
+        XFlush(display)
+        f.txtconsole.Focus()
+        TestSupport.Pump()
+        For Each m As Match In Regex.Matches(typed, "\{[^}]+\}|.")
+            If m.Value = "{TAB}" Then
+                Dim down As New KeyEventArgs(System.Windows.Forms.Keys.Tab)
+                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtconsole, New Object() {down})
+                If Not down.Handled Then f.txtconsole.AppendText(vbTab)
+                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtconsole, New Object() {New KeyPressEventArgs(ChrW(9))})
+            ElseIf m.Value = "?" OrElse m.Value = """" Then
+                Dim e As New KeyPressEventArgs(m.Value(0))
+                GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.txtconsole, New Object() {e})
+                If Not e.Handled Then f.txtconsole.AppendText(m.Value)
+            Else
+                SendKeys.SendWait(m.Value)
+            End If
+            TestSupport.Pump()
+        Next
+    End Sub
+
+    ''' <summary>Types a line and Enter; returns what the console printed for it.</summary>
+    Private Shared Function Run(ByVal f As frmswitchsim, ByVal line As String) As String
+        Dim before = f.txtconsole.TextLength
+        Keys(f, line & "~")
+        Return f.txtconsole.Text.Substring(Math.Min(before, f.txtconsole.TextLength))
+    End Function
+
+    ''' <summary>Waits while a ping or telnet animation runs, until the prompt is back.</summary>
+    Private Shared Sub WaitForPrompt(ByVal f As frmswitchsim, ByVal prompt As String)
+        For i = 1 To 400
+            If f.txtconsole.Text.EndsWith(prompt) Then Exit Sub
+            TestSupport.Pump()
+        Next
+    End Sub
+
+    Private Shared Sub CloseConsole(ByVal f As frmswitchsim)
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() f.Close())
+    End Sub
+
+    <Fact>
+    Public Sub StartShowsTheBannerAndThePrompt()
+        Dim f = OpenConsole()
+        Try
+            Assert.True(f.Visible)
+            Assert.Contains("Press ""Enter"" to start", f.txtconsole.Text)
+            Assert.EndsWith("user@SW1>", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShowCommandsShowTheDataOfTheDevice()
+        Dim f = OpenConsole()
+        Try
+            Assert.Contains("model: EX3200-24P", Run(f, "show version"))
+            Assert.Matches("ge-0/0/0 +up +up +inet +10\.1\.1\.1", Run(f, "show interfaces terse"))
+            Assert.Contains("Default", Run(f, "show vlans"))
+            Assert.Contains("Hardware address: 00:19:e2:50:3f:a0", Run(f, "show interfaces ge-0/0/0"))
+            Assert.Contains("hostname = SW1", Run(f, "show configuration"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PingTelnetAndQuitBack()
+        Dim f = OpenConsole()
+        Try
+            Assert.Contains("PING 10.1.1.2", Run(f, "ping 10.1.1.2"))
+            WaitForPrompt(f, "user@SW1>")
+            Assert.Contains("64 bytes from 10.1.1.2", f.txtconsole.Text)
+            Run(f, "telnet 10.1.1.2")
+            WaitForPrompt(f, "user@SW2>")
+            Assert.Contains("Connected to SW2.", f.txtconsole.Text)
+            Assert.Contains("Connection closed.", Run(f, "quit"))
+            Assert.EndsWith("user@SW1>", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationModeCommands()
+        Dim f = OpenConsole()
+        Try
+            Assert.Contains("[edit]", Run(f, "configure"))
+            Assert.Contains("[edit vlans]", Run(f, "edit vlans"))
+            Assert.Contains("[edit]", Run(f, "up"))
+            Assert.Contains("Incomplete Command", Run(f, "set vlans"))
+            Assert.Contains("commit complete", Run(f, "commit"))
+            Run(f, "save jtest")
+            Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "config", "jtest.jcf")))
+            Assert.Contains("load complete", Run(f, "load override jtest"))
+            Assert.Contains("Delete everything under this level?", Run(f, "delete"))
+            Run(f, "no")
+            Assert.Contains("Default", Run(f, "run show vlans"))
+            Run(f, "edit protocols")
+            Assert.Contains("[edit]", Run(f, "exit"))
+            Assert.EndsWith("user@SW1>", Run(f, "exit"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpCompletionAndAnUnknownWord()
+        Dim f = OpenConsole()
+        Try
+            Keys(f, "?")
+            Assert.Matches("configure +Manipulate software configuration information", f.txtconsole.Text)
+            Keys(f, "show ?")
+            Assert.Matches("spanning-tree +Show spanning tree information", f.txtconsole.Text)
+            Run(f, "")
+            Keys(f, "sh{TAB}")
+            Assert.EndsWith("user@SW1>show", f.txtconsole.Text.TrimEnd(ChrW(9)))
+            Assert.Contains("syntax error", Run(f, " foo"))
+            Keys(f, "{UP}")
+            Assert.EndsWith("user@SW1>show foo", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DiagramSwitchesTheDeviceAndExitSavesTheWindow()
+        Dim f = OpenConsole()
+        Dim marker = Path.Combine(TestSupport.AppDir, "labs", "juniper_switchsim.txt")
+        File.WriteAllText(marker, "")
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.OfType(Of frmNetdgm)().ToList()
+                                   t.Stop()
+                                   d.cboDevicelist.SelectedIndex = 1
+                                   d.butselexit.PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            f.cmdnetwdgm.PerformClick()
+        Finally
+            t.Dispose()
+        End Try
+        Assert.EndsWith("user@SW2>", f.txtconsole.Text)
+        Assert.Contains("System SW2", Run(f, "show version"))
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() f.cmdexit.PerformClick())
+        Assert.True(f.IsDisposed)
+        Assert.False(File.Exists(marker))
+        Assert.NotEqual("", GetSetting("CiscoJunos_SwitchSim", "frmswitchsim", "Max", ""))
+    End Sub
+
+    <Fact>
+    Public Sub LabAnswersFillTheProgressAndAreSaved()
+        Dim f = OpenConsole()
+        Try
+            Dim lab As New clsjuniperswitchsim
+            lab.getdatabase_path = TestSupport.AppDir
+            lab.loadthelab("\labs\junos_hostname.jcf", "Setting the Host name")
+            Keys(f, "~")
+            Run(f, "configure")
+            TestSupport.Messages(MsgBoxResult.Ok, Sub() Run(f, "set system host-name Juniper1"))
+            Run(f, "commit")
+            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
+                cn.Open()
+                Assert.Equal(3L, New Mono.Data.Sqlite.SqliteCommand("select count(*) from LabDemoConsole_Answers where labind=1 and userans=1", cn).ExecuteScalar())
+                Assert.True(CBool(New Mono.Data.Sqlite.SqliteCommand("select labsuccess from Lab_DemoAnswers where labind=1 and devname='SW1'", cn).ExecuteScalar()))
+            End Using
+            Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_conf", "junos_hostname_jdemo_1.jcf")))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrefixesMatchAndAShortPrefixIsAmbiguous()
+        Dim f = OpenConsole()
+        Try
+            Assert.Contains("Admin   Link", Run(f, "sh int ter"))
+            Assert.Contains("Ambigiuos Command", Run(f, "c"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ValuesAreChecked()
+        Dim f = OpenConsole()
+        Try
+            Assert.Contains("syntax error", Run(f, "show interfaces xe-9/9/9"))
+            Assert.Contains("syntax error", Run(f, "ping 999.1.1.1"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CommitMovesTempToPermanentAndRollbackRestores()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            Run(f, "commit")
+            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
+                cn.Open()
+                Assert.Equal(72L, New Mono.Data.Sqlite.SqliteCommand("select count(*) from interface_details_roll", cn).ExecuteScalar())
+                Call New Mono.Data.Sqlite.SqliteCommand("update interface_details_temp set interface_ip='10.5.5.5' where interface_name='ge-0/0/5' and dev_num=1", cn).ExecuteNonQuery()
+            End Using
+            Run(f, "commit")
+            Assert.Contains("rollback complete", Run(f, "rollback"))
+            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
+                cn.Open()
+                Assert.Equal("10.5.5.5", New Mono.Data.Sqlite.SqliteCommand("select interface_ip from interface_details_pmt where interface_name='ge-0/0/5' and dev_num=1", cn).ExecuteScalar())
+                Assert.Equal("UA", New Mono.Data.Sqlite.SqliteCommand("select interface_ip from interface_details_temp where interface_name='ge-0/0/5' and dev_num=1", cn).ExecuteScalar())
+            End Using
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheDemoGateRefusesAThreeWordSet()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            Dim shown = TestSupport.Messages(MsgBoxResult.Ok, Sub() Run(f, "set system host-name SW9"))
+            Assert.Contains("You must have full version to run this Command", shown)
+            Assert.EndsWith("user@SW1#", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,246 @@
+Imports System.IO
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+Imports Xunit
+Imports JuniperSwitchSimGUI
+
+''' <summary>
+''' The Juniper GUI simulator as the main program opens it behind the licence gate: its entry class,
+''' its main window and the windows the main window opens.
+''' </summary>
+Public Class JuniperSwitchSimGUITests
+    Private Const LabName As String = "Viewing a switch in the GUI"
+
+    ''' <summary>Opens the simulator as frmciscojunosmain does: marker file, entry class, main window.</summary>
+    Private Shared Function OpenSimulator() As JuniperSwitchSimForm
+        TestSupport.ResetData()
+        File.Create(Path.Combine(TestSupport.AppDir, "labs", "juniper_switchsimgui.txt")).Close()
+        Dim sim As New clsjuniperswitchgui
+        sim.getdatabase_path = TestSupport.AppDir
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() sim.callingmainform())
+        Return Application.OpenForms.OfType(Of JuniperSwitchSimForm)().Last()
+    End Function
+
+    ''' <summary>Opens a window from the main window's tree; returns it and the messages shown.</summary>
+    Private Shared Function OpenTask(ByVal main As JuniperSwitchSimForm, ByVal task As String, Optional ByVal code As String = "") As Form
+        Dim frm As Form = Nothing
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() frm = main.procto_opentask(task, code))
+        Return frm
+    End Function
+
+    Private Shared Function CloseWindow(ByVal frm As Form) As List(Of String)
+        Return TestSupport.Messages(MsgBoxResult.Ok, Sub() frm.Close())
+    End Function
+
+    Private Shared Function Click(ByVal b As Button) As List(Of String)
+        Return TestSupport.Messages(MsgBoxResult.Ok, Sub() b.PerformClick())
+    End Function
+
+    Private Shared Function Scalar(ByVal sql As String) As Object
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
+            cn.Open()
+            Using cmd As New SqliteCommand(sql, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
+    Private Declare Function XSetInputFocus Lib "libX11" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revert As Integer, ByVal time As IntPtr) As Integer
+    Private Declare Function XFlush Lib "libX11" (ByVal display As IntPtr) As Integer
+
+    ''' <summary>
+    ''' Gives the window the X input focus, as a user's click does (Xvfb has no window manager), so
+    ''' that the keys the code sends itself (SendKeys) reach the console.
+    ''' </summary>
+    Private Shared Sub FocusOn(ByVal f As Form, ByVal c As Control)
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(display, f.Handle, 1, IntPtr.Zero)
+        XFlush(display)
+        c.Focus()
+        TestSupport.Pump()
+    End Sub
+
+    ''' <summary>A key as Mono's RichTextBox gets it from the window system (key down, char, key up).</summary>
+    Private Shared Sub Key(ByVal c As Control, ByVal vk As Integer, ByVal ch As Integer)
+        Dim wndproc As MethodInfo = GetType(RichTextBox).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+        For Each msg In {&H100, &H102, &H101}
+            If msg <> &H102 Or ch <> 0 Then
+                wndproc.Invoke(c, New Object() {Message.Create(c.Handle, msg, New IntPtr(If(msg = &H102, ch, vk)), IntPtr.Zero)})
+            End If
+        Next
+        TestSupport.Pump()
+    End Sub
+
+    Private Shared Sub TypeKeys(ByVal c As Control, ByVal text As String)
+        For Each ch As Char In text
+            Key(c, AscW(Char.ToUpper(ch)), AscW(ch))
+        Next
+    End Sub
+
+    Private Shared Sub TypeLine(ByVal c As Control, ByVal text As String)
+        TypeKeys(c, text)
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() Key(c, Keys.Enter, 13))
+    End Sub
+
+    <Fact>
+    Public Sub TheMainWindowOpensOnTheDefaultLabAndClosingItEndsTheSession()
+        Dim main = OpenSimulator()
+        Assert.True(main.Visible)
+        Assert.Equal({"SW1", "SW2", "SW3"}, main.cbocomumember.Items.Cast(Of String)().ToArray())
+        Assert.Equal("SW1", system_device)
+        CloseWindow(main)
+        Assert.False(File.Exists(Path.Combine(TestSupport.AppDir, "labs", "juniper_switchsimgui.txt")))
+        Assert.Equal(ConnectionState.Closed, Connection.State)
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingADeviceSetsTheGlobalsTheWindowsRead()
+        Dim main = OpenSimulator()
+        main.cbocomumember.SelectedItem = "SW3"
+        Assert.Equal("SW3", system_device)
+        Assert.Equal(2, dev_used_ind)
+        Assert.Equal("EX3200-24T", device_cat)
+        Assert.Equal("user@SW3>", cli_prompt)
+        Dim info = CType(OpenTask(main, "System Identity"), frmsystemidentityinfo)
+        Assert.Equal("SW3", info.lblhostname.Text)
+        Assert.False(main.trdevconf.Enabled)
+        Click(info.butedit)
+        Dim edit = Application.OpenForms.OfType(Of frmeditsystemidentity)().Single()
+        Assert.Equal("SW3", edit.txthostname.Text)
+        Assert.Contains("You must have full version to run this feature", Click(edit.butok))
+        CloseWindow(info)
+        Assert.True(main.trdevconf.Enabled)
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub TheCliTerminalPicksADeviceInTheDiagramAndRunsTypedCommands()
+        Dim main = OpenSimulator()
+        Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
+        Assert.NotNull(term.NetworkDiagramPicture.Image)
+        ' SW2's panel in jdef_switchsim.tbl: left 300, top 40, 90 x 70.
+        GetType(frmcliterminal).GetMethod("picnetdgm_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(term, New Object() {term.NetworkDiagramPicture, New MouseEventArgs(MouseButtons.Left, 1, 340, 70, 0)})
+        Assert.Equal("SW2", user_device)
+        FocusOn(term, term.txtconsole)
+        TypeLine(term.txtconsole, "show vlans")
+        Assert.Contains("Default", term.txtconsole.Text)
+        Assert.EndsWith("user@SW2>", term.txtconsole.Text)
+        Assert.Contains("user@SW2>show vlans", strconsoleres1)
+        TypeKeys(term.txtconsole, "show ?")
+        Assert.Contains("Possible completions:", term.txtconsole.Text)
+        Assert.EndsWith("user@SW2>show ", term.txtconsole.Text)
+        TypeLine(term.txtconsole, "version")
+        Assert.EndsWith("user@SW2>", term.txtconsole.Text)
+        TypeKeys(term.txtconsole, "conf")
+        Key(term.txtconsole, Keys.Tab, 9)
+        Assert.EndsWith("user@SW2>configure", term.txtconsole.Text)
+        TypeLine(term.txtconsole, "")
+        Assert.Equal("#", prompt)
+        Dim msgs = TestSupport.Messages(MsgBoxResult.Ok, Sub() TypeLine(term.txtconsole, "set system host-name X1"))
+        Assert.Contains("You must have full version to run this Command", msgs)
+        CloseWindow(term)
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub TheCliViewerShowsTheDeviceConfiguration()
+        Dim main = OpenSimulator()
+        Dim viewer = CType(OpenTask(main, "CLI Viewer"), frmcliviewer)
+        Assert.Contains("SW1", viewer.txtcliviewer.Text)
+        CloseWindow(viewer)
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub TheInterfaceWindowsShowTheDeviceInterfaces()
+        Dim main = OpenSimulator()
+        Dim conf = CType(OpenTask(main, "Interface Configuration"), frminterfaceconfiguration)
+        Assert.True(conf.dginterface.Rows.Count > 1)
+        conf.dginterface.Rows(0).Selected = True
+        Click(conf.butadd)
+        Dim ipconf = Application.OpenForms.OfType(Of frminterfaceipconfiguration)().Single()
+        Assert.Contains("You must have full version to run this feature", Click(ipconf.butok))
+        CloseWindow(conf)
+        For Each code In {"ib", "it", "ipv6n", "poe", "vlan"}
+            Dim info = CType(OpenTask(main, "Interface Information", code), frminterfaceinformation)
+            Assert.True(info.txtintefaceinfo.Text <> "" Or code = "ipv6n", code)
+            CloseWindow(info)
+        Next
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub TheStpVlanAndPoeWindowsShowTheDeviceAndGiveTheFullVersionNotice()
+        Dim main = OpenSimulator()
+        Dim stpinfo = CType(OpenTask(main, "STP Information"), frmstpinformation)
+        Assert.NotEqual("", stpinfo.txtstpinfo.Text)
+        CloseWindow(stpinfo)
+        Assert.Equal(">", prompt)
+        Dim vlan = CType(OpenTask(main, "VLAN Configuration"), frmvlanconfiguration)
+        Assert.Contains("You must have full version to run this feature", Click(vlan.butok))
+        Dim stp = CType(OpenTask(main, "STP Configuration"), StpConfigurationForm)
+        Assert.True(stp.cboselinterface.Items.Count > 0)
+        stp.txtbridgepriority.Text = "32768"
+        Assert.Contains("You must have full version to run this feature", Click(stp.butok))
+        Dim poe = CType(OpenTask(main, "PoE Configuration"), frmpoeconfiguration)
+        poe.txtmaxpower.Text = "15"
+        Assert.Contains("You must have full version to run this feature", Click(poe.butok))
+        Dim vstp = CType(OpenTask(main, "VSTP Configuration"), frmvstpconfiguration)
+        vstp.rdoallvlan.Checked = True
+        Assert.Contains("There is no vlan entry in the VLAN database, configure the vlan first", Click(vstp.butok))
+        CloseWindow(main)
+    End Sub
+
+    <Theory>
+    <InlineData("txtbridgepriority", "30000", "Invalid Bridge priority")>
+    <InlineData("txthellotime", "11", "Invalid Hello-Time")>
+    <InlineData("txtmaxage", "41", "Invalid Max-Age")>
+    <InlineData("txtportpriority", "100", "Invalid Port Priority")>
+    Public Sub AnInvalidStpFieldGetsItsMessageAndTheWindowStaysOpen(ByVal field As String, ByVal value As String, ByVal message As String)
+        Dim main = OpenSimulator()
+        Dim stp = CType(OpenTask(main, "STP Configuration"), StpConfigurationForm)
+        CType(GetType(StpConfigurationForm).GetProperty(field, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(stp), TextBox).Text = value
+        Assert.StartsWith(message, Click(stp.butok).Single())
+        Assert.False(stp.IsDisposed)
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub VlanAndPoeFieldsAreChecked()
+        Dim main = OpenSimulator()
+        Dim vlan = CType(OpenTask(main, "VLAN Configuration"), frmvlanconfiguration)
+        Assert.Equal({"Enter the vlan name"}, Click(vlan.butadd))
+        vlan.txtvlanname.Text = "v10"
+        vlan.txtvlanid.Text = "5000"
+        Assert.Equal({"Enter valid vlan-id"}, Click(vlan.butadd))
+        CloseWindow(vlan)
+        Dim poe = CType(OpenTask(main, "PoE Configuration"), frmpoeconfiguration)
+        poe.txtmaxpower.Text = "20"
+        Assert.StartsWith("Invalid Maximum-Power", Click(poe.butok).Single())
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub AGuiLabLoadsAndItsGradedAnswersShowInTheProgress()
+        Dim main = OpenSimulator()
+        Dim sim As New clsjuniperswitchgui
+        sim.loadthelab("\labs\jgui_showcommands.jcf", LabName)
+        Assert.Equal(1, gintlabind)
+        Assert.True(main.lbllabprogress.Visible)
+        CloseWindow(OpenTask(main, "CLI Viewer"))
+        CloseWindow(OpenTask(main, "Interface Information", "it"))
+        Assert.True(Scalar("select labsuccess from Lab_DemoGUIAnswers where labind=1 and devname='SW1'"))
+        Assert.Contains("SW1: 2/2", main.lbllabprogress.Text)
+        main.cbocomumember.SelectedItem = "SW2"
+        Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
+        TypeLine(term.txtconsole, "")
+        TypeLine(term.txtconsole, "show vlans")
+        CloseWindow(term)
+        Assert.Contains("Lab completed", main.lbllabprogress.Text)
+        Assert.Equal(main.ProgressBar1.Maximum, main.ProgressBar1.Value)
+        CloseWindow(main)
+        Assert.True(Scalar("select lab_completed from Lab_DemoGUIExercises where labind=1"))
+        Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_conf", "jgui_showcommands_jguidemo_1.jcf")))
+    End Sub
+End Class
