@@ -594,6 +594,8 @@ Partial Module modswitchsim
                                 Exit For
                             End If
                         Next
+                    Else
+                        ping_success = route_ping(ip_add)
                     End If
                     If ping_success Then
                         Exit For
@@ -667,11 +669,14 @@ Partial Module modswitchsim
                             If UBound(con_devfromip) > 0 Then
                                 For j = 1 To UBound(con_devfromip)
                                     ip = con_devfromip(j)
+                                    ping_success = route_ping(ip)
                                     If ping_success Then
                                         Exit For
                                     End If
 
                                 Next
+                            Else
+                                ping_success = route_ping(ip)
                             End If
                             If ping_success Then
                                 Exit For

@@ -424,6 +424,8 @@ Partial Public Class frmswitchsim
                 Exit Sub
             End If
         Loop
+        ReDim IpAddress(0)
+        uip_index = uip_index + 1
     End Sub
 
     Private Function fetch_otheripdet1(ByVal src1_ip As String, ByVal strSrcIFaceProt As String, ByVal uip_index As Integer, ByVal uip_index2 As Integer, ByVal k As Integer) As String
@@ -572,10 +574,6 @@ Partial Public Class frmswitchsim
 
             fetch_otheripdet1 = preip_sucess_flag & "#" & k
         End If
-        ' IpAddress is reset to a single slot on every exit that reaches this point, but the early
-        ' returns above keep it as it was.
-        ReDim IpAddress(0)
-        uip_index = uip_index + 1
 
     End Function
 

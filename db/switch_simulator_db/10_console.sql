@@ -128,6 +128,17 @@ INSERT INTO tblsublabcmds4 VALUES (4001, '-', 0, 0, NULL, NULL, NULL, 1, NULL, '
 INSERT INTO tblsublabcmds5 VALUES (5001, '<PNUM1>', 0, 0, NULL, NULL, NULL, 0, NULL, 'End of range', 4001, NULL);
 INSERT INTO tblsublabcmds1 VALUES (1023, 'vlan', 0, 0, NULL, NULL, NULL, 1, NULL, 'Catalyst Vlans', 19, NULL);
 INSERT INTO tblsublabcmds2 VALUES (2007, '<VLAN_NUM>', 0, 0, NULL, NULL, NULL, 0, NULL, 'Vlan interface number', 1023, NULL);
+-- interface again from interface configuration: the same words as from (config)#.
+INSERT INTO tblsublabcmds VALUES (53, 2, '(config-if)#', 'interface', '(config-if)#', 0, 0, NULL, 'Select an interface to configure', 0, NULL, NULL, NULL, 1, '', NULL, NULL, NULL);
+INSERT INTO tblsublabcmds1 VALUES (1078, 'fastethernet', 0, 0, NULL, NULL, NULL, 1, NULL, 'FastEthernet IEEE 802.3', 53, NULL);
+INSERT INTO tblsublabcmds2 VALUES (2055, '<PNUM>', 0, 0, NULL, NULL, NULL, 0, NULL, 'FastEthernet interface number', 1078, NULL);
+INSERT INTO tblsublabcmds1 VALUES (1079, 'range', 0, 0, NULL, NULL, NULL, 1, NULL, 'interface range command', 53, NULL);
+INSERT INTO tblsublabcmds2 VALUES (2056, 'fastethernet', 0, 0, NULL, NULL, NULL, 1, NULL, 'FastEthernet IEEE 802.3', 1079, NULL);
+INSERT INTO tblsublabcmds3 VALUES (3027, '<PNUM>', 0, 0, NULL, NULL, NULL, 1, NULL, 'FastEthernet interface number', 2056, NULL);
+INSERT INTO tblsublabcmds4 VALUES (4010, '-', 0, 0, NULL, NULL, NULL, 1, NULL, 'hyphen', 3027, NULL);
+INSERT INTO tblsublabcmds5 VALUES (5003, '<PNUM1>', 0, 0, NULL, NULL, NULL, 0, NULL, 'End of range', 4010, NULL);
+INSERT INTO tblsublabcmds1 VALUES (1080, 'vlan', 0, 0, NULL, NULL, NULL, 1, NULL, 'Catalyst Vlans', 53, NULL);
+INSERT INTO tblsublabcmds2 VALUES (2057, '<VLAN_NUM>', 0, 0, NULL, NULL, NULL, 0, NULL, 'Vlan interface number', 1080, NULL);
 INSERT INTO tblsublabcmds VALUES (26, 2, '(config-if-range)#', 'switchport', '(config-if-range)#', 0, 0, NULL, 'Set switching mode characteristics', 0, NULL, NULL, NULL, 1, '', NULL, NULL, NULL);
 INSERT INTO tblsublabcmds1 VALUES (1024, 'mode', 0, 0, NULL, NULL, NULL, 1, NULL, 'Set trunking mode of the interface', 26, NULL);
 INSERT INTO tblsublabcmds2 VALUES (2008, 'access', 1, 2, 'trunk_admode', 'trunk_opmode', NULL, 0, NULL, 'Set trunking mode to ACCESS unconditionally', 1024, NULL);

@@ -63,6 +63,7 @@ Public Class DllCiscoSwitchsimTests
         Typed("conf t")
         Assert.Equal("SW1(config)#", LastLine())
         Typed("interface fa0/1")
+        Typed("interface fa0/2")
         Assert.Equal("SW1(config-if)#", LastLine())
         Typed("exit")
         Typed("vlan 10")
@@ -276,6 +277,7 @@ Public Class DllCiscoSwitchsimTests
         Assert.Contains("Success rate is 100 percent", Typed("ping SW2"))
         Assert.Contains("Tracing route to  192.168.1.4", Typed("traceroute SW3"))
         Assert.DoesNotContain("% Unrecognized host", Typed("telnet SW2"))
+        Assert.Contains("!!!!!", Typed("telnet R1"))
         Assert.Contains("% Unrecognized host", Typed("telnet R9"))
     End Sub
 
