@@ -64,9 +64,9 @@ Partial Public Class frmswitchsim
                             ' Outside a remote session, quit only resets the console to a bare
                             ' prompt and skips the normal output step.
                             Me.txtconsole.Text = cli_prompt
-                            ' SendKeys goes to whichever control has focus, so these keys reach
-                            ' the console only while it is focused.
-                            SendKeys.Send("{BACKSPACE}")
+                            ' SendKeys goes to whichever control has focus, so this key reaches
+                            ' the console only while it is focused. (A Backspace sent before it
+                            ' took the prompt's ">" on Mono, which deletes after the End.)
                             SendKeys.Send("{END}")
                             Exit Sub
                         End If
@@ -109,7 +109,6 @@ Partial Public Class frmswitchsim
             Me.txtconsole.SelectionStart = 0
             Me.txtconsole.SelectionLength = Len(Me.txtconsole.Text)
             Me.txtconsole.SelectedText = Me.txtconsole.Text + cmd_status
-            SendKeys.Send("{BACKSPACE}")
             SendKeys.Send("{END}")
         End If
     End Sub

@@ -638,7 +638,7 @@ Partial Public Class frmswitchsim
         ' Enter (13), Tab (9), space (32) and ? (63) are processed only when no ping or telnet
         ' output is active.
         If keycode1 = 13 And ping_res_display = False And telnet_res_display = False Then
-            ' Mono's RichTextBox adds the Enter newline after key press; the handler reads the line above it.
+            ' Mono's RichTextBox adds Enter's newline after key press (Windows' at key down): put in here.
             e.Handled = True : txtconsole.AppendText(vbLf)
             Call procfor_keyascii13()
             Exit Sub

@@ -728,8 +728,8 @@ Public Class frmcliterminal
         eAsciiChar = Convert.ToInt32(e.KeyChar)
 
         If eAsciiChar = 13 And (ping_res_display = False And telnet_res_display = False) Then
-            ' Mono's RichTextBox adds the newline after this event; it is put in here, as the
-            ' line reading below expects, and the key's own newline is dropped.
+            ' Mono's RichTextBox adds the newline after this event (Windows' at key down); it is
+            ' put in here, as the line reading below expects, and the key's own newline is dropped.
             txtconsole.SelectedText = vbLf
             e.Handled = True
             procfor_keyascii13()
@@ -1071,8 +1071,8 @@ Public Class frmcliterminal
                             cmdto_exitfrom.Parameters.AddWithValue("@user_name", If(tel_from_sys_dev, ""))
                             cmdto_exitfrom.ExecuteNonQuery()
                         Else
+                            ' A Backspace sent before the End took the prompt's ">" on Mono.
                             txtconsole.Text = cli_prompt
-                            SendKeys.Send("{BACKSPACE}")
                             SendKeys.Send("{END}")
                             Return
                         End If
@@ -1138,7 +1138,6 @@ Public Class frmcliterminal
             txtconsole.SelectionLength = Len(txtconsole.Text)
             txtconsole.SelectedText = txtconsole.Text & cmd_status
             '20160330101021 - ticket 
-            SendKeys.Send("{BACKSPACE}")
             SendKeys.Send("{END}")
         End If
     End Sub

@@ -101,7 +101,7 @@ Public Class DllJuniperSwitchsimTests
     Public Sub PingTelnetAndQuitBack()
         Dim f = OpenConsole()
         Try
-            Assert.Contains("PING 10.1.1.2", Run(f, "ping 10.1.1.2"))
+            Assert.Contains("PING 10.1.1.2:  56 data bytes", Run(f, "ping 10.1.1.2"))
             WaitForPrompt(f, "user@SW1>")
             Assert.Contains("64 bytes from 10.1.1.2", f.txtconsole.Text)
             Run(f, "telnet 10.1.1.2")
