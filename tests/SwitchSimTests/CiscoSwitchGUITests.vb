@@ -62,11 +62,15 @@ Public Class CiscoSwitchGUITests
     ''' <summary>Clicks a task node and returns the dialog it opened, if any.</summary>
     Private Shared Function ClickTask(f As CiscoSwitchSimForm, text As String) As Form
         Dim before = Application.OpenForms.Cast(Of Form)().ToList()
-        Dim node = f.trdevconf.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = text)
-        Dim m = GetType(CiscoSwitchSimForm).GetMethod("trdevconf_NodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance)
-        TestSupport.Messages(MsgBoxResult.Ok, Sub() m.Invoke(f, {f.trdevconf, New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)}))
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() ClickNode(f, text))
         Return Application.OpenForms.Cast(Of Form)().Except(before).SingleOrDefault()
     End Function
+
+    Private Shared Sub ClickNode(f As CiscoSwitchSimForm, text As String)
+        Dim node = f.trdevconf.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = text)
+        Dim m = GetType(CiscoSwitchSimForm).GetMethod("trdevconf_NodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(f, {f.trdevconf, New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 1, 0, 0)})
+    End Sub
 
     <Fact>
     Public Sub LoadShowsDateDevicesAndNoLabStrip()
@@ -277,6 +281,29 @@ Public Class CiscoSwitchGUITests
         Dim sim As New clsciscoswitchgui
         Assert.Contains("Configuration file loaded successfully into the simulator", TestSupport.Messages(MsgBoxResult.Ok, Sub() sim.loadthelab(LabPath, LabName)))
         Assert.Equal("Saved", Scalar("select SW1 from switchvariables where Config_Variable='hostname'"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub SaveConfigurationThenLoadConfigurationRestoresTheTables()
+        Dim f = OpenGui()
+        Scalar("insert into vlan_info (vlan_num, vlan_name, ref_dev) values (10, 'lab', 1)")
+        Assert.Contains("Configuration saved", TestSupport.WithFile("mine", Sub() ClickNode(f, "Save Configuration")))
+        Scalar("update switchvariables set SW1='Other' where Config_Variable='hostname'")
+        Scalar("delete from vlan_info")
+        Assert.Contains("Configuration file loaded successfully into the simulator", TestSupport.WithFile("mine.con", Sub() ClickNode(f, "Load Configuration")))
+        Assert.Equal("SW1", Scalar("select SW1 from switchvariables where Config_Variable='hostname'"))
+        Assert.Equal("lab", Scalar("select vlan_name from vlan_info where vlan_num=10"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub OpenExportedFileLoadsItsNetwork()
+        Dim f = OpenGui()
+        TestSupport.WithFile(Path.Combine(TestSupport.AppDir, "labs", "gui_hostname.exp"), Sub() ClickNode(f, "Open Exported File"))
+        Activate(f)
+        Assert.Equal({"[SELECT]", "Switch"}, f.cbocomumember.Items.Cast(Of String)())
+        Assert.True(gblnopenexp)
         CloseAll()
     End Sub
 

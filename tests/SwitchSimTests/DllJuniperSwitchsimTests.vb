@@ -125,37 +125,18 @@ Public Class DllJuniperSwitchsimTests
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Clicks a button that opens a file dialog and answers Mono's dialog form with fileName.
-    ''' </summary>
-    Private Shared Function ClickWithFile(ByVal button As Button, ByVal fileName As String) As List(Of String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each d In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
-                                   d.Controls.OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
-                                   d.Controls.OfType(Of Button)().First(Function(x) x.Text = "Save" OrElse x.Text = "Open").PerformClick()
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            Return TestSupport.Messages(MsgBoxResult.Ok, Sub() button.PerformClick())
-        Finally
-            t.Dispose()
-        End Try
-    End Function
-
     <Fact>
     Public Sub SaveConfigAndLoadConfigButtons()
         Dim f = OpenConsole()
         Dim saved = Path.Combine(TestSupport.AppDir, "user_conf", "jsaved.jcf")
         Try
-            Assert.Contains("Configuration saved successfully", ClickWithFile(f.cmdsaveconf, saved))
+            Assert.Contains("Configuration saved successfully", TestSupport.WithFile(saved, Sub() f.cmdsaveconf.PerformClick()))
             Assert.True(File.Exists(Path.ChangeExtension(saved, "tbl")))
             Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
                 cn.Open()
                 Call New Mono.Data.Sqlite.SqliteCommand("update interface_details_pmt set interface_ip='10.7.7.7' where interface_ip='10.1.1.1'", cn).ExecuteNonQuery()
             End Using
-            Assert.Contains("Configuration loaded successfully to the simulator", ClickWithFile(f.cmdloadconfig, saved))
+            Assert.Contains("Configuration loaded successfully to the simulator", TestSupport.WithFile(saved, Sub() f.cmdloadconfig.PerformClick()))
             Assert.Matches("ge-0/0/0 +up +up +inet +10\.1\.1\.1", Run(f, "show interfaces terse"))
         Finally
             CloseConsole(f)

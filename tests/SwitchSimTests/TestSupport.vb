@@ -73,6 +73,26 @@ Public Module TestSupport
         Return texts
     End Function
 
+    ''' <summary>
+    ''' Runs action; Mono's file dialog it opens is answered with fileName, and message boxes with OK.
+    ''' Returns the message box texts.
+    ''' </summary>
+    Public Function WithFile(ByVal fileName As String, ByVal action As Action) As List(Of String)
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
+                                   d.Controls.OfType(Of ComboBox)().First(Function(x) x.GetType() Is GetType(ComboBox) AndAlso x.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                                   d.Controls.OfType(Of Button)().First(Function(x) x.Text = "Save" OrElse x.Text = "Open").PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            Return Messages(MsgBoxResult.Ok, action)
+        Finally
+            t.Dispose()
+        End Try
+    End Function
+
     ''' <summary>Lets queued window messages run.</summary>
     Public Sub Pump()
         For i = 1 To 5
