@@ -142,9 +142,9 @@ Partial Module modswitchsim
         Dim rvbles As String
         Dim rs11 As OleDbDataReader
         lab_name = strtmplabname
-        expfilepath = ""
         If Not lab_path = "" Then
             save_labcompleted()
+            expfilepath = ""
             If Not gintlabind = 0 Then
                 gintprevlabind = gintlabind
             End If

@@ -131,12 +131,9 @@ Public Class DllCiscoSwitchsimTests
         Typed("hostname SW1")
         Assert.True(CBool(Sql("select userans from LabDemoConsole_Answers where labind=1")))
         Assert.True(CBool(Sql("select labsuccess from Lab_DemoAnswers where labind=1")))
-        ' Closed and opened again, the attempted lab comes back from user_conf with its hostname.
-        TestSupport.Messages(MsgBoxResult.Ok, Sub() con.Close())
+        ' Handed over again while open, the lab being left is saved and comes back from user_conf.
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() swsim.loadthelab("\labs\ios_hostname.exp", "Setting Host Name"))
         Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_conf", "ios_hostname_temp_1.con")))
-        TestSupport.Messages(MsgBoxResult.Ok, Sub() swsim.callingmainform())
-        con = Application.OpenForms.OfType(Of dllCiscoSwitchsim.frmconsole)().Single()
-        swsim.loadthelab("\labs\ios_hostname.exp", "Setting Host Name")
         Key(Keys.Enter)
         Assert.Equal("SW1>", LastLine())
     End Sub
