@@ -16,12 +16,7 @@ Public Class CiscoSwitchGUITests
     End Function
 
     Private Shared Function Scalar(sql As String) As Object
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "switch_simulator_db.mdb"))
-            cn.Open()
-            Using cmd As New SqliteCommand(sql, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
+        Return TestSupport.Sql("switch_simulator_db", sql)
     End Function
 
     Private Shared Function Num(sql As String) As Integer

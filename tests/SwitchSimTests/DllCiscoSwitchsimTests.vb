@@ -48,12 +48,7 @@ Public Class DllCiscoSwitchsimTests
     End Function
 
     Private Shared Function Sql(ByVal query As String) As Object
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "switch_simulator_db.mdb"))
-            cn.Open()
-            Using cmd As New SqliteCommand(query, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
+        Return TestSupport.Sql("switch_simulator_db", query)
     End Function
 
     <Fact>

@@ -132,10 +132,7 @@ Public Class DllJuniperSwitchsimTests
         Try
             Assert.Contains("Configuration saved successfully", TestSupport.WithFile(saved, Sub() f.cmdsaveconf.PerformClick()))
             Assert.True(File.Exists(Path.ChangeExtension(saved, "tbl")))
-            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
-                cn.Open()
-                Call New Mono.Data.Sqlite.SqliteCommand("update interface_details_pmt set interface_ip='10.7.7.7' where interface_ip='10.1.1.1'", cn).ExecuteNonQuery()
-            End Using
+            TestSupport.Sql("junos_switchsim", "update interface_details_pmt set interface_ip='10.7.7.7' where interface_ip='10.1.1.1'")
             Assert.Contains("Configuration loaded successfully to the simulator", TestSupport.WithFile(saved, Sub() f.cmdloadconfig.PerformClick()))
             Assert.Matches("ge-0/0/0 +up +up +inet +10\.1\.1\.1", Run(f, "show interfaces terse"))
         Finally
@@ -223,11 +220,8 @@ Public Class DllJuniperSwitchsimTests
             Run(f, "configure")
             TestSupport.Messages(MsgBoxResult.Ok, Sub() Run(f, "set system host-name Juniper1"))
             Run(f, "commit")
-            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
-                cn.Open()
-                Assert.Equal(3L, New Mono.Data.Sqlite.SqliteCommand("select count(*) from LabDemoConsole_Answers where labind=1 and userans=1", cn).ExecuteScalar())
-                Assert.True(CBool(New Mono.Data.Sqlite.SqliteCommand("select labsuccess from Lab_DemoAnswers where labind=1 and devname='SW1'", cn).ExecuteScalar()))
-            End Using
+            Assert.Equal(3L, TestSupport.Sql("junos_switchsim", "select count(*) from LabDemoConsole_Answers where labind=1 and userans=1"))
+            Assert.True(CBool(TestSupport.Sql("junos_switchsim", "select labsuccess from Lab_DemoAnswers where labind=1 and devname='SW1'")))
             Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_conf", "junos_hostname_jdemo_1.jcf")))
         Finally
             CloseConsole(f)
@@ -262,18 +256,12 @@ Public Class DllJuniperSwitchsimTests
         Try
             Run(f, "configure")
             Run(f, "commit")
-            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
-                cn.Open()
-                Assert.Equal(72L, New Mono.Data.Sqlite.SqliteCommand("select count(*) from interface_details_roll", cn).ExecuteScalar())
-                Call New Mono.Data.Sqlite.SqliteCommand("update interface_details_temp set interface_ip='10.5.5.5' where interface_name='ge-0/0/5' and dev_num=1", cn).ExecuteNonQuery()
-            End Using
+            Assert.Equal(72L, TestSupport.Sql("junos_switchsim", "select count(*) from interface_details_roll"))
+            TestSupport.Sql("junos_switchsim", "update interface_details_temp set interface_ip='10.5.5.5' where interface_name='ge-0/0/5' and dev_num=1")
             Run(f, "commit")
             Assert.Contains("rollback complete", Run(f, "rollback"))
-            Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
-                cn.Open()
-                Assert.Equal("10.5.5.5", New Mono.Data.Sqlite.SqliteCommand("select interface_ip from interface_details_pmt where interface_name='ge-0/0/5' and dev_num=1", cn).ExecuteScalar())
-                Assert.Equal("UA", New Mono.Data.Sqlite.SqliteCommand("select interface_ip from interface_details_temp where interface_name='ge-0/0/5' and dev_num=1", cn).ExecuteScalar())
-            End Using
+            Assert.Equal("10.5.5.5", TestSupport.Sql("junos_switchsim", "select interface_ip from interface_details_pmt where interface_name='ge-0/0/5' and dev_num=1"))
+            Assert.Equal("UA", TestSupport.Sql("junos_switchsim", "select interface_ip from interface_details_temp where interface_name='ge-0/0/5' and dev_num=1"))
         Finally
             CloseConsole(f)
         End Try

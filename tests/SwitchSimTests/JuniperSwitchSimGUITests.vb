@@ -37,12 +37,7 @@ Public Class JuniperSwitchSimGUITests
     End Function
 
     Private Shared Function Scalar(ByVal sql As String) As Object
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, "junos_switchsim.mdb"))
-            cn.Open()
-            Using cmd As New SqliteCommand(sql, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
+        Return TestSupport.Sql("junos_switchsim", sql)
     End Function
 
     Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr

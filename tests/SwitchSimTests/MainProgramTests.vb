@@ -39,14 +39,6 @@ Public Class MainProgramTests
                                               End Sub)
     End Sub
 
-    Private Shared Function Sql(ByVal dbname As String, ByVal query As String) As Object
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(TestSupport.AppDir, dbname & ".mdb"))
-            cn.Open()
-            Using cmd As New SqliteCommand(query, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
 
     Private Shared Function Marker(ByVal name As String) As Boolean
         Return File.Exists(Path.Combine(TestSupport.AppDir, "labs", name & ".txt"))

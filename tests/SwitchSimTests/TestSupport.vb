@@ -46,6 +46,16 @@ Public Module TestSupport
         Next
     End Sub
 
+    ''' <summary>The first value query gives in the database dbname (file name without .mdb).</summary>
+    Public Function Sql(ByVal dbname As String, ByVal query As String) As Object
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(AppDir, dbname & ".mdb"))
+            cn.Open()
+            Using cmd As New SqliteCommand(query, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
     ''' <summary>
     ''' Runs action; every message box shown meanwhile is answered with answer. Returns their texts.
     ''' </summary>
