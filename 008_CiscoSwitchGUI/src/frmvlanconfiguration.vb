@@ -227,7 +227,7 @@ Public Class frmvlanconfiguration
                         ' The database row is deleted before the grid row is removed.
                         intvlannum = dgvlandet.Rows(i).Cells(0).Value
                         delete_vlandetails(intvlannum)
-                        dgvlandet.Rows.Remove(dgvlandet.CurrentRow)
+                        dgvlandet.Rows.RemoveAt(i)
                         ' Only the first selected row is handled.
                         Exit For
                     End If

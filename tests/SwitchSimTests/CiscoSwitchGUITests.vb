@@ -219,6 +219,20 @@ Public Class CiscoSwitchGUITests
     End Sub
 
     <Fact>
+    Public Sub VlanDeleteAfterARowHeaderClickRemovesThatRowFromGridAndDatabase()
+        Dim f = OpenGui()
+        Scalar("insert into vlan_info (vlan_num, vlan_name, ref_dev) select v, n, dev_no from switch_dev, (select 10 v, 'Sales' n union select 20, 'HR') where dev_name='SW1'")
+        Dim d = CType(ClickTask(f, "VLAN Database"), frmvlanconfiguration)
+        Dim r = d.dgvlandet.GetRowDisplayRectangle(1, False)
+        Dim m = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(d.dgvlandet, {New MouseEventArgs(MouseButtons.Left, 1, 5, r.Y + 5, 0)})
+        d.butdelete.PerformClick()
+        Assert.Equal("10", CStr(d.dgvlandet.Rows.Cast(Of DataGridViewRow)().Single().Cells(0).Value))
+        Assert.Equal(10, Num("select group_concat(vlan_num) from vlan_info"))
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub StpRootAndPvstpUplinkfastAreSentAndGraded()
         Dim f = OpenGui(True)
         Scalar("insert into LabDemoGUI_CorAnswers (ansind, devname, labind, corans) values (8, 'SW1', 1, 'vlan1#root'), (9, 'SW1', 1, 'enable#uplinkfast')")
