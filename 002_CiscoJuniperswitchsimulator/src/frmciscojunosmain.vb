@@ -340,6 +340,7 @@ Public Class frmciscojunosmain
                 Dim objf As New frmguilabs
                 objf.Show()
             End If
+            blnisfrunning = True
 
         Else
             Dim bln As Boolean
@@ -359,6 +360,7 @@ Public Class frmciscojunosmain
                     Dim objf As New frmguilabs
                     objf.Show()
                 End If
+                blnisfrunning = True
             End If
 
         End If
@@ -778,7 +780,6 @@ Public Class frmciscojunosmain
 
         If blnisfrunning = False And blncisco = False And blnjunoper = False Then
             checkforadobereader_toopenthemanual("labex")
-            blnisfrunning = True
 
         Else
             MsgBox("Close any other opened simulator window")
@@ -793,7 +794,6 @@ Public Class frmciscojunosmain
 
         If blnisfrunning = False And blncisco = False And blnjunoper = False Then
             checkforadobereader_toopenthemanual("labexgui")
-            blnisfrunning = True
 
         Else
             MsgBox("Close any other opened simulator window")
@@ -1028,8 +1028,6 @@ Public Class frmciscojunosmain
 
         proctorestore_ciscobackup()
         proctorestore_juniperbackup()
-        procto_restore_configfiles()
-        MsgBox("Lab configuration restored successfuly")
         Cursor = Cursors.Default
     End Sub
 

@@ -183,11 +183,12 @@ Public Class MainProgramTests
         Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_guiconf", "gui_saved.txt")))
     End Sub
 
-    ' Job 4 without a backup: the code's own message.
+    ' Job 4 without a backup, from the button and from the menu: only the code's own message.
     <Fact>
     Public Sub RestoreWithoutBackupSaysSo()
         If Directory.Exists(backupdir) Then Directory.Delete(backupdir, True)
         Assert.Equal({"Could not restore ,backup files not exists"}, TestSupport.Messages(MsgBoxResult.Ok, Sub() main.butrestorelabconf.PerformClick()))
+        Assert.Equal({"Could not restore ,backup files not exists"}, TestSupport.Messages(MsgBoxResult.Ok, Sub() main.mnurestorelabconf.PerformClick()))
     End Sub
 
     ' Job 5, load: the reader is found, the manual decrypted, the tree built and coloured.
@@ -206,6 +207,25 @@ Public Class MainProgramTests
         Assert.StartsWith("%PDF", File.ReadAllText(Path.Combine(app_path1(), "Switching-Manual-Demo.pdf")))
         TestSupport.Messages(MsgBoxResult.Ok, Sub() lf.Close())
         Assert.False(blnisfrunning)
+    End Sub
+
+    ' Rule of job 5: with no reader entry, "No" to installing one shows no manual, so neither lab
+    ' manual's launcher nor Exit is refused afterwards.
+    <Fact>
+    Public Sub NoReaderAndNoInstallLeavesTheMainWindowFree()
+        Dim reader = Path.Combine(Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH"), "LocalMachine", "software", "adobe", "acrobat reader")
+        Directory.Move(reader, reader & ".off")
+        Try
+            Dim texts = TestSupport.Messages(MsgBoxResult.No, Sub()
+                                                                  main.butlabexconsolebased.PerformClick()
+                                                                  main.mnuguilabex.PerformClick()
+                                                              End Sub)
+            Assert.Equal({"Acrobat Reader is not installed", "Do you want to install?", "Acrobat Reader is not installed", "Do you want to install?"}, texts)
+        Finally
+            Directory.Move(reader & ".off", reader)
+        End Try
+        Assert.Empty(TestSupport.Messages(MsgBoxResult.Ok, Sub() main.butexit.PerformClick()))
+        Assert.True(main.IsDisposed)
     End Sub
 
     ' Job 5, left click: frmviewandloadlab asks; View Lab moves the manual to the lab.
