@@ -45,7 +45,7 @@ Partial Public Class frmconsole
         Me.panelnavbut.Controls.Add(Me.cmdnetwdgm)
         Me.panelnavbut.Controls.Add(Me.cmdexit)
         Me.panelnavbut.Dock = System.Windows.Forms.DockStyle.Bottom
-        Me.panelnavbut.Height = 36
+        Me.panelnavbut.Size = New System.Drawing.Size(704, 36)
         Me.panelnavbut.Name = "panelnavbut"
         '
         'lbllabsteps

@@ -81,8 +81,7 @@ Partial Module modswitchsim
 
         ElseIf i = 1 Then
             Dim cmd2 As New OleDbCommand("SELECT * From tblsublabcmds WHERE command like ? and commandprompt = ? and ref = " & dev_used_ind & " order by command ", Connection)
-            ' Unlike the count query, this passes the typed word without a trailing %.
-            cmd2.Parameters.AddWithValue("@command", cmds(0))
+            cmd2.Parameters.AddWithValue("@command", varcmd)
             cmd2.Parameters.AddWithValue("@commandprompt", prompt)
             oread = cmd2.ExecuteReader()
             oread.Read()

@@ -115,6 +115,24 @@ Public Class DllCiscoSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub HelpAfterAnAbbreviatedWordListsTheNextWords()
+        Typed("enable")
+        con.txtconsole.AppendText("sh ")
+        Key(Keys.Shift Or Keys.OemQuestion)
+        Assert.Contains("running-config", con.txtconsole.Text)
+        Assert.DoesNotContain("Enter configuration mode", con.txtconsole.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TheButtonsLieInsideTheWindowAndExitEndsTheSession()
+        For Each but In {con.cmdnetwdgm, con.cmdexit}
+            Assert.True(con.ClientRectangle.Contains(con.RectangleToClient(but.RectangleToScreen(but.ClientRectangle))), but.Text)
+        Next
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() con.cmdexit.PerformClick())
+        Assert.False(File.Exists(Path.Combine(TestSupport.AppDir, "labs", "cisco_switchsim.txt")))
+    End Sub
+
+    <Fact>
     Public Sub ALabLoadsAndTheTypedConfigurationIsChecked()
         Dim swsim As New dllCiscoSwitchsim.clsciscoswitchsim
         swsim.getdatabase_path = TestSupport.AppDir
