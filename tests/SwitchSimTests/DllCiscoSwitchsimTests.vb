@@ -307,6 +307,30 @@ Public Class DllCiscoSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub AClickOnADeviceInTheNetworkDiagramSwitchesTheConsole()
+        ' SW3's record in the lab's file: Panel, left, top, height, width, pnlSW3, SW3.
+        Dim lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, "def_switchsim.exp")).Select(Function(l) l.Trim()).ToList()
+        Dim j = lines.IndexOf("pnlSW3", lines.IndexOf("<img_coordinates>"))
+        Dim area As New Rectangle(CInt(lines(j - 4)), CInt(lines(j - 3)), CInt(lines(j - 1)), CInt(lines(j - 2)))
+        Dim blninside As Boolean
+        Dim t As New Timer() With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.OfType(Of dllCiscoSwitchsim.NetworkDiagramForm)().ToList()
+                                   t.Stop()
+                                   blninside = New Rectangle(Point.Empty, d.DiagramPictureBox.ClientSize).Contains(area)
+                                   TestSupport.ClickAt(d.DiagramPictureBox, area.X + area.Width \ 2, area.Y + area.Height \ 2)
+                                   If d.Visible Then d.Close()
+                               Next
+                           End Sub
+        t.Start()
+        con.cmdnetwdgm.PerformClick()
+        t.Dispose()
+        Assert.True(blninside)
+        Key(Keys.Enter)
+        Assert.Equal("SW3>", LastLine())
+    End Sub
+
+    <Fact>
     Public Sub ValuesAreCheckedAgainstTheirSyntax()
         Typed("enable")
         Typed("configure terminal")

@@ -210,6 +210,34 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub AClickOnADeviceInTheDiagramSwitchesTheDevice()
+        Dim f = OpenConsole()
+        ' SW3's record in the lab's file: Panel, Panel3, left, top, width, height, SW3.
+        Dim lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, "jdef_switchsim.tbl")).Select(Function(l) l.Trim()).ToList()
+        Dim j = lines.IndexOf("Panel3", lines.IndexOf("<dev_coordinates>"))
+        Dim area As New Rectangle(CInt(lines(j + 1)), CInt(lines(j + 2)), CInt(lines(j + 3)), CInt(lines(j + 4)))
+        Dim blninside As Boolean
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.OfType(Of frmNetdgm)().ToList()
+                                   t.Stop()
+                                   blninside = New Rectangle(Point.Empty, d.picnetdgm.ClientSize).Contains(area)
+                                   TestSupport.ClickAt(d.picnetdgm, area.X + area.Width \ 2, area.Y + area.Height \ 2)
+                                   If d.Visible Then d.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            f.cmdnetwdgm.PerformClick()
+            Assert.True(blninside)
+            Assert.EndsWith("user@SW3>", f.txtconsole.Text)
+        Finally
+            t.Dispose()
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LabAnswersFillTheProgressAndAreSaved()
         Dim f = OpenConsole()
         Try

@@ -114,8 +114,12 @@ Public Class JuniperSwitchSimGUITests
         Dim main = OpenSimulator()
         Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
         Assert.NotNull(term.NetworkDiagramPicture.Image)
-        ' SW2's panel in jdef_switchsim.tbl: left 300, top 40, 90 x 70.
-        GetType(frmcliterminal).GetMethod("picnetdgm_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(term, New Object() {term.NetworkDiagramPicture, New MouseEventArgs(MouseButtons.Left, 1, 340, 70, 0)})
+        ' SW2's record in the lab's file: Panel, Panel2, left, top, width, height, SW2.
+        Dim lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, "jdef_switchsim.tbl")).Select(Function(l) l.Trim()).ToList()
+        Dim j = lines.IndexOf("Panel2", lines.IndexOf("<dev_coordinates>"))
+        Dim area As New Rectangle(CInt(lines(j + 1)), CInt(lines(j + 2)), CInt(lines(j + 3)), CInt(lines(j + 4)))
+        Assert.True(New Rectangle(Point.Empty, term.NetworkDiagramPicture.ClientSize).Contains(area))
+        TestSupport.ClickAt(term.NetworkDiagramPicture, area.X + area.Width \ 2, area.Y + area.Height \ 2)
         Assert.Equal("SW2", user_device)
         FocusOn(term, term.txtconsole)
         TypeLine(term.txtconsole, "show vlans")

@@ -103,6 +103,14 @@ Public Module TestSupport
         End Try
     End Function
 
+    ''' <summary>A left click at x, y on c as the window system gives it (button down, button up).</summary>
+    Public Sub ClickAt(ByVal c As Control, ByVal x As Integer, ByVal y As Integer)
+        Dim wndproc = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each msg In {&H201, &H202}
+            wndproc.Invoke(c, New Object() {Message.Create(c.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr(y << 16 Or x))})
+        Next
+    End Sub
+
     ''' <summary>Lets queued window messages run.</summary>
     Public Sub Pump()
         For i = 1 To 5
