@@ -209,11 +209,10 @@ Partial Public Class frmswitchsim
             End If
             uparrow_cmd = uparrow_cmd - 1
             If uparrow_cmd >= 0 Then
-                txtconsole.SelectionStart = 0
-                ' This selects everything except the last line, then rewrites the whole text as
-                ' that prefix + prompt + recalled command.
-                txtconsole.SelectionLength = Len(txtconsole.Text) - Len(prevstcmd)
-                str1 = txtconsole.SelectedText
+                ' This takes everything except the last line (from Text: Mono's SelectedText is empty
+                ' once the text was rewritten), then rewrites the whole text as that prefix + prompt
+                ' + recalled command.
+                str1 = Microsoft.VisualBasic.Left(txtconsole.Text, Len(txtconsole.Text) - Len(prevstcmd))
                 txtconsole.SelectionStart = 0
                 txtconsole.SelectionLength = Len(txtconsole.Text)
                 txtconsole.SelectedText = str1 + cli_prompt + cmdhis(uparrow_cmd)
@@ -241,9 +240,7 @@ Partial Public Class frmswitchsim
 
             uparrow_cmd = uparrow_cmd + 1
             If uparrow_cmd <= UBound(cmdhis) Then
-                txtconsole.SelectionStart = 0
-                txtconsole.SelectionLength = Len(txtconsole.Text) - Len(prevstcmd)
-                str1 = txtconsole.SelectedText
+                str1 = Microsoft.VisualBasic.Left(txtconsole.Text, Len(txtconsole.Text) - Len(prevstcmd))
                 txtconsole.SelectionStart = 0
                 txtconsole.SelectionLength = Len(txtconsole.Text)
                 txtconsole.SelectedText = str1 + cli_prompt + cmdhis(uparrow_cmd)

@@ -664,11 +664,10 @@ Public Class frmcliterminal
 
             uparrow_cmd = uparrow_cmd - 1
             If uparrow_cmd >= 0 Then
-                txtconsole.SelectionStart = 0
-                ' Everything except the last Len(strargumentres) characters is kept, and the
-                ' prompt and the recalled command are appended to it.
-                txtconsole.SelectionLength = Len(txtconsole.Text) - Len(strargumentres)
-                strarrowcmd = txtconsole.SelectedText
+                ' Everything except the last Len(strargumentres) characters is kept (from Text:
+                ' Mono's SelectedText is empty once the text was rewritten), and the prompt and the
+                ' recalled command are appended to it.
+                strarrowcmd = Microsoft.VisualBasic.Left(txtconsole.Text, Len(txtconsole.Text) - Len(strargumentres))
                 txtconsole.SelectionStart = 0
                 txtconsole.SelectionLength = Len(txtconsole.Text)
                 txtconsole.SelectedText = strarrowcmd & cli_prompt & CmdHistory(uparrow_cmd)
@@ -696,9 +695,7 @@ Public Class frmcliterminal
             uparrow_cmd = uparrow_cmd + 1
 
             If uparrow_cmd <= UBound(CmdHistory) Then
-                txtconsole.SelectionStart = 0
-                txtconsole.SelectionLength = Len(txtconsole.Text) - Len(strargumentres)
-                strarrowcmd = txtconsole.SelectedText
+                strarrowcmd = Microsoft.VisualBasic.Left(txtconsole.Text, Len(txtconsole.Text) - Len(strargumentres))
                 txtconsole.SelectionStart = 0
                 txtconsole.SelectionLength = Len(txtconsole.Text)
                 txtconsole.SelectedText = strarrowcmd & cli_prompt & CmdHistory(uparrow_cmd)

@@ -279,4 +279,19 @@ Public Class DllJuniperSwitchsimTests
             CloseConsole(f)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub UpUpDownKeepsTheEarlierOutput()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "show version")
+            Run(f, "show cli")
+            Keys(f, "{UP}{UP}{DOWN}")
+            Assert.Contains("Press ""Enter"" to start", f.txtconsole.Text)
+            Assert.Contains("model: EX3200-24P", f.txtconsole.Text)
+            Assert.EndsWith("user@SW1>show cli", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
 End Class

@@ -238,4 +238,21 @@ Public Class JuniperSwitchSimGUITests
         Assert.True(Scalar("select lab_completed from Lab_DemoGUIExercises where labind=1"))
         Assert.True(File.Exists(Path.Combine(TestSupport.AppDir, "user_conf", "jgui_showcommands_jguidemo_1.jcf")))
     End Sub
+
+    <Fact>
+    Public Sub TheCliTerminalUpUpDownKeepsTheEarlierOutput()
+        Dim main = OpenSimulator()
+        Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
+        FocusOn(term, term.txtconsole)
+        TypeLine(term.txtconsole, "")
+        TypeLine(term.txtconsole, "show version")
+        TypeLine(term.txtconsole, "show vlans")
+        Key(term.txtconsole, Keys.Up, 0)
+        Key(term.txtconsole, Keys.Up, 0)
+        Key(term.txtconsole, Keys.Down, 0)
+        Assert.Contains("Default", term.txtconsole.Text)
+        Assert.EndsWith("user@SW1>show vlans", term.txtconsole.Text)
+        CloseWindow(term)
+        CloseWindow(main)
+    End Sub
 End Class
