@@ -141,6 +141,7 @@ INSERT INTO commands2 (cmd_index, ref, command, command_desc, nextlevel, leaf_st
 (6,5,'configuration','Show current configuration',0,0,0,NULL,NULL,NULL,NULL),
 (7,5,'ethernet-switching','Show Ethernet-switching information',1,0,0,NULL,NULL,NULL,NULL),
 (8,5,'interfaces','Show interface information',1,0,0,NULL,NULL,NULL,NULL),
+(33,5,'ipv6','Show IPv6 information',1,0,0,NULL,NULL,NULL,NULL),
 (9,5,'ospf','Show information about OSPF',1,0,0,NULL,NULL,NULL,NULL),
 (10,5,'poe','Show Power over Ethernet information',1,0,0,NULL,NULL,NULL,NULL),
 (11,5,'rip','Show information about RIP',1,0,0,NULL,NULL,NULL,NULL),
@@ -212,7 +213,8 @@ INSERT INTO commands3 (cmd_index, ref, command, command_desc, nextlevel, leaf_st
 (44,32,'mac-table-aging-time','MAC address aging time',1,1,0,NULL,NULL,NULL,NULL),
 (45,32,'primary-vlan','Primary VLAN of this VLAN',1,1,0,NULL,NULL,NULL,NULL),
 (46,32,'vlan-id','802.1Q tag',1,1,0,NULL,NULL,NULL,NULL),
-(47,32,'vlan-range','Range of VLAN IDs',1,1,0,NULL,NULL,NULL,NULL);
+(47,32,'vlan-range','Range of VLAN IDs',1,1,0,NULL,NULL,NULL,NULL),
+(48,33,'neighbors','Show IPv6 neighbor information',0,0,0,NULL,NULL,NULL,NULL);
 INSERT INTO commands4 (cmd_index, ref, command, command_desc, nextlevel, leaf_stmt, nextcmd_same_hierarchy, routvar1, routvar2, routvar3, routvar4) VALUES
 (1,6,'pic-slot','PIC slot number',1,0,0,NULL,NULL,NULL,NULL),
 (2,17,'<interface-name>','Name of the interface',0,0,0,NULL,NULL,NULL,NULL),

@@ -159,7 +159,7 @@ Public Class JuniperSwitchSimGUITests
         CloseWindow(conf)
         For Each code In {"ib", "it", "ipv6n", "poe", "vlan"}
             Dim info = CType(OpenTask(main, "Interface Information", code), frminterfaceinformation)
-            Assert.True(info.txtintefaceinfo.Text <> "" Or code = "ipv6n", code)
+            Assert.True(info.txtintefaceinfo.Text <> "", code)
             CloseWindow(info)
         Next
         CloseWindow(main)
@@ -253,6 +253,17 @@ Public Class JuniperSwitchSimGUITests
         Assert.Contains("Default", term.txtconsole.Text)
         Assert.EndsWith("user@SW1>show vlans", term.txtconsole.Text)
         CloseWindow(term)
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub Ipv6NeighborsShowsTheTableOfTheDevice()
+        Dim main = OpenSimulator()
+        Scalar("insert into IPV6_Info_pmt (int_name, ip_fulladd, mac_addr, ref) values ('ge-0/0/1', '2001:db8::1', '00:19:e2:50:3f:a1', 1), ('ge-0/0/2', '2001:db8::2', '00:19:e2:50:3f:b2', 2)")
+        Dim info = CType(OpenTask(main, "Interface Information", "ipv6n"), frminterfaceinformation)
+        Assert.StartsWith("Ipv6 Address", info.txtintefaceinfo.Text)
+        Assert.Matches("2001:db8::1 +00:19:e2:50:3f:a1 +Stale .+ge-0/0/1", info.txtintefaceinfo.Text)
+        Assert.DoesNotContain("2001:db8::2", info.txtintefaceinfo.Text)
         CloseWindow(main)
     End Sub
 End Class
