@@ -16,6 +16,8 @@ Partial Module modswitchsim
         Dim strcmds() As String
         Dim portnums As String = ""
         Dim vln_num As Integer
+        ' A router has no displays of its own: its show commands get the ones below, read from its column.
+        showquery = Replace(showquery, "show Router ", "show Switch ")
         ' And evaluates every comparison, so CommandWords must hold at least five entries (index 4
         ' is read below) for any command that reaches here.
         If CommandWords(1) = "spanning-tree" And CommandWords(2) = "vlan" Then

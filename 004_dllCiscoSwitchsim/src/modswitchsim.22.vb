@@ -200,6 +200,8 @@ a111:
     Private Sub showcmddisplay(ByVal showquery As String)
         Dim portnum As String = ""
         Dim vlnnum As Integer
+        ' A router has no displays of its own: its show commands get the ones below, read from its column.
+        showquery = Replace(showquery, "show Router ", "show Switch ")
         ' The pattern rewrites replace the typed text with a fixed key, and the numeric or port
         ' part comes from query_rec by word position. For "show spanning-tree vlan 10", word 3 is
         ' "10". A non-numeric word there throws when converted to Integer.

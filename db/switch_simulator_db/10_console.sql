@@ -305,6 +305,18 @@ INSERT INTO tblsublabcmds2 VALUES (2053, 'end_cmd', 0, 0, NULL, NULL, NULL, 0, N
 INSERT INTO tblsublabcmds2 VALUES (2054, 'interface', 0, 0, NULL, NULL, NULL, 1, NULL, 'Show secure interface', 1015, NULL);
 INSERT INTO tblsublabcmds3 VALUES (3026, 'FastEthernet', 0, 0, NULL, NULL, NULL, 1, NULL, 'FastEthernet IEEE 802.3', 2054, NULL);
 INSERT INTO tblsublabcmds4 VALUES (4009, '<PNUM>', 0, 0, NULL, NULL, NULL, 0, NULL, 'FastEthernet interface number', 3026, NULL);
+-- Command tree rows (router, ref 1): the switch's rows (ids + 100 at each level) for the commands the module
+-- also answers on a router: enable, disable, exit, end, configure terminal, hostname, interface, ip address,
+-- shutdown, no shutdown, router rip/eigrp/ospf, network, ping, traceroute, telnet, copy running-config
+-- startup-config, erase startup-config and show version, running-config, startup-config, flash, banner,
+-- interfaces, ip interface brief. A router's interface is slot/port and its address goes to int_det.
+INSERT INTO tblsublabcmds SELECT tbl_index + 100, 1, commandprompt, command, nextprompt, cmdvalid, hasvars, var4, help, varcount, var1, var2, var3, incomplete, response, extra1, extra2, dovar4 FROM tblsublabcmds WHERE tbl_index IN (1, 2, 3, 4, 5, 6, 7, 8, 13, 14, 18, 19, 22, 32, 33, 39, 40, 41, 44, 45, 47, 48, 49, 50, 51, 52);
+INSERT INTO tblsublabcmds1 SELECT tbl_index + 100, command, configures, varcount, var1, var2, var3, nextlevel, response, help, ref + 100, var4 FROM tblsublabcmds1 WHERE tbl_index IN (1001, 1002, 1003, 1006, 1007, 1008, 1011, 1012, 1014, 1018, 1032, 1033, 1034, 1035, 1049, 1052, 1060, 1062) OR tbl_index BETWEEN 1066 AND 1077;
+INSERT INTO tblsublabcmds2 SELECT tbl_index + 100, command, configures, varcount, var1, var2, var3, nextlevel, response, help, ref + 100, var4 FROM tblsublabcmds2 WHERE tbl_index IN (2003, 2012, 2013, 2014, 2015, 2034, 2045, 2050);
+INSERT INTO tblsublabcmds3 SELECT tbl_index + 100, command, configures, varcount, var1, var2, var3, nextlevel, response, help, ref + 100, var4 FROM tblsublabcmds3 WHERE tbl_index IN (3001, 3006);
+INSERT INTO tblsublabcmds4 SELECT tbl_index + 100, command, configures, varcount, var1, var2, var3, nextlevel, response, help, ref + 100, var4 FROM tblsublabcmds4 WHERE tbl_index = 4002;
+INSERT INTO tblsublabcmds2 VALUES (2101, '<SLOT_NUMBER>/<PORT_NUMBER>', 0, 0, NULL, NULL, NULL, 0, NULL, 'FastEthernet interface number', 1103, NULL);
+INSERT INTO tblsublabcmds3 VALUES (3117, '<A.B.C.D>', 1, 2, 'ip_address', 'mask_address', NULL, 0, NULL, 'IP subnet mask', 2134, NULL);
 -- The console lab manual's demo lab 1 (Setting Host Name), also lab 1 of the full edition: the command each device must be given.
 INSERT INTO LabDemoConsole_Answers (labind, command, devname, prompt, userans) VALUES (1, 'hostname', 'SW1', '(config)#nill#', 0);
 INSERT INTO LabConsole_Answers (labind, command, devname, prompt, userans) VALUES (1, 'hostname', 'SW1', '(config)#nill#', 0);

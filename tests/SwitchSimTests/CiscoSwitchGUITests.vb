@@ -198,6 +198,32 @@ Public Class CiscoSwitchGUITests
     End Sub
 
     <Fact>
+    Public Sub TheRouterAnswersEnableShowVersionAndPing()
+        Dim f = OpenGui()
+        ChooseDevice(f, "R1")
+        f.butconsole.PerformClick()
+        Dim c = Application.OpenForms.OfType(Of frmconsole)().Single()
+        Dim enter = Sub() c.GetType().GetMethod("txtconsole_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {c.txtconsole, New KeyEventArgs(Keys.Enter)})
+        enter()
+        c.txtconsole.AppendText("enable")
+        enter()
+        Assert.Equal("R1#", c.txtconsole.Lines.Last())
+        c.Close()
+        Activate(f)
+        Dim d = CType(ClickTask(f, "IOS show commands"), frmiosshowcommands)
+        d.cboshowcmd.SelectedItem = "show version"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butshowcmd.PerformClick())
+        Assert.StartsWith("R1#" & vbNewLine & "Cisco Internetwork Operating System Software", d.txtshowcmd.Text)
+        d.Close()
+        Activate(f)
+        Dim p = CType(ClickTask(f, "Ping and Traceroute"), frmtestconnectivity)
+        p.txtdestination.Text = "SW1"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() p.butping.PerformClick())
+        Assert.Contains("Success rate is 100 percent", p.txtpingresponse.Text)
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub SwitchFundamentalsShowsShowVersion()
         Dim f = OpenGui()
         Dim d = CType(ClickTask(f, "Switch Fundamentals"), frmswitchfundamentals)

@@ -306,6 +306,40 @@ Public Class DllCiscoSwitchsimTests
         Assert.Equal("SW2>", LastLine())
     End Sub
 
+    ''' <summary>Chooses devname in the network diagram's device list and starts the console on it.</summary>
+    Private Sub ChooseInDiagram(ByVal devname As String)
+        Dim t As New Timer() With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each d In Application.OpenForms.OfType(Of dllCiscoSwitchsim.NetworkDiagramForm)().ToList()
+                                   t.Stop()
+                                   d.cmbodevlist.Text = devname
+                                   d.butselandexit.PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        con.cmdnetwdgm.PerformClick()
+        t.Dispose()
+        Key(Keys.Enter)
+    End Sub
+
+    <Fact>
+    Public Sub TheRouterAnswersEnableShowVersionAndPing()
+        ChooseInDiagram("R1")
+        Typed("enable")
+        Assert.Equal("R1#", LastLine())
+        Assert.Contains("Configuration register is 0xF", Typed("show version"))
+        Assert.Contains("Success rate is 100 percent", Typed("ping SW1"))
+        Assert.Equal("R1#", LastLine())
+    End Sub
+
+    <Fact>
+    Public Sub ARouterCommandOutsideItsTreeIsInvalidInput()
+        ChooseInDiagram("R1")
+        Typed("enable")
+        Assert.Contains("% Invalid input detected", Typed("vlan database"))
+        Assert.Equal("R1#", LastLine())
+    End Sub
+
     <Fact>
     Public Sub ValuesAreCheckedAgainstTheirSyntax()
         Typed("enable")
