@@ -617,7 +617,7 @@ Partial Module modswitchsim
 
 
             cmd = New OleDbCommand("SELECT * From tblsublabcmds WHERE command like ? and commandprompt = ? and ref = " & dev_used_ind & " order by command ", Connection)
-            cmd.Parameters.AddWithValue("?", If(CommandTokens(0), ""))
+            cmd.Parameters.AddWithValue("?", If(Strcmdquery, ""))
             cmd.Parameters.AddWithValue("?", If(prompt, ""))
             rd = cmd.ExecuteReader()
 
