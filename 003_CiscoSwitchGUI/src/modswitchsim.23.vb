@@ -397,6 +397,7 @@ Partial Module modswitchsim
         If UBound(sw_net_temp) > 0 Then
             For k = 1 To UBound(sw_net_temp)
                 ip_add = sw_net_temp(k)
+                ping_success = route_ping(ip_add)
                 If ping_success Then
                     Exit For
                 End If
@@ -472,6 +473,7 @@ Partial Module modswitchsim
                     If UBound(sw_net_temp) > 0 Then
                         For k = 1 To UBound(sw_net_temp)
                             ipaddr = sw_net_temp(k)
+                            ping_success = route_ping(ipaddr)
                             If ping_success Then
                                 Exit For
                             End If
@@ -549,6 +551,7 @@ Partial Module modswitchsim
                 If UBound(sw_net_temp) > 0 Then
                     For k = 1 To UBound(sw_net_temp)
                         ipaddr = sw_net_temp(k)
+                        ping_success = route_ping(ipaddr)
                         If ping_success Then
                             Exit For
                         End If

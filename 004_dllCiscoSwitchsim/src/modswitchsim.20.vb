@@ -620,6 +620,7 @@ Partial Module modswitchsim
         If UBound(con_devfromip) > 0 Then
             For j = 1 To UBound(con_devfromip)
                 ip_add = con_devfromip(j)
+                ping_success = route_ping(ip_add)
                 If ping_success Then
                     Exit For
                 End If
@@ -693,6 +694,7 @@ Partial Module modswitchsim
                     If UBound(con_devfromip) > 0 Then
                         For j = 1 To UBound(con_devfromip)
                             ip = con_devfromip(j)
+                            ping_success = route_ping(ip)
                             If ping_success Then
                                 Exit For
                             End If

@@ -44,6 +44,7 @@ Partial Module modswitchsim
                 If UBound(dpath_end) > 0 Then
                     For k = 1 To UBound(dpath_end)
                         source_ip = dpath_end(k)
+                        ping_success = route_ping(source_ip)
                         If ping_success = True Then Exit For
                     Next
                 End If

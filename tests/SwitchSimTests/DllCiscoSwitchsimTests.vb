@@ -348,6 +348,7 @@ Public Class DllCiscoSwitchsimTests
         Assert.Contains("Configuration register is 0xF", Typed("show version"))
         Assert.Contains("Success rate is 100 percent", Typed("ping SW1"))
         Assert.Equal("R1#", LastLine())
+        Assert.Contains("!!!!!", Typed("telnet SW1"))
     End Sub
 
     <Fact>
@@ -356,6 +357,18 @@ Public Class DllCiscoSwitchsimTests
         Typed("enable")
         Assert.Contains("% Invalid input detected", Typed("vlan database"))
         Assert.Equal("R1#", LastLine())
+    End Sub
+
+    <Fact>
+    Public Sub TheRoutersInterfaceTakesAnAddress()
+        ChooseInDiagram("R1")
+        Typed("enable")
+        Typed("conf t")
+        Typed("interface fastethernet 0/0")
+        Typed("ip address 192.168.1.5 255.255.255.0")
+        Typed("no shutdown")
+        Assert.Equal("R1(config-if)#", LastLine())
+        Assert.Equal("192.168.1.5", Sql("select ip_address from int_det where int_name = 'WAN Slot 0/FastEthernet0'"))
     End Sub
 
     <Fact>
