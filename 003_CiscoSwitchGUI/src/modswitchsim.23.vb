@@ -369,10 +369,13 @@ Partial Module modswitchsim
                     If UBound(sw_net_temp) > 0 Then
                         For k = 1 To UBound(sw_net_temp)
                             ip_add = sw_net_temp(k)
+                            ping_success = route_ping(ip_add)
                             If ping_success Then
                                 Exit For
                             End If
                         Next
+                    Else
+                        ping_success = route_ping(ip_add)
                     End If
                     If ping_success Then
                         Exit For
@@ -452,10 +455,13 @@ Partial Module modswitchsim
                             If UBound(sw_net_temp) > 0 Then
                                 For k = 1 To UBound(sw_net_temp)
                                     ipaddr = sw_net_temp(k)
+                                    ping_success = route_ping(ipaddr)
                                     If ping_success Then
                                         Exit For
                                     End If
                                 Next
+                            Else
+                                ping_success = route_ping(ipaddr)
                             End If
                             If ping_success Then
                                 Exit For
@@ -530,6 +536,7 @@ Partial Module modswitchsim
                         If UBound(sw_net_temp) > 0 Then
                             For k = 1 To UBound(sw_net_temp)
                                 ipaddr = sw_net_temp(k)
+                                ping_success = route_ping(ipaddr)
                                 If ping_success Then
                                     Exit For
                                 End If
