@@ -647,7 +647,7 @@ Public Class frmciscojunosmain
             Btn6.BackColor = Color.Green
         ElseIf Timer1.Enabled = False Then
             Timer1.Enabled = True
-            Btn5.BackColor = Color.White
+            Btn6.BackColor = Color.White
             checkfor_buttoncolor()
         End If
     End Sub
@@ -917,6 +917,9 @@ Public Class frmciscojunosmain
                         File.Delete(strxmfilepath)
 
                     End If
+                Else
+                    MsgBox("Unable to check for updates. Please try again later.", MsgBoxStyle.Information, "Check For Updates")
+                    Return False
                 End If
 
                 Dim pver, pver1 As String
@@ -926,8 +929,8 @@ Public Class frmciscojunosmain
                 Dim strveriinfo1() As String
                 strveriinfo = Split(Trim(productversion), ".")
                 strveriinfo1 = Split(Trim(projectversion), ".")
-                pver = Trim(strveriinfo(0)) & Trim(strveriinfo(1)) & Trim(strveriinfo(2))
-                pver1 = Trim(strveriinfo1(0)) & Trim(strveriinfo1(1)) & Trim(strveriinfo1(2))
+                pver = Trim(strveriinfo(0)).PadLeft(10, "0"c) & Trim(strveriinfo(1)).PadLeft(10, "0"c) & Trim(strveriinfo(2)).PadLeft(10, "0"c)
+                pver1 = Trim(strveriinfo1(0)).PadLeft(10, "0"c) & Trim(strveriinfo1(1)).PadLeft(10, "0"c) & Trim(strveriinfo1(2)).PadLeft(10, "0"c)
 
                 If pver > pver1 Then
 
@@ -947,10 +950,10 @@ Public Class frmciscojunosmain
     End Function
 
     Private Function GetFile(ByVal filename As String, ByVal newFile As String) As Boolean
-        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Ssl3 Or System.Net.SecurityProtocolType.Tls Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls12
+        System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls Or System.Net.SecurityProtocolType.Tls11 Or System.Net.SecurityProtocolType.Tls12
 
         Dim objRequest As HttpWebRequest
-        Dim objResponse As HttpWebResponse
+        Dim objResponse As HttpWebResponse = Nothing
         Dim input As IO.Stream
         objRequest = WebRequest.Create(filename)
         Try
@@ -968,14 +971,17 @@ Public Class frmciscojunosmain
                 bReadTotal += bReadCount
                 bRemaining -= bReadCount
             End While
-            Dim output As New FileStream(newFile, IO.FileMode.OpenOrCreate, FileAccess.Write)
-            output.Write(bytes, 0, bReadTotal)
-            input.Close()
+            Using output As New FileStream(newFile, IO.FileMode.OpenOrCreate, FileAccess.Write)
+                output.Write(bytes, 0, bReadTotal)
+                input.Close()
 
-            output.Close()
+                output.Close()
+            End Using
             Return True
         Catch ex As Exception
             Return False
+        Finally
+            If objResponse IsNot Nothing Then objResponse.Close()
         End Try
 
     End Function
@@ -1048,9 +1054,12 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Cursor = Cursors.Default
+            Exit Sub
         End Try
 
 
+        Try
         cmdsel.Connection = oConn
 
         proctoadd_dataset("Lab_Exercises")
@@ -1082,7 +1091,9 @@ Public Class frmciscojunosmain
 
 
 
-        oConn.Close()
+        Finally
+            oConn.Close()
+        End Try
 
         Cursor = Cursors.Default
 
@@ -1097,9 +1108,12 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Cursor = Cursors.Default
+            Exit Sub
         End Try
 
 
+        Try
         cmdsel.Connection = oConn
 
         proctoadd_dataset("Lab_Exercises")
@@ -1121,7 +1135,9 @@ Public Class frmciscojunosmain
         ds.Clear()
         ds.Dispose()
 
-        oConn.Close()
+        Finally
+            oConn.Close()
+        End Try
 
         Cursor = Cursors.Default
 
@@ -1357,6 +1373,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1399,6 +1416,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1435,6 +1453,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1475,6 +1494,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1517,6 +1537,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1552,6 +1573,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1593,6 +1615,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1634,6 +1657,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1671,6 +1695,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1711,6 +1736,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1753,6 +1779,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
@@ -1789,6 +1816,7 @@ Public Class frmciscojunosmain
             oConn.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
+            Exit Sub
         End Try
         For Each kkrow As DataRow In dttable.Rows
             stlabind = kkrow("labind")
