@@ -1817,7 +1817,7 @@ Public Class frmlabs
         sdr1 = mycommand.ExecuteReader
         If sdr1.HasRows = True Then
             sdr1.Read()
-            strjunosfilename = sdr1(7)
+            strjunosfilename = IIf(IsDBNull(sdr1(7)), "NA", sdr1(7))
         End If
         sdr1.Close()
         If strjunosfilename <> "" And strjunosfilename <> "NA" Then
@@ -1874,7 +1874,7 @@ Public Class frmlabs
         sdr1 = mycommand.ExecuteReader
         If sdr1.HasRows = True Then
             sdr1.Read()
-            strciscoiosfilename = sdr1(7)
+            strciscoiosfilename = IIf(IsDBNull(sdr1(7)), "NA", sdr1(7))
         End If
         sdr1.Close()
         strfilename = App_path() & "\user_conf\" & strciscoiosfilename
