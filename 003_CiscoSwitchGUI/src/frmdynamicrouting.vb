@@ -88,7 +88,7 @@ Public Class frmdynamicrouting
             ' Columns are taken by position from select *, so the fourth and fifth columns of
             ' swiptbl must be the address and the mask.
             stripnetaddr = functoret_netnum(rdnwlst.Item(3), rdnwlst.Item(4))
-            If stripnetaddr <> stripnetaddr1 Then
+            If stripnetaddr <> stripnetaddr1 And InStr(vbCrLf & stripprotdet, vbCrLf & stripnetaddr & vbCrLf) = 0 Then
                 stripprotdet = stripprotdet & stripnetaddr & vbCrLf
             End If
             stripnetaddr1 = stripnetaddr
@@ -204,6 +204,7 @@ Public Class frmdynamicrouting
 
     Private Sub frmdynamicrouting_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim strriprt As String
+        strprotsel = "RIP"
         'Refresh the data if changed
         If strprotsel = "RIP" Then
             strriprt = fetch_ripprotocolsdet()
