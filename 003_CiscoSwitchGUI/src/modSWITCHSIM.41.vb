@@ -37,8 +37,7 @@ Partial Module modswitchsim
             innetworkmask = reader.Item(2)
             group = reader.Item(3)
 
-            command = New OleDbCommand("SELECT ip,wildcard_mask FROM access_list where ref_devce = " & dev_id & " and deny = 0 and accesslist_num = " & acl_num & " and ip = ? ", Connection)
-            command.Parameters.AddWithValue("?", If(inside_local, ""))
+            command = New OleDbCommand("SELECT ip,wildcard_mask FROM access_list where ref_devce = " & dev_id & " and deny = 0 and accesslist_num = " & acl_num & " ", Connection)
             readerE = command.ExecuteReader
             While readerE.Read
                 aclip = readerE.Item(0)
@@ -136,6 +135,7 @@ Partial Module modswitchsim
             If readerE.HasRows Then
                 readerE.Read()
                 fet = True
+                readerE.Close()
                 Exit While
             End If
             readerE.Close()
@@ -164,6 +164,7 @@ Partial Module modswitchsim
                 readerE.Read()
                 inside_global = readerE.Item(0)
                 in_gl_prot = readerE.Item(1)
+                readerE.Close()
 
 
                 command = New OleDbCommand("SELECT * FROM eth_iplist where eth_iplist.sub_ip = ? ", Connection)
@@ -177,8 +178,11 @@ Partial Module modswitchsim
                     Exit While
                 End While
                 readerE.Close()
+            Else
+                readerE.Close()
             End If
         End While
+        reader.Close()
         Return source_dev_int1
     End Function
     Private Function master_ipcheckfor_natdevice(ByVal master_ip As String, ByVal nat_device As String, ByVal inside_global As String, ByVal in_gl_prot As String, ByVal source_dev_int1() As String) As String()
@@ -233,6 +237,8 @@ Partial Module modswitchsim
                     End If
                 End If
             End While
+            reader.Close()
+        Else
             reader.Close()
         End If
         Return source_dev_int1
@@ -583,14 +589,18 @@ Partial Module modswitchsim
         Dim passed As Boolean = True
         command = New OleDbCommand("SELECT acl_name,in_acl_name,out_acl_name  FROM Namd_Aclist", Connection)
         reader = command.ExecuteReader
-        ' Only the first Namd_Aclist row is read. The list is enforced only when its acl_name
-        ' equals in_acl_name, and boundtype does not change that.
+        ' Only the first Namd_Aclist row is read. For an outbound check the list is enforced only
+        ' when its acl_name equals out_acl_name, otherwise only when it equals in_acl_name.
         If reader.HasRows Then
             reader.Read()
             accessname = reader.Item(0)
             inaccessname = reader.Item(1)
             outaccessname = reader.Item(2)
-            If accessname = inaccessname Then
+            If boundtype = "outbound_check" Then
+                If accessname = outaccessname Then
+                    passed = False
+                End If
+            ElseIf accessname = inaccessname Then
                 passed = False
             End If
         End If
@@ -677,12 +687,13 @@ Partial Module modswitchsim
             If UBound(mast_rout_oct) > 0 Then
                 Dim inter_dev_null As Integer
                 Dim lipadd As String
+                lipadd = ip_add
                 For inter_dev_null = 1 To UBound(mast_rout_oct)
                     src_dev = mast_rout_oct(inter_dev_null)
                     start_dev = mast_rout_oct(inter_dev_null)
-                    ' lipadd keeps the address this iteration started with, because the inner loop
-                    ' replaces ip_add with each candidate.
-                    lipadd = ip_add
+                    ' lipadd keeps the typed address, and ip_add is reset to it here because the
+                    ' inner loop replaces ip_add with each candidate.
+                    ip_add = lipadd
                     mast_ip = mast_lookup(ip_add)
                     If UBound(mast_ip) > 0 Then
                         Dim inter_primary_null As Integer
@@ -702,15 +713,16 @@ Partial Module modswitchsim
                         ' and ping_same is not set. It is placed before the existing response
                         ' text.
                         If src_dev <> deviceused And ping_same <> True Then
+                            Dim rip_mast_ip As String = ""
                             command = New OleDbCommand("select mast_ip from sw_riplist where mast_dev = ?", Connection)
                             command.Parameters.AddWithValue("?", If(src_dev, ""))
                             reader = command.ExecuteReader
                             If reader.HasRows Then
                                 reader.Read()
-                                mast_ip = reader.Item(0)
+                                rip_mast_ip = reader.Item(0)
                             End If
                             reader.Close()
-                            response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & UBound(mast_ip) & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
+                            response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & rip_mast_ip & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
                         End If
                     End If
                 Next
