@@ -35,7 +35,7 @@ Partial Module modswitchsim
                 ' The subinterface number after the dot must lie from 1 to 4.29497293E+08
                 ' inclusive, and the name match ignores case. The first matching row wins and
                 ' fills int_num and subint_num.
-                If StrComp(valueInIntf(1), interface_type, CompareMethod.Text) = 0 And (CDbl(st(1)) >= 1 And CDbl(st(1)) <= 4.29497293E+08) Then
+                If StrComp(valueInIntf(1), interface_type, CompareMethod.Text) = 0 AndAlso IsNumeric(st(1)) AndAlso (CDbl(st(1)) >= 1 And CDbl(st(1)) <= 4.29497293E+08) Then
                     validate_slotbyportandsubint = True
                     int_num = stsub(1)
                     subint_num = st(1)
@@ -122,7 +122,7 @@ Partial Module modswitchsim
             Dim stsub As Object = Split(st(0), "/")
             ' Only the type name plus slot is compared, e.g. "FastEthernet" and "0" give
             ' "FastEthernet0". The port part goes only into int_port and int_num.
-            cmd_interface = CommandWords(1) & stsub(0)
+            cmd_interface = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) & stsub(0)
             If CommandWords(0) = "show" Then
                 int_port = CommandWords(2) & stsub(1)
             Else
@@ -135,7 +135,7 @@ Partial Module modswitchsim
             Do While valueInIntf.Read()
                 ' st and stsub are Object, so these comparisons and assignments are late-bound
                 ' string-to-number conversions. The accepted range is 1 to 429497293.
-                If StrComp(valueInIntf(1), interface_type, CompareMethod.Text) = 0 And (st(1) >= 1 And st(1) <= 429497293) Then
+                If StrComp(valueInIntf(1), interface_type, CompareMethod.Text) = 0 AndAlso IsNumeric(st(1)) AndAlso (st(1) >= 1 And st(1) <= 429497293) Then
                     validate_slot1byport1andsubint = True
                     int_num = stsub(1)
                     subint_num = st(1)
@@ -165,7 +165,7 @@ Partial Module modswitchsim
         End If
         If Not ind_slsub_ind_slash = 0 Then
             stsub = Split(st(0), "/")
-            cmd_interface = CommandWords(1) & stsub(0)
+            cmd_interface = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) & stsub(0)
             If CommandWords(0) = "show" Then
                 int_port = CommandWords(2) & stsub(1)
             Else
@@ -181,7 +181,7 @@ Partial Module modswitchsim
                 ' slot-only name built above. interface_type is then set back to the full row
                 ' name.
                 If temporary_interface = "FastEthernet0/0" Then temporary_interface = "FastEthernet0"
-                If StrComp(temporary_interface, interface_type, CompareMethod.Text) = 0 And (CDbl(st(1)) >= 1 And CDbl(st(1)) <= 429497293) Then
+                If StrComp(temporary_interface, interface_type, CompareMethod.Text) = 0 AndAlso IsNumeric(st(1)) AndAlso (CDbl(st(1)) >= 1 And CDbl(st(1)) <= 429497293) Then
                     condfor_slotnumslashportnumdotsubintnum = True
                     int_num = stsub(1)
                     subint_num = st(1)
@@ -189,6 +189,7 @@ Partial Module modswitchsim
                     Exit While
                 End If
             End While
+            val_intf.Close()
 
         End If
     End Function
@@ -267,6 +268,7 @@ Partial Module modswitchsim
             t1 = Left(t1, ind - 1)
             t1 = LTrim(t1)
             t1 = RTrim(t1)
+            templen = Len(t1)
             If Not templen > 255 Then
                 condfor_bannercommand = True
                 routvalues(rval) = t1
