@@ -89,6 +89,7 @@ Partial Module modswitchsim
                 If reader(2) = True And UBound(cmdtypedsplit) = 7 Then
                     incompcmd = False
                     CommandFound = True
+                    tblind(7) = reader(0)
                     checkfor_incompcommand_ineigththlevel(strsql, prompttemp)
                     Exit While
 
@@ -118,9 +119,11 @@ Partial Module modswitchsim
 
         sqlcmd = New OleDbCommand(strsql, Connection)
         reader = sqlcmd.ExecuteReader()
-        ' strsql is run again from the start and only its first row is used, so it must return at
-        ' least one row. On an empty result, reading column 3 fails.
-        reader.Read()
+        ' strsql is run again from the start and the row whose index is in tblind(7) is used, so
+        ' that row must be among those returned. Otherwise, reading column 3 fails.
+        Do
+            reader.Read()
+        Loop Until reader(0) = tblind(7)
         'get the number of values expected at this level
 
         scmdnumber = reader(3)
@@ -438,7 +441,7 @@ Partial Module modswitchsim
                         count1 += 1
                     Next
 
-                    strdisplay = CommandWords(0) & " " & CommandWords(1) & " " & CommandWords(2) & " " & CommandWords(3) & " " & CommandWords(4) & " " & CommandWords(5) & " " & CommandWords(6) & " " & CommandWords(7) & " " & CommandWords(8)
+                    strdisplay = CommandWords(0) & " " & CommandWords(1) & " " & CommandWords(2) & " " & CommandWords(3) & " " & CommandWords(4) & " " & CommandWords(5) & " " & CommandWords(6) & " " & CommandWords(7) & " " & CommandWords(8) & " " & CommandWords(9)
 
                     If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
                         Add_Int_Details(rvbles, strdisplay)
