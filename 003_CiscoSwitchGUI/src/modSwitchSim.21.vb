@@ -62,6 +62,7 @@ Partial Module modswitchsim
                 If datareader(2) = True And UBound(cmdtypedsplit) = 1 Then
                     incompcmd = False
                     CommandFound = True
+                    tblind(1) = datareader(0)
                     checkfor_incompcommand_inseclevel(strsql, prompttemp, strdocmd, docmdpmt)
                     Exit While
                 ElseIf datareader(7) = True Then
@@ -84,9 +85,11 @@ Partial Module modswitchsim
         rvblescnt = 0
         cmd1 = New OleDbCommand(strsql, Connection)
         dataread1 = cmd1.ExecuteReader()
-        ' Read is not checked, so strsql must return at least one row or reading column 3 fails.
-        ' Only the first row is used, whichever row matched in the caller.
-        dataread1.Read()
+        ' The row used is the one whose index the caller stored in tblind(1), so strsql must
+        ' return that row or reading column 3 fails.
+        While dataread1.Read()
+            If dataread1(0) = tblind(1) Then Exit While
+        End While
         rvblescnt = dataread1(3)
         ' Column 3 holds the value count, columns 4 to 6 the first three values and column 11 the
         ' next one. A count of 2 gives {col4, col5}. A count of 5 gives five slots holding col4,
@@ -407,7 +410,7 @@ Partial Module modswitchsim
                         Else : ConfigureDevice(rvbles, cmdstring)
                         End If
                     End If
-                    If prompt <> "(config-if)#" And prompt <> "(config-line)#" Then
+                    If prompt <> "(config-if)#" And prompt <> "(config-line)#" And prompt <> "(config-subif)#" Then
                         ifacetype = "nill"
                     End If
                 End If
@@ -419,7 +422,7 @@ Partial Module modswitchsim
                 response = datareader(14)
                 rcommand = datareader(3)
 
-                If prompt <> "(config-if)#" And prompt <> "(config-line)#" Then
+                If prompt <> "(config-if)#" And prompt <> "(config-line)#" And prompt <> "(config-subif)#" Then
                     ifacetype = "nill"
                 End If
 
@@ -450,10 +453,10 @@ Partial Module modswitchsim
                     Else : ConfigureDevice(rvbles, cmdstring)
                     End If
                 End If
-                datareader.Close()
             Else
                 'In this case the command should be valid command but incomplete command so dnt do anything in this case 
             End If
+            datareader.Close()
         Else
         End If
     End Sub
@@ -509,6 +512,7 @@ Partial Module modswitchsim
                 Next
             End If
         End If
+        datareader.Close()
 
     End Sub
 
