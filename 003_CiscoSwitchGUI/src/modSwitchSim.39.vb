@@ -60,6 +60,7 @@ Partial Module modswitchsim
                         return_val = True
                         Exit While
                     End If
+                    dr3.Close()
                 End While
                 dr2.Close()
                 If return_val Then
@@ -268,7 +269,7 @@ Partial Module modswitchsim
     End Function
     'Subroutine To Calculate The Current Path
     Private Sub calculatepath()
-        Dim temp_index, temp_ctr, temp_index1 As Integer
+        Dim temp_index, temp_ctr, temp_index1, cmp_index As Integer
         Dim path_doesnot_exists As Boolean
         Dim copy_path As String
         Dim new_index As Integer
@@ -291,11 +292,11 @@ Partial Module modswitchsim
         path_exists = False
         For temp_index = 0 To UBound(all_paths)
             If copy_path = all_paths(temp_index) Then
-                temp_index = temp_index + 1
+                cmp_index = temp_index + 1
                 For temp_index1 = 1 To UBound(temp_path)
-                    If temp_path(temp_index1) = all_paths(temp_index) Then
+                    If cmp_index <= UBound(all_paths) AndAlso temp_path(temp_index1) = all_paths(cmp_index) Then
                         path_exists = True
-                        temp_index = temp_index + 1
+                        cmp_index = cmp_index + 1
                     Else
                         path_exists = False
                         Exit For
