@@ -116,9 +116,9 @@ Partial Module modswitchsim
         inttmppos = InStr(strtmpinterfacetype, "WAN Slot")
         If inttmppos > 0 Then
             inttmppos1 = InStrRev(strtmpinterfacetype, "/")
-            ' Only the one character before the last "/" is taken as the slot. With no "/", the
-            ' start is -1 and Mid throws.
-            strtmpwnh = Mid(strtmpinterfacetype, inttmppos1 - 1)
+            ' The slot runs from the space before the last "/". With no "/", InStrRev is given a
+            ' start of 0 and throws.
+            strtmpwnh = Mid(strtmpinterfacetype, InStrRev(strtmpinterfacetype, " ", inttmppos1) + 1)
             Dim strtmpwnharr() As String
             strtmpwnharr = Split(strtmpwnh, "/")
             Dim strtmpslot, strtmpportno As String
@@ -127,14 +127,14 @@ Partial Module modswitchsim
 
             Dim strtmpppsi, strtmpppno As String
             inttmppos1 = InStr(strtmpportno, ".")
-            ' A subinterface keeps its last three characters, such as "1.1", so a port number
-            ' longer than one digit moves into the prefix.
+            ' The prefix ends at the first digit; the rest, such as "1" or "1.1", is the port
+            ' number.
             If inttmppos1 > 0 Then
-                strtmpppsi = Left(strtmpportno, Len(strtmpportno) - 3)
-                strtmpppno = Right(strtmpportno, 3)
+                strtmpppsi = Left(strtmpportno, funcfirstdigitpos(strtmpportno) - 1)
+                strtmpppno = Mid(strtmpportno, funcfirstdigitpos(strtmpportno))
             Else
-                strtmpppsi = Left(strtmpportno, Len(strtmpportno) - 1)
-                strtmpppno = Right(strtmpportno, 1)
+                strtmpppsi = Left(strtmpportno, funcfirstdigitpos(strtmpportno) - 1)
+                strtmpppno = Mid(strtmpportno, funcfirstdigitpos(strtmpportno))
             End If
             functocheck_waninterfaces = strtmpppsi & strtmpslot & "/" & strtmpppno
             Exit Function

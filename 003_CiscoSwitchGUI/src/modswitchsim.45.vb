@@ -261,4 +261,11 @@ Partial Module modswitchsim
         uip_index = uip_index + 1
 
     End Sub
+    Private Function funcfirstdigitpos(ByVal strtmp As String) As Integer
+        Dim inttmpi As Integer
+        For inttmpi = 1 To Len(strtmp)
+            If Char.IsDigit(strtmp, inttmpi - 1) Then Return inttmpi
+        Next
+        Return Len(strtmp)
+    End Function
 End Module
