@@ -383,6 +383,7 @@ Partial Module modswitchsim
                 oAD = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = ? ", Connection)
                 oAD.SelectCommand.Parameters.AddWithValue("@Config_Variable", routvbles(ind))
 
+                oTable.Clear()
                 oAD.Fill(oTable)
                 'fetching the value of concerned column 
                 For Each row As DataRow In oTable.Rows
@@ -424,10 +425,9 @@ Partial Module modswitchsim
             cmd = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             cmd.Parameters.AddWithValue("@Device_Name", If(dev_name, ""))
             Dim rd1 As OleDbDataReader = cmd.ExecuteReader
-            ' A Dim without an initializer inside a loop body is not reset on each pass. When no
-            ' device row matches dev_name, dev_ind keeps the value from the previous interface
-            ' row, and is 0 only on the first row.
-            Dim dev_ind As Integer
+            ' dev_ind is set to 0 on each pass, so an interface row whose device has no
+            ' matching device row is not taken as index 1.
+            Dim dev_ind As Integer = 0
             If rd1.HasRows Then
                 rd1.Read()
                 dev_ind = rd1.Item(0)
@@ -496,7 +496,7 @@ Partial Module modswitchsim
                         End If
                     Next
                 Next
-                Exit For
+                Continue For
             End If
         Next
     End Sub
@@ -528,7 +528,7 @@ Partial Module modswitchsim
                     Next
                     Exit For
                 Next
-                Exit For
+                Continue For
             End If
         Next
     End Sub
@@ -570,6 +570,7 @@ Partial Module modswitchsim
                 End If
             Else
                 CommandFound = False
+                rd.Close()
                 Exit Sub
             End If
             rd.Close()
