@@ -292,6 +292,7 @@ Partial Module modswitchsim
             reader = cmd.ExecuteReader
             reader.Read()
             vltcnt = reader.Item(0)
+            reader.Close()
         End If
 
         domain_name = fetch_vtpdomainname(deviceused)
@@ -309,7 +310,7 @@ Partial Module modswitchsim
         "VTP V2 Mode" & Space(21) & ": Disabled" & vbCrLf & _
         "VTP Traps Generation" & Space(12) & ": Disabled" & vbCrLf & _
         "MD5 digest" & Space(22) & ": <removed>" & vbCrLf & _
-        "Configuration last modified by 0.0.0.0 at " & Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("hh:mm:ss")
+        "Configuration last modified by 0.0.0.0 at " & Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("HH:mm:ss")
         buffer1 = vtp_version + vbCrLf
     End Sub
 
