@@ -313,13 +313,13 @@ Partial Module modswitchsim
             update_confvariablefor_shutdown(strCmdTyped, routlen, routvbles)
         ElseIf StrComp(strCmdTyped, "no shutdown", CompareMethod.Text) = 0 Then
             update_confvariablefor_noshutdown(strCmdTyped, routlen, routvbles)
-        ElseIf StrComp(strCmdTyped, "login", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ip routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ipx routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp run", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp advertise-v2", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "vtp pruning", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "snmp-server enable traps vtp", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "switchport port-security", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "interface loopback", CompareMethod.Text) = 0 Then
+        ElseIf StrComp(strCmdTyped, "login", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ip routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ipx routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp run", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp advertise-v2", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "vtp pruning", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "snmp-server enable traps vtp", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "switchport port-security", CompareMethod.Text) = 0 Then
             update_confvariable_loginandothercommand(strCmdTyped, routlen, routvbles)
         ElseIf StrComp(strCmdTyped, "interface loopback", CompareMethod.Text) = 0 Then
             update_confvariablefor_loopbackinterface()
         ElseIf StrComp(strCmdTyped, "no switchport port-security", CompareMethod.Text) = 0 Then
             update_confvariablefor_noswitchportsecurity(routvbles)
-        ElseIf StrComp(strCmdTyped, "no ip routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no ip domain-lookup", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ipx routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no cdp run", CompareMethod.Text) = 0 Or (StrComp(strCmdTyped, "no cdp run", CompareMethod.Text) = 0 And ifacetype = "loopback0") Then
+        ElseIf StrComp(strCmdTyped, "no ip routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no ip domain-lookup", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no ipx routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no cdp run", CompareMethod.Text) = 0 Or (StrComp(strCmdTyped, "no cdp run", CompareMethod.Text) = 0 And ifacetype = "loopback0") Then
             update_confvariable_noiproutingandothercommand(routlen, routvbles)
         ElseIf StrComp(strCmdTyped, "no ip route", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no banner motd", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "no ip address", CompareMethod.Text) = 0 Then
             update_confvariable_noiprouteandnobanner(routlen, routvbles, strCmdTyped)
@@ -482,6 +482,7 @@ Partial Module modswitchsim
                         vlanqry_rec.Read()
                         devnum = vlanqry_rec.Item(0)
                     Else
+                        vlanqry_rec.Close()
 
                         updatecomm = New OleDbCommand("select * from device where Device_Name = ?", Connection)
                         updatecomm.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -500,6 +501,7 @@ Partial Module modswitchsim
                     If Not vlanqry_rec.HasRows Then
                         vlanqry_rec.Read()
                         response = "This Vlan number doesn't exist,so you cant assign this no. to a port"
+                        vlanqry_rec.Close()
                         Exit For
                     End If
                     vlanqry_rec.Close()
