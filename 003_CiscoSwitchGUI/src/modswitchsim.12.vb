@@ -48,6 +48,7 @@ Module modswitchsim
             If rdr(13) = True Then
                 incompcmd = True
                 incmd_ind = rdr(0)
+                rdr.Close()
                 checkcondfor_incompcommand(last_cmd, incmd_ind)
                 Exit Sub
             Else
@@ -212,16 +213,20 @@ Module modswitchsim
                 Next i
                 'now only command is fully check interface type is given
                 Dim res As Integer
-                ' Only the second "/" segment is kept, minus its last character. For example,
-                ' "0/12x" gives "12" and "1/0/5x" gives "0". Without a slash, only the last
-                ' character is dropped.
+                ' The "/" segment holding the type is kept, minus its last character: the first
+                ' one, or the second after "WAN Slot". For example, "serial0/1" and "WAN Slot
+                ' 0/serial1" give "serial". Without a slash, only the last character is dropped.
                 res = InStr(interface_type, "/")
                 If res = 0 And interface_type <> "" Then
                     ifacetyp = Left(interface_type, Len(interface_type) - 1)
                 ElseIf interface_type <> "" Then
                     Dim devstr() As String
                     devstr = Split(interface_type, "/")
-                    ifacetyp = Left(devstr(1), Len(devstr(1)) - 1)
+                    If InStr(devstr(0), "WAN Slot") = 1 Then
+                        ifacetyp = Left(devstr(1), Len(devstr(1)) - 1)
+                    Else
+                        ifacetyp = Left(devstr(0), Len(devstr(0)) - 1)
+                    End If
                 End If
                 procto_checkthecomandtyped(ifacetyp, rscmds)
             End If
