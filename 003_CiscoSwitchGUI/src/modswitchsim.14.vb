@@ -52,12 +52,17 @@ Partial Module modswitchsim
                 com = New OleDbCommand("update IPV6_eigrp_info set router_id =? where ref=" & ref, Connection)
                 com.Parameters.AddWithValue("?", split_string(1))
                 com.ExecuteNonQuery()
-                com = New OleDbCommand("select int_name,ref from IPV6_OSPF_Info where int_name<>'UA'", Connection)
+                com = New OleDbCommand("select int_name,ref from IPV6_OSPF_Info where int_name<>'UA' and ref=" & ref, Connection)
                 read = com.ExecuteReader
                 If read.HasRows Then
                     read.Read()
-                    com = New OleDbCommand("update IPV6_OSPF_Info set router_id='" & split_string(1) & "' where int_name='" & read.Item(0) & "' and ref=" & read.Item(1))
+                    com = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & read.Item(1), Connection)
+                    com.Parameters.AddWithValue("?", split_string(1))
+                    com.Parameters.AddWithValue("?", read.Item(0))
+                    read.Close()
+                    com.ExecuteNonQuery()
                 End If
+                read.Close()
             ElseIf split_string(0) = "no" And split_string(1) = "shutdown" Then
                 ' no shutdown sets shut_down=1 on every IPV6_eigrp_info row of the device.
                 com = New OleDbCommand("update IPV6_eigrp_info set shut_down =1 where ref=" & ref, Connection)
@@ -134,9 +139,9 @@ Partial Module modswitchsim
             End If
         Loop
         oldread.Close()
-        ' A repeat is reported when exactly one other subinterface holds the address, or when the
+        ' A repeat is reported when any other subinterface holds the address, or when the
         ' switch IP table has it.
-        If fr_count = 1 Or result = True Or fcheck = True Then
+        If fr_count >= 1 Or result = True Or fcheck = True Then
             Return True
         Else
             Return False
@@ -193,7 +198,8 @@ Partial Module modswitchsim
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             Else
-                eth_command = New OleDbCommand("update port_security set port=?,port_security=True where ref=" & devind, Connection)
+                eth_command = New OleDbCommand("update port_security set port=?,port_security=True where ref=" & devind & " and port=?", Connection)
+                eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             End If
@@ -204,9 +210,10 @@ Partial Module modswitchsim
                 eth_command.Parameters.AddWithValue("?", SPLITTED(3))
                 eth_command.ExecuteNonQuery()
             Else
-                eth_command = New OleDbCommand("update port_security set port=?,violation_mode=? where ref=" & devind, Connection)
+                eth_command = New OleDbCommand("update port_security set port=?,violation_mode=? where ref=" & devind & " and port=?", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(3))
+                eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             End If
         ElseIf SPLITTED(0) = "switchport" And SPLITTED(1) = "port-security" And SPLITTED(2) = "mac-address" And UBound(SPLITTED) = 3 Then
@@ -216,9 +223,10 @@ Partial Module modswitchsim
                 eth_command.Parameters.AddWithValue("?", SPLITTED(3))
                 eth_command.ExecuteNonQuery()
             Else
-                eth_command = New OleDbCommand("update port_security set port=?,mac_addr=? where ref=" & devind, Connection)
+                eth_command = New OleDbCommand("update port_security set port=?,mac_addr=? where ref=" & devind & " and port=?", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(3))
+                eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             End If
         ElseIf SPLITTED(0) = "switchport" And SPLITTED(1) = "port-security" And SPLITTED(2) = "maximum" And UBound(SPLITTED) = 3 Then
@@ -228,34 +236,37 @@ Partial Module modswitchsim
                 eth_command.Parameters.AddWithValue("?", SPLITTED(3))
                 eth_command.ExecuteNonQuery()
             Else
-                eth_command = New OleDbCommand("update port_security set port=?,max_macaddr=? where ref=" & devind, Connection)
+                eth_command = New OleDbCommand("update port_security set port=?,max_macaddr=? where ref=" & devind & " and port=?", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(3))
+                eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             End If
 
-        ElseIf SPLITTED(0) = "switchport" And SPLITTED(1) = "port-security" And SPLITTED(2) = "mac-address" And SPLITTED(3) = "sticky" And UBound(SPLITTED) = 4 Then
+        ElseIf UBound(SPLITTED) = 4 AndAlso SPLITTED(0) = "switchport" AndAlso SPLITTED(1) = "port-security" AndAlso SPLITTED(2) = "mac-address" AndAlso SPLITTED(3) = "sticky" Then
             If check_portsecuritydetails_exists(devind) = False Then
                 eth_command = New OleDbCommand("INSERT INTO port_security (port,sticky_macaddr,ref) VALUES (?,?," & devind & ")", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(4))
                 eth_command.ExecuteNonQuery()
             Else
-                eth_command = New OleDbCommand("update port_security set port=?,sticky_macaddr=? where ref=" & devind, Connection)
+                eth_command = New OleDbCommand("update port_security set port=?,sticky_macaddr=? where ref=" & devind & " and port=?", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(4))
+                eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             End If
-        ElseIf SPLITTED(0) = "switchport" And SPLITTED(1) = "port-security" And SPLITTED(2) = "aging" And SPLITTED(3) = "time" And UBound(SPLITTED) = 4 Then
+        ElseIf UBound(SPLITTED) = 4 AndAlso SPLITTED(0) = "switchport" AndAlso SPLITTED(1) = "port-security" AndAlso SPLITTED(2) = "aging" AndAlso SPLITTED(3) = "time" Then
             If check_portsecuritydetails_exists(devind) = False Then
                 eth_command = New OleDbCommand("INSERT INTO port_security (port,aging_time,ref) VALUES (?,?," & devind & ")", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(4))
                 eth_command.ExecuteNonQuery()
             Else
-                eth_command = New OleDbCommand("update port_security set port=?,aging_time =? where ref=" & devind, Connection)
+                eth_command = New OleDbCommand("update port_security set port=?,aging_time =? where ref=" & devind & " and port=?", Connection)
                 eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.Parameters.AddWithValue("?", SPLITTED(4))
+                eth_command.Parameters.AddWithValue("?", If(port_name, ""))
                 eth_command.ExecuteNonQuery()
             End If
         End If
@@ -404,6 +415,7 @@ Partial Module modswitchsim
         If device_cat = "Router" Then
             gencommand = New OleDbCommand("SELECT * FROM int_device INNER JOIN int_det ON int_device.int_index = int_det.ref where int_device.dev_name = ? ", Connection)
             gencommand.Parameters.AddWithValue("?", If(deviceused, ""))
+            Dim saved_interface_type As String = interface_type
             genread = gencommand.ExecuteReader
             Do While genread.Read
                 ' These are column positions in SELECT * over int_device followed by int_det.
@@ -426,15 +438,16 @@ Partial Module modswitchsim
                     ipaddress = "Not Set"
                     mask_address = "Not Set"
                 End If
+                genread1.Close()
                 lineconsoldet = fetchlineconsolpass()
                 auxdet = fetchauxpass()
                 vtydet = fetchvtypass()
                 ' The fetch functions return "nill" when no password is stored, and then only the
                 ' line header is emitted.
                 If lineconsoldet <> "nill" Then
-                    formedinterfaceconfig = formedinterfaceconfig & vbNewLine & "line cons 0" & vbNewLine & "Password " & lineconsoldet & vbNewLine & "login"
+                    formedinterfaceconfig = vbNewLine & "line cons 0" & vbNewLine & "Password " & lineconsoldet & vbNewLine & "login"
                 Else
-                    formedinterfaceconfig = formedinterfaceconfig & vbNewLine & "line cons 0"
+                    formedinterfaceconfig = vbNewLine & "line cons 0"
                 End If
                 If auxdet <> "nill" Then
                     formedinterfaceconfig = formedinterfaceconfig & vbNewLine & "line aux 0" & vbNewLine & "Password " & auxdet & vbNewLine & "login"
@@ -446,10 +459,13 @@ Partial Module modswitchsim
                 Else
                     formedinterfaceconfig = formedinterfaceconfig & vbNewLine & "line vty 0 4"
                 End If
-                current_forminterface_config = current_forminterface_config & vbNewLine & "hostname " & device & vbNewLine & "interface " & interface_type & vbNewLine & "ip address " & ipadd & vbNewLine & "mask address " & masg_add & vbNewLine & "ipv6 address " & ipaddress & vbNewLine & "ipv6 mask address " & mask_address & vbNewLine & "description " & description
+                current_forminterface_config = vbNewLine & "hostname " & device & vbNewLine & "interface " & interface_type & vbNewLine & "ip address " & ipadd & vbNewLine & "mask address " & masg_add & vbNewLine & "ipv6 address " & ipaddress & vbNewLine & "ipv6 mask address " & mask_address & vbNewLine & "description " & description
                 vlan_interface = vlan_interface & vbNewLine & current_forminterface_config
 
             Loop
+            genread.Close()
+            interface_type = saved_interface_type
+            vlan_interface = vlan_interface & formedinterfaceconfig
             da = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = 'startup-config' ", Connection)
             da.Fill(dt)
             For Each row As DataRow In dt.Rows
