@@ -191,6 +191,12 @@ Partial Module modswitchsim
                     dr.Close()
 
                     checkthecommand_inseclevel(cmdtypedsplit(1), tblind(0), tmpprompt, strdocmd, docmdpmt)
+                Else
+                    dr.Close()
+                    incompcmd = False
+                    CommandFound = True
+                    AmbiguousCommand = True
+                    cmdstatus = True
                 End If
             Else
                 incompcmd = False
@@ -370,7 +376,7 @@ Partial Module modswitchsim
             checkthecondwhen_iiszero_forthirdlevel(tmpsql, prompttemp)
             Exit Sub
 
-        ElseIf rowcnt >= 2 And (Trim(cmdtmp) = "vlan") Then
+        ElseIf rowcnt >= 2 Then
             incompcmd = False
             CommandFound = True
             cmdstatus = True
