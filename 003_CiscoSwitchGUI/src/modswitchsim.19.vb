@@ -107,8 +107,8 @@ Partial Module modswitchsim
     End Sub
 
     ''' <summary>
-    ''' Applies the variable values stored in a command row. The query is run again and only its
-    ''' first row is read.
+    ''' Applies the variable values stored in a command row. The query is run again and the first
+    ''' row whose command field equals cmd is read.
     ''' </summary>
     Private Sub checkfor_incompcommand_intenthlevel(ByVal strsql As String, ByVal prompttemp As String)
         ''This is to get the values for the variables of an incomplete command, the user would enter them after the incomplete command
@@ -128,7 +128,8 @@ Partial Module modswitchsim
         rd4 = cmd4.ExecuteReader()
 
 
-        rd4.Read()
+        While rd4.Read() AndAlso rd4.GetValue(1) <> cmd
+        End While
         num_var = rd4.GetValue(3)
 
         ' A num_var of 0 gives an empty array, and the loop below then does nothing.
@@ -152,9 +153,9 @@ Partial Module modswitchsim
             k += 1
         Next
 
-        ' Joins CommandWords 0 to 8, nine words separated by single spaces.
+        ' Joins CommandWords 0 to 9, ten words separated by single spaces.
         vbles_command = CommandWords(0) + " " + CommandWords(1) + " " + CommandWords(2) + " " + CommandWords(3) + " " + CommandWords(4) + " " + CommandWords(5) + " " + CommandWords(6) _
-            + " " + CommandWords(7) + " " + CommandWords(8)
+            + " " + CommandWords(7) + " " + CommandWords(8) + " " + CommandWords(9)
 
         ' prompt is tested before it is replaced with prompttemp, so the routing follows the mode
         ' the command was typed in.
@@ -322,7 +323,8 @@ Partial Module modswitchsim
         rd4 = cmd4.ExecuteReader()
 
 
-        rd4.Read()
+        While rd4.Read() AndAlso rd4.GetValue(1) <> cmd
+        End While
         num_var = rd4.GetValue(3)
 
         ReDim rvbles(num_var - 1)
@@ -497,7 +499,8 @@ Partial Module modswitchsim
         rd4 = cmd4.ExecuteReader()
 
 
-        rd4.Read()
+        While rd4.Read() AndAlso rd4.GetValue(1) <> cmd
+        End While
         num_var = rd4.GetValue(3)
 
         ReDim rvbles(num_var - 1)
@@ -684,11 +687,6 @@ Partial Module modswitchsim
 
                     Exit While
 
-                End If
-                ''Circular calling is expected here
-                If rd1.GetValue(7) = True Then
-                    tblind(5) = rd1.GetValue(0)
-                    checkthecommand_inseventhlevel(cmdtypedsplit(6), prompttemp)
                 End If
             End If ''End For Syntax Check If
 
