@@ -28,13 +28,14 @@ Partial Module modswitchsim
             cmd = New OleDbCommand("SELECT dev_index FROM  device where Device_Name = ? ", Connection)
             cmd.Parameters.AddWithValue("?", next_dev_name)
             r = cmd.ExecuteReader
+            dev_id = 0
             If r.HasRows Then
                 r.Read()
                 dev_id = r(0)
             End If
             r.Close()
-            ' dev_id is not reset for each row, so when the lookup finds no device row the
-            ' previous row's value is reused.
+            ' dev_id is reset for each row, so when the lookup finds no device row the
+            ' previous row's value is not reused.
             If dev_id = 1 And next_dev_name <> "UA" And next_dev_name <> "NA" Then
                 next_router_check = True
                 master_ip = dr(1)
@@ -55,7 +56,7 @@ Partial Module modswitchsim
                 Loop
 test1:          r.Close()
 
-                If master_ip <> "UA" And master_mask <> "UA" Then
+                If master_ip <> "UA" And master_ip <> "NA" And master_ip <> "Unassigned" And master_mask <> "UA" And master_mask <> "NA" And master_mask <> "Unassigned" Then
                     Dim str1 As String() = Split(master_ip, ".")
                     Dim str2 As String() = Split(master_mask, ".")
                     Dim str11 As String
@@ -173,7 +174,7 @@ test1:          r.Close()
                             Loop
 test1:                      r.Close()
 
-                            If master_ip <> "UA" And master_mask <> "UA" Then
+                            If master_ip <> "UA" And master_ip <> "NA" And master_ip <> "Unassigned" And master_mask <> "UA" And master_mask <> "NA" And master_mask <> "Unassigned" Then
                                 Dim str1 As String() = Split(master_ip, ".")
                                 Dim str2 As String() = Split(master_mask, ".")
                                 Dim str11 As String
@@ -226,6 +227,9 @@ exit_while:         dr.Close()
                             temp_dev(UBound(temp_dev)) = dr(0)
                             ReDim Preserve temp_dev(UBound(temp_dev) + 1)
                         Loop
+                        dr.Close()
+                        ' The decrement below moves the walk to the last appended next hop.
+                        loop_end = UBound(temp_dev)
                     End If
                 End If
                 loop_end = loop_end - 1
@@ -252,7 +256,7 @@ exit_while:         dr.Close()
         Dim da As OleDbDataAdapter
         Dim dt As New DataTable
         Dim ip_address As String = ""
-        da = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = 'FastEthernet1_ip_address' or Config_Variable = 'FastEthernet1_dec_mask' ", Connection)
+        da = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = 'FastEthernet1_ip_address' ", Connection)
         da.Fill(dt)
 
         For Each dr As DataRow In dt.Rows
@@ -361,9 +365,9 @@ exit_while:         dr.Close()
                                     Dim dr As OleDbDataReader = cmd.ExecuteReader
                                     If dr.HasRows = False Then
                                         dr.Read()
-                                        change_check = True
 
                                         If sub_dev_name <> "UA" Then
+                                            change_check = True
                                             cmd = New OleDbCommand("INSERT INTO sw_riplist (sub_dev,mast_ip,mast_int,mast_dev) VALUES (?,?,?,?)", Connection)
                                             cmd.Parameters.AddWithValue("?", sub_dev_name)
                                             ' rc(2), rc(1) and rc(0) are the outer row's ip,
