@@ -177,9 +177,9 @@ Partial Module modswitchsim
                     incompcmd = False
                     CommandFound = True
 
-                    ' The helper runs strsql again and takes the variables from its first row,
-                    ' which is not necessarily the row matched here.
-                    checkfor_incompcommand_infourthlevel(strsql, prompttemp)
+                    ' The helper looks up the row matched here by its index and takes the
+                    ' variables from it.
+                    checkfor_incompcommand_infourthlevel("SELECT * From tblsublabcmds3 WHERE tblsublabcmds3.tbl_index like '" & cmdreadb(0) & "'", prompttemp)
                     Exit While
                 End If
 
@@ -241,9 +241,9 @@ Partial Module modswitchsim
                 If cmdreadb(2) = True And UBound(cmdtypedsplit) = 4 Then
                     incompcmd = False
                     CommandFound = True
-                    ' As at the fourth level, the helper reads the first row strsql returns, not
-                    ' necessarily the matched row.
-                    checkfor_incompcommand_infifthlevel(strsql, prompttemp)
+                    ' As at the fourth level, the helper reads the matched row, looked up by
+                    ' its index.
+                    checkfor_incompcommand_infifthlevel("SELECT * From tblsublabcmds4 WHERE tblsublabcmds4.tbl_index like '" & cmdreadb(0) & "'", prompttemp)
                     Exit While
                 End If
                 If cmdreadb(7) = True Then
@@ -411,7 +411,7 @@ Partial Module modswitchsim
                 If (cmdreadb(2) = True And UBound(cmdtypedsplit) = 2) Or (CommandWords(0) = "banner" And CommandWords(1) = "motd" Or CommandWords(1) = "login" Or CommandWords(1) = "exec") Then
                     incompcmd = False
                     CommandFound = True
-                    checkfor_incompcommand_inthirdlevel(strsql, prompttemp)
+                    checkfor_incompcommand_inthirdlevel("SELECT * From tblsublabcmds2 WHERE tblsublabcmds2.tbl_index like '" & cmdreadb(0) & "'", prompttemp)
                     Exit While
                 End If
                 If cmdreadb(7) = True Then
