@@ -19,6 +19,7 @@ Partial Module modswitchsim
             reader.Read()
             i = reader.Item(0)
         Else
+            reader.Close()
             cmd = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             cmd.Parameters.AddWithValue("?", If(deviceused, ""))
             reader = cmd.ExecuteReader
@@ -366,6 +367,7 @@ Partial Module modswitchsim
             Dim next_hop_devname, next_hop_int As String
             next_hop_devname = reader.Item(5)
             next_hop_int = reader.Item(6)
+            reader.Close()
             cmd = New OleDbCommand("INSERT into " & swiptbl & " (nwnum,int_name,next_hop_devname,next_hop_intname,int_status,ref) values('UA',?,?,?,Yes, " & dev_no & ")  ", Connection)
             cmd.Parameters.AddWithValue("?", subintname)
             cmd.Parameters.AddWithValue("?", If(next_hop_devname, ""))
@@ -412,6 +414,7 @@ Partial Module modswitchsim
                 Exit While
             End If
         End While
+        reader.Close()
         If main_config = True Or prevflag = True Then
             Return True
         Else
