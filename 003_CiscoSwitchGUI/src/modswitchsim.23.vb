@@ -60,14 +60,14 @@ Partial Module modswitchsim
             Resd = cmd.ExecuteReader
             vlan_ind = False
             While (Resd.Read())
-                If vlan_num = Resd.Item(0) Then
+                If vlan_num = Resd.Item(0) And dev_id = Resd.Item(2) Then
                     vlan_ind = True
                     Exit While
                 End If
             End While
             Resd.Close()
             If vlan_ind = True Then
-                cmd = New OleDb.OleDbCommand("DELETE * from vlan_info where vlan_num = " & vlan_num, Connection)
+                cmd = New OleDb.OleDbCommand("DELETE * from vlan_info where vlan_num = " & vlan_num & " and ref_dev=" & dev_id, Connection)
                 cmd.ExecuteNonQuery()
                 cmd = New OleDb.OleDbCommand("DELETE * from pvst_info where vlan_num = " & vlan_num & " and devnum=" & dev_id, Connection)
                 cmd.ExecuteNonQuery()
@@ -123,6 +123,7 @@ Partial Module modswitchsim
         Else
             ' If the switch device table has no match, the lookup falls back to the device table
             ' and takes its first column as the id.
+            Resd.Close()
             cmd = New OleDb.OleDbCommand("select * from device where Device_Name = ?", Connection)
             cmd.Parameters.AddWithValue("?", deviceused)
             Resd = cmd.ExecuteReader()
@@ -196,7 +197,7 @@ Partial Module modswitchsim
                 protocol_enable(network_num, 0, 0)
             End If
         ElseIf prot_used = "o" Then
-            If UBound(network_commands) <= 1 Then
+            If UBound(network_commands) < 4 Then
                 CommandFound = False
             Else
                 ' OSPF expects the wildcard mask as the third word and the area as the fifth word.
@@ -244,6 +245,7 @@ Partial Module modswitchsim
                 End If
             End If
         End While
+        Resd1.Close()
     End Sub
 
     Private Sub procto_store_protcolused()
