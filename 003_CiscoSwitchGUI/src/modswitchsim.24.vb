@@ -22,7 +22,7 @@ Partial Module modswitchsim
         Else
             ' Tables other than "switchvariables" are scanned at even column indexes only: 2, 4
             ' and so on.
-            For incre = 2 To colCount Step 2
+            For incre = 2 To colCount - 1 Step 2
                 If (reader1(incre) = host_name1) Then
                     hostname_resolve = reader1.GetName(incre)
                     Exit For
@@ -79,6 +79,7 @@ Partial Module modswitchsim
         ReDim src_dev(0)
         ReDim des_dev(0)
         If dev_used_ind <> 1 Then
+            ping_success = False
             src_dev = mast_rout_lookup()
             ' Results of mast_rout_lookup and mast_lookup are used from index 1, so a UBound of 0
             ' means no entries; with no destination entries the address is pinged as given.
@@ -381,6 +382,7 @@ Partial Module modswitchsim
             ' here alone; the NAT check and path search below are skipped whether or not the
             ' sub-interface check passes.
             If reader0.Item(1) = DestinationIp And reader0.Item(0) = start_dev And reader0.Item(1) <> "UA" And reader0.Item(2) = True Then
+                reader0.Close()
                 Dim sub_int As Boolean
                 sub_int = checkforsubinterface()
                 If sub_int = True Then
@@ -659,7 +661,7 @@ Partial Module modswitchsim
                 Dim dev_no As Integer
                 dev_no = reader_authnhmthd1C.Item(3)
                 findvlan = nxtdev_used21 & "_vlan"
-                deviceid = fetch_deviceid(nxtdev_used)
+                deviceid = fetch_deviceid(nxtdev_used11)
                 If deviceid = 2 Then
                     desvlan_num = srcvlan_numfor_switch(findvlan, nxtdev_used11)
                 End If
@@ -678,6 +680,7 @@ Partial Module modswitchsim
             End If
 
         End If
+        readertrunk.Close()
 
     End Function
     ''' <summary>
