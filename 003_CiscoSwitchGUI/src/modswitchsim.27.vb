@@ -24,6 +24,7 @@ Partial Module modswitchsim
             vlanid = reader.Item(0)
             vname = reader.Item(1)
             a3 = 1
+            counts = 0
             Do
                 portname = "FastEthernet0/" & a3 & "_vlan"
                 adap = New OleDbDataAdapter("select * from " & swvblestbl & " where Config_Variable = ? ", Connection)
@@ -40,8 +41,8 @@ Partial Module modswitchsim
                             ' the Integer conversion.
                             variablevalue = row(column)
                             If (variablevalue = vlanid) Then
-                                ' counts holds the ports already listed in this call, across all
-                                ' VLANs. A line break is added when it is 5, 9, 13 and so on.
+                                ' counts holds the ports already listed for this VLAN. A line
+                                ' break is added when it is 5, 9, 13 and so on.
                                 If (counts Mod 4 = 1) And (counts > 4) Then
                                     ' The 50-space indent is the 6-wide id, the 36-wide name and
                                     ' the 8-character "active  " together, so wrapped ports line
@@ -142,7 +143,7 @@ Partial Module modswitchsim
         ' When the neighbour is transparent, its own links are read and the switch beyond it
         ' supplies the domain and password.
         If (deviceconnectedtobridgeconnection = "transparent") Then
-            oncomm = New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & swvblestbl & " INNER JOIN " & swiptbl & " ON [" & swvblestbl & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swvblestbl & "].[dev_name] = ? and next_hop_devname <>'UA'", Connection)
+            oncomm = New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & SwitchDeviceTable & "].[dev_name] = ? and next_hop_devname <>'UA'", Connection)
             oncomm.Parameters.AddWithValue("?", next_hop_devname)
             reader1 = oncomm.ExecuteReader
             While reader1.Read()
@@ -155,8 +156,8 @@ Partial Module modswitchsim
                 If (isSwitch = 2) Then
                     connectedtodevicemode = modswitchsim.fetch_vtpmode(next_hop_devname)
                     domain_name_connected_to_device = modswitchsim.fetch_vtpdomainname(bridge_connection_connected)
-                    password_connected_to_device = modswitchsim.fetch_vtppass(next_hop_devname)
-                    trunkmode2 = modswitchsim.fetch_trunkmode(bridge_connection_connected, swvblefortrunk1)
+                    password_connected_to_device = modswitchsim.fetch_vtppass(bridge_connection_connected)
+                    trunkmode2 = modswitchsim.fetch_trunkmode(bridge_connection_connected, swvblefortrunk2)
                 End If
             End While
             reader1.Close()
@@ -404,6 +405,7 @@ Partial Module modswitchsim
             reader.Read()
             functoret_switchdevind = reader.Item(0)
         Else
+            reader.Close()
             comm = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             comm.Parameters.AddWithValue("?", deviceused)
             reader = comm.ExecuteReader
@@ -440,7 +442,7 @@ Partial Module modswitchsim
             myvlan = reader.Item(1)
             macadd = reader.Item(2)
             macacctype = reader.Item(3)
-            bu1 = vlan & Space(8 - Len(vlan)) & myvlan & Space(18 - Len(myvlan)) & macadd & Space(8 - Len(macadd)) & macacctype
+            bu1 = vlan & Space(8 - Len(CStr(vlan))) & myvlan & Space(18 - Len(myvlan)) & macadd & Space(8 - Len(macadd)) & macacctype
             fullbuf = fullbuf & Chr(&HD) & Chr(&HA) & bu1
         End While
         reader.Close()
