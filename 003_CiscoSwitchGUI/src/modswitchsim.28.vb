@@ -48,13 +48,15 @@ Partial Module modswitchsim
             vlanname = rsspan(1)
             rsched = New OleDbCommand("select devname from temppvst where vlannum=" & vlannum & " and rootswitch=Yes", Connection)
             Dim dr As OleDbDataReader
+            Dim pvstroot As String = ""
             dr = rsched.ExecuteReader()
             If dr.HasRows Then
                 dr.Read()
-                tmpname = dr(0)
+                pvstroot = dr(0)
+                tmpname = pvstroot
             End If
             dr.Close()
-            If tmpname = deviceused Then
+            If pvstroot = deviceused Then
                 If roovlanname <> "none" Then
                     roovlanname = roovlanname & "," & vlanname
                 Else
@@ -128,6 +130,8 @@ Partial Module modswitchsim
                 If rssp.HasRows Then
                     rssp.Read()
                     isspan = rssp(0)
+                Else
+                    isspan = False
                 End If
                 rssp.Close()
                 If isspan = True Then
@@ -203,10 +207,12 @@ Partial Module modswitchsim
             tmpstr = functofind_rootswitchforpvst(vlannum)
             isarraypresent = Split(tmpstr, "#")
             ' The root lookup returns '#'-separated fields with the device name first. Without a
-            ' '#', rootdev_ind keeps its current value.
+            ' '#', rootdev_ind is cleared.
             If UBound(isarraypresent) > 0 Then
                 'root switch for the vlan is got
                 rootdev_ind = isarraypresent(0)
+            Else
+                rootdev_ind = ""
             End If
             tmpdevind = functofnddevid(rootdev_ind)
             If rootdev_ind <> "" Then
@@ -251,6 +257,8 @@ Partial Module modswitchsim
                                 tmpdevind = functofnddevid(rss(1))
                                 'find whether rootport is connected to any designated port
                                 rscmd = New OleDbCommand("select int_name,next_hop_devname,next_hop_intname from temptbl where ref=" & tmpdevind & " and next_hop_devname<>'UA' order by next_hop_devname", Connection)
+                                ReDim pr(0)
+                                ReDim ma(0)
                                 rsother = rscmd.ExecuteReader()
                                 ' For a switch two hops from the root, every neighbour that is a
                                 ' root neighbour and runs this VLAN offers its priority and MAC.
@@ -265,6 +273,7 @@ Partial Module modswitchsim
                                                 ReDim Preserve pr(UBound(pr) + 1)
                                                 ma(UBound(ma)) = functofndmacadd(rsother(1))
                                                 ReDim Preserve ma(UBound(ma) + 1)
+                                                rspo.Close()
                                                 Exit For
                                             End If
                                             rspo.Close()
@@ -357,6 +366,7 @@ Partial Module modswitchsim
                     Call proctosel_desport_forpvst1(vlannum)
                     Call display_spanningtree_pvstinfo(vlannum)
                 Else
+                    rs.Close()
                     Return
                 End If
 
@@ -418,7 +428,14 @@ Partial Module modswitchsim
         Dim bridgehello, bridgefwd, bridgemaxage As Integer
         Dim delaysplit() As String
         Dim tmpstartstr As String
-        tmpstartstr = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & rtpriority & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & rthello & " sec Max Age " & rtmaxage & " sec Forward Delay " & rtfwd & " sec"
+        Dim rtsplit() As String
+        rtsplit = Split(strpvstinfo, "#")
+        rtpriority = func_tofindpriority(rtsplit(0), vlannum)
+        delaysplit = Split(functofindtimedelay(rtsplit(0), vlannum), "#")
+        rthello = delaysplit(0)
+        rtfwd = delaysplit(1)
+        rtmaxage = delaysplit(2)
+        tmpstartstr = "VLAN" & Format(vlannum, "0000") & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & rtpriority & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & rthello & " sec Max Age " & rtmaxage & " sec Forward Delay " & rtfwd & " sec"
         Dim selmacaddr As String
         Dim selprio As Long
         Dim seltime As String
@@ -488,7 +505,9 @@ Partial Module modswitchsim
                 End If
                 rsother.Close()
             End If
+            rs.Close()
         End While
+        rsdesig.Close()
         Dim othertmpstr As String
         othertmpstr = display_otherdesportdet(tmpdevind, vlannum)
         ' Other designated-port lines follow after a blank line. When this device has none of its
