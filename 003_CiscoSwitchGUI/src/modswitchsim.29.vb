@@ -118,8 +118,10 @@ Partial Module modswitchsim
                         ReDim Preserve dynpriority(0 To UBound(dynpriority) + 1)
                         dynmacadd(UBound(dynmacadd)) = functofndmacadd(rd.Item(1))
                         ReDim Preserve dynmacadd(0 To UBound(dynmacadd) + 1)
+                        rd2.Close()
                         Exit For
                     End If
+                    rd2.Close()
                 End If
             Next
             'make the root switch desport to true
@@ -185,8 +187,8 @@ Partial Module modswitchsim
                 End If
                 rd4.Close()
             End If
-            rd3.Close()
         End If
+        rd3.Close()
 
     End Sub
 
@@ -329,6 +331,7 @@ Partial Module modswitchsim
         Else
             ' The fallback takes column 0 of device as the id, so it depends on that column order.
             ' ref_dev stays 0 when neither table knows the device.
+            rd.Close()
             cmd = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             cmd.Parameters.AddWithValue("?", If(deviceused, ""))
             rd = cmd.ExecuteReader
@@ -414,7 +417,7 @@ Partial Module modswitchsim
         Dim maxage As Integer = CInt(allinforet(3))
         Dim rtrpriority As Long = CLng(allinforet(4))
         Dim rid As Integer = functofnddevid(rtrname)
-        tmpstring = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & rtrpriority _
+        tmpstring = "VLAN" & vlannum.ToString("0000") & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & rtrpriority _
         & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & hellotime _
         & " sec Max Age " & maxage & " sec Forward Delay " & forwardtime & " sec"
         tmpstring = tmpstring & vbCrLf & "Interface        Role    Sts   Cost  Prio.Nbr  Type"
@@ -437,7 +440,7 @@ Partial Module modswitchsim
             rd.Close()
 
             l = CInt(CStr(intpriorty))
-            l = Len(l)
+            l = Len(CStr(intpriorty))
 
             cmd = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & rid, Connection)
             cmd.Parameters.AddWithValue("?", If(tmpintname, ""))
@@ -494,7 +497,7 @@ Partial Module modswitchsim
             End If 'of rd.hasrows - Priority
             rd1.Close()
             k = CInt(CStr(prtprior))
-            k = Len(k)
+            k = Len(CStr(prtprior))
 
             cmd = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, Connection)
             cmd.Parameters.AddWithValue("?", rportname)
@@ -502,6 +505,7 @@ Partial Module modswitchsim
             If rd2.HasRows Then
                 rd2.Read()
                 Dim nxthopdevname As String = rd2.Item(0)
+                rd2.Close()
 
                 cmd = New OleDbCommand("select devname from pvst_info where devname=? and vlan_num=" & vlannum, Connection)
                 cmd.Parameters.AddWithValue("?", nxthopdevname)
@@ -513,6 +517,7 @@ Partial Module modswitchsim
                     tmpstring1 = tmpstring1 & rportname & Space(2) & "Altn    BLK   19    " & prtprior & Space(10 - k) & "P2p" & vbCrLf
                 End If
             End If 'For If rd2.HasRows    
+            rd2.Close()
         End While
         rd.Close()
         Return tmpstring1
@@ -551,7 +556,7 @@ Partial Module modswitchsim
             End If 'of rd.hasrows
             rd.Close()
             q = CInt(CStr(prtprior))
-            q = Len(q)
+            q = Len(CStr(prtprior))
 
             cmd = New OleDbCommand("select ports from temppvst where devname=? and ports=? and vlannum=" & vlannum, Connection)
             cmd.Parameters.AddWithValue("?", If(deviceused, ""))
@@ -582,6 +587,7 @@ Partial Module modswitchsim
                 End If 'For rd1.HasRows
                 rd1.Close()
             End If
+            rd.Close()
         Next
         Return sportname
     End Function
