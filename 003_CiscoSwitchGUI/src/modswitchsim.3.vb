@@ -23,6 +23,7 @@ Partial Module modswitchsim
 
             Dim objreadfile As New FileStream(fname, FileMode.Open, FileAccess.Read)
             objread = New StreamReader(objreadfile)
+            Try
             Do While objread.Peek() <> -1
                 record = objread.ReadLine() ' Reading the data from the file.
                 record = Trim(record)
@@ -73,10 +74,9 @@ Partial Module modswitchsim
                     ' follow update that column through tempstr, so the column has to exist
                     ' first.
                     addingcolumnto_routervariables_table(tempstr)
-                Else
+                ElseIf InStr(record, ":") > 0 Then
                     ' Example: "hostname:R1" gives poscnt 9, varval "R1" and varnam
-                    ' "hostname". A line without a colon makes poscnt 0, and Left with length
-                    ' -1 raises ArgumentException.
+                    ' "hostname". A line without a colon is skipped.
                     Dim poscnt As Integer = InStr(record, ":") ' Finding the colon position and update the information.
                     Dim varval As String = Right(record, Len(record) - poscnt)
                     Dim varnam As String = Left(record, Len(record) - (Len(record) - (poscnt - 1)))
@@ -96,7 +96,9 @@ Partial Module modswitchsim
             ' This continues on the same objread, which is positioned just after the device
             ' section. It must run before the reader is closed.
             insertdatato_riptablefromfile(fname)
-            objread.Close()
+            Finally
+                objread.Close()
+            End Try
         End If
     End Sub
 
@@ -178,14 +180,14 @@ Partial Module modswitchsim
                         ripvals.Clear()
                         num = 0
                         ' The trailing comma is kept on purpose: str is pasted straight into
-                        ' the VALUES lists below as "n," ahead of the "?" placeholder. Only
-                        ' the second character is read, so an index line like "<3>" yields
+                        ' the VALUES lists below as "n," ahead of the "?" placeholder. The
+                        ' characters between the brackets are read, so an index line like "<3>" yields
                         ' "3,".
-                        str = Mid(record, 2, 1) & ","
+                        str = Mid(record, 2, Len(record) - 2) & ","
                         routerid = CType(str, Int32)
                         routerid = Left(routerid, Len(routerid) - 1)
                     Else
-                        str = Mid(record, 2, 1) & ","
+                        str = Mid(record, 2, Len(record) - 2) & ","
                         routerid = CType(str, Int32)
                         routerid = Left(routerid, Len(routerid) - 1)
                     End If
@@ -386,15 +388,18 @@ Partial Module modswitchsim
                     Dim cmdpm As OleDbDataReader = cmdprm.ExecuteReader
                     If cmdpm.HasRows Then
                         cmdpm.Read()
-                        ' With no match, Deviceid keeps the value from the previous lookup, or
-                        ' 0 the first time.
                         Deviceid = cmdpm.Item(0)
+                    Else
+                        ' With no match, no row is inserted.
+                        Deviceid = 0
                     End If
                     cmdpm.Close()
 
+                    If Deviceid <> 0 Then
                     cmdprm = New OleDbCommand("insert into " & frmaptble & "(subint_num, ref) values(?," & Deviceid & ")", Connection)
                     cmdprm.Parameters.AddWithValue("@subint_num", strdata)
                     cmdprm.ExecuteNonQuery()
+                    End If
                 End If
             End If
 
@@ -441,6 +446,7 @@ Partial Module modswitchsim
             fieldtypearr(cnt) = cmdr.GetFieldType(cnt).ToString
 
         Next
+        cmdr.Close()
         inscl = Left(inscl, Len(inscl) - 1)
         num = 0
         ' Existing MAC entries are all removed before import, so the file replaces the table
