@@ -45,7 +45,7 @@ Partial Module modswitchsim
                 Dim numdig As Integer
                 portpri = functo_retportpriority(rootsw, desport(ind))
                 pip = CInt(CStr(portpri))
-                numdig = Len(pip)
+                numdig = Len(CStr(pip))
                 tstr = desport(ind) & Space(2) & "Desg    FWD   19    " & portpri & Space(10 - numdig) & "P2p"
                 buffer1 = buffer1 & vbCrLf & tstr & vbCrLf
             Next
@@ -114,7 +114,7 @@ Partial Module modswitchsim
             End If
             rd1.Close()
             numdigit = CInt(CStr(prio))
-            numdigit = Len(numdigit)
+            numdigit = Len(CStr(prio))
             ' Line breaks go only between rows, so the result has no leading break and is empty
             ' when there are no ports.
             If strval <> "" Then strval = strval & vbCrLf
@@ -144,7 +144,7 @@ Partial Module modswitchsim
             End If
             rd.Close()
             numd = CInt(CStr(prio))
-            numd = Len(numd)
+            numd = Len(CStr(prio))
             cmd = New OleDbCommand("select ports from tempstp where devname=? and ports=?", Connection)
             cmd.Parameters.AddWithValue("?", If(deviceused, ""))
             cmd.Parameters.AddWithValue("?", If(strports(i), ""))
@@ -188,7 +188,7 @@ Partial Module modswitchsim
             End If
             rd1.Close()
             nump = CInt(CStr(prio))
-            nump = Len(nump)
+            nump = Len(CStr(prio))
             ' Each row is preceded by a line break, so a non-empty result starts with one.
             ' Together with the caller's own break, this leaves a blank line before the root port
             ' rows.
@@ -289,6 +289,7 @@ Partial Module modswitchsim
         Else
             prio = 128
         End If
+        rd.Close()
         Return prio
     End Function
     ''' <summary>
@@ -342,6 +343,7 @@ Partial Module modswitchsim
             Else
                 hellotime = 2 : maxage = 20 : fwtime = 15 : prio = 32768
             End If
+            rd1.Close()
         End If
         rd.Close()
         tstr = tdevname & "#" & CStr(hellotime) & "#" & CStr(fwtime) & "#" & CStr(maxage) & "#" & CStr(prio)
@@ -401,6 +403,7 @@ Partial Module modswitchsim
                     rd2.Read()
                     vlanenable = CBool(rd2(0))
                 End If
+                rd2.Close()
                 If vlanenable = True Then tstr2 = tstr2 & vbCrLf & strtmp
             Loop
             rd1.Close()
@@ -453,16 +456,18 @@ Partial Module modswitchsim
             ' With stp_info empty, prio stays 0 and the count is 0. The result is then "#", which
             ' callers treat as no root switch.
             If mintotal <> 0 Then
-                ' On a priority tie, the name and MAC come from the row with the lowest mac_addr
-                ' in switch_macaddr, compared as text. This replaces the name read above.
+                ' On a priority tie, the name and MAC come from the tied switch with the lowest
+                ' mac_addr in switch_macaddr, compared as text. This replaces the name read above.
                 If mintotal > 1 Then
-                    cmd = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where mac_addr=(select min(mac_addr) from switch_macaddr)", Connection)
+                    cmd = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where dev_name in (select devname from stp_info where switch_priority=?) order by mac_addr", Connection)
+                    cmd.Parameters.AddWithValue("?", prio)
                     rd = cmd.ExecuteReader
                     If rd.HasRows Then
                         rd.Read()
                         strname = rd(0)
                         macaddr = rd(1)
                     End If
+                    rd.Close()
                 ElseIf mintotal = 1 Then
                     macaddr = find_macaddressof_switch(strname)
                 End If
@@ -578,6 +583,7 @@ Partial Module modswitchsim
                 If maxage = 0 Then maxage = 20
                 If fwtime = 0 Then fwtime = 15
             End If
+            rd1.Close()
         End If
         strmacaddr = mac_addr & "#" & prio & "#" & hellotime & "#" & fwtime & "#" & maxage
         Return strmacaddr
