@@ -97,6 +97,7 @@ Partial Module modswitchsim
                         rootforwardtime = 15
                     End If
                 End If
+                readrootinf.Close()
                 ' The root's timers come back as priority#hello#forward#maxage. Defaults are
                 ' applied only when a row exists, so a missing row gives "0#0#0#0".
                 tmpstatrootswitch = functofindrootswitchdetforpvst(rootswitchdet, spvlannum)
@@ -147,6 +148,7 @@ Partial Module modswitchsim
                 str_forwardtime = 15
             End If
         End If
+        readdet.Close()
         returnstring = switch_prior & "#" & str_hellotime & "#" & str_forwardtime & "#" & str_max_age
         functofindrootswitchdetforpvst = returnstring
 
@@ -180,8 +182,10 @@ Partial Module modswitchsim
             functofind_rootswitchforpvst = tmpsearchstrg
             readrootsw.Close()
         Else
-            tmpfurtherstrg = "select devnum,devname,switch_priority from pvst_info where switch_priority=(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ")"
+            readrootsw.Close()
+            tmpfurtherstrg = "select devnum,devname,switch_priority from pvst_info where switch_priority=(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ") and vlan_num=?"
             cmdrootsw = New OleDbCommand(tmpfurtherstrg, Connection)
+            cmdrootsw.Parameters.AddWithValue("?", vlnum)
             readrootsw = cmdrootsw.ExecuteReader
             If readrootsw.HasRows Then
                 readrootsw.Read()
@@ -203,7 +207,8 @@ Partial Module modswitchsim
             If tmpequal_priority <> 0 Then
                 If tmpequal_priority > 1 Then
                     'more than one device with equal switch_priorities so need to retrieve the names of the devices
-                    cmdrootsw = New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum, Connection)
+                    cmdrootsw = New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum & " and switch_priority=?", Connection)
+                    cmdrootsw.Parameters.AddWithValue("?", min_spvalue)
                     readrootsw = cmdrootsw.ExecuteReader
                     While readrootsw.Read()
                         ' The array always keeps one empty slot at the end: fill the last slot,
@@ -237,6 +242,7 @@ Partial Module modswitchsim
                                 readrootsw.Read()
                                 tmpmacaddarr(UBound(tmpmacaddarr)) = readrootsw(0)
                             End If
+                            readrootsw.Close()
                             ReDim Preserve tmpmacaddarr(UBound(tmpmacaddarr) + 1)
                         Next
                         readrootsw.Close()
