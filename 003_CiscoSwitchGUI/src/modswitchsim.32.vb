@@ -105,6 +105,7 @@ Partial Module modswitchsim
             ' A device with no stp_info row is treated as having the default priority 32768.
             findswitchpriority = 32768
         End If
+        tmp123.Close()
     End Function
 
     ''' <summary>
@@ -139,6 +140,7 @@ Partial Module modswitchsim
             tmp123.Read()
             tmppriority1 = tmp123(0)
         End If
+        tmp123.Close()
         ' The lower switch priority wins. On a tie, the lower bridge MAC address string wins, and
         ' equal MACs go to the second device. The winner's port is deleted before being
         ' reinserted, so it keeps exactly one tempstp row, marked designated.
@@ -338,10 +340,9 @@ Partial Module modswitchsim
         tmp123.Close()
         Dim smallpriority As Long
         smallpriority = tmppriority(0)
-        ' tmpsw ends True when the lowest value is the first entry, which always matches itself at
-        ' x = 0, or when it is seen again after being reached. In that case the link is chosen by
-        ' the lowest int_name instead of by port priority.
-        For x = 0 To UBound(tmppriority) - 1
+        ' tmpsw ends True when the lowest value is seen again after being reached. In that case
+        ' the link is chosen by the lowest int_name instead of by port priority.
+        For x = 1 To UBound(tmppriority) - 1
             ' StrComp compares the two Long values as text. Only the equality result is used here,
             ' so the text form does not change the outcome.
             If StrComp(smallpriority, tmppriority(x), CompareMethod.Text) = 0 Then
@@ -394,7 +395,7 @@ Partial Module modswitchsim
         tmp123.Close()
         Dim smallpriority As Long
         smallpriority = tmppriority(0)
-        For x = 0 To UBound(tmppriority) - 1
+        For x = 1 To UBound(tmppriority) - 1
             If StrComp(smallpriority, tmppriority(x), CompareMethod.Text) = 0 Then
                 smallpriority = tmppriority(x)
                 tmpsw = True
@@ -405,14 +406,15 @@ Partial Module modswitchsim
                 End If
             End If
         Next
+        ' The result keeps the order of checkfor_switchpriority: devname's port first.
         If tmpsw = True Then
             Dim tmpstrng As String
-            tmpstrng = functoret_switchinterface(devname, devname1, tmpdevind)
-            Return tmpstrng
+            tmpstrng = functoret_switchinterface(devname1, devname, tmpdevind)
+            Return Split(tmpstrng, "#")(1) & "#" & Split(tmpstrng, "#")(0)
         Else
             Dim tmpstrng As String
-            tmpstrng = functoret_switchinterface1(devname, devname1, tmpdevind, smallpriority)
-            Return tmpstrng
+            tmpstrng = functoret_switchinterface1(devname1, devname, tmpdevind, smallpriority)
+            Return Split(tmpstrng, "#")(1) & "#" & Split(tmpstrng, "#")(0)
         End If
     End Function
 
@@ -422,9 +424,12 @@ Partial Module modswitchsim
         Dim tmp1234 As OleDbDataReader
         tmpstrng = ""
         tmpstrng1 = ""
-        ' If several ports share the lowest priority, the first row returned is used. If none
-        ' match, an empty interface name is looked up and the result is "#".
-        tmpcmd = New OleDbCommand("select ports from stp_portinfo where devname=? and port_priority=" & smallpriority, Connection)
+        ' Only ports of devname that link to devname1 are considered, and a port with no
+        ' stp_portinfo row counts as priority 128. If several match, the first row returned is
+        ' used. If none match, an empty interface name is looked up and the result is "#".
+        tmpcmd = New OleDbCommand("select s.int_name from " & swiptbl & " as s where s.ref=" & tmpdevind & " and s.next_hop_devname=? and (exists (select * from stp_portinfo as p where p.devname=? and p.ports=s.int_name and p.port_priority=" & smallpriority & ") or (" & smallpriority & "=128 and not exists (select * from stp_portinfo as p where p.devname=? and p.ports=s.int_name)))", Connection)
+        addsqlparam(tmpcmd, devname1)
+        addsqlparam(tmpcmd, devname)
         addsqlparam(tmpcmd, devname)
         tmp1234 = tmpcmd.ExecuteReader()
         If tmp1234.HasRows Then
@@ -493,7 +498,6 @@ Partial Module modswitchsim
         End If
         ' Any earlier contents of buffer1 are discarded here.
         buffer1 = str1
-        buffer1 = buffer1 & vbCrLf & str1
         str1 = functoret_blkedandfwdport()
         buffer1 = buffer1 & vbCrLf & str1
         str1 = functoret_otherstpdet(spvlannum)
@@ -559,7 +563,7 @@ Partial Module modswitchsim
         Else
             totVlanonBr = BlockedPorts + FWDports
             tmpvlancount = tmpvlancount + 1
-            buffer1 = buffer1 & vbCrLf & str1
+            buffer1 = buffer1 & vbCrLf
             str1 = tmpvlancount & " VLANS" & "   " & BlockedPorts & Space(11 - Len(CStr(BlockedPorts))) & "0           0         " & FWDports & Space(13 - Len(CStr(FWDports))) & totVlanonBr
             buffer1 = buffer1 & vbCrLf & str1
         End If
