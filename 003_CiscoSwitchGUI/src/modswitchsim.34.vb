@@ -83,6 +83,7 @@ Partial Module modswitchsim
                     End If
                 End If
             End If
+            datareader.Close()
         ElseIf InStr(sdd, "IsdnBri") Then
             l2_routechecking1 = False
             If isdn = True Then
@@ -124,13 +125,14 @@ Partial Module modswitchsim
                 datareader.Read()
                 If sd <> datareader.Item(0) Then
                     str2 = datareader.Item(0)
+                    datareader.Close()
                     Exit For
                 End If
             End If
             datareader.Close()
         Next
         'Fetch the dev_name of next-next dev to compare dev_name of next(s)& next next same or not
-        next_dev = datareader.Item(0)
+        next_dev = str2
         'find the dev_name of nexthop dev i.r cpu of present hop to compare with 'sd' & 'next_dev'
         value = condtocheck_defaultgateway1(used_ip, sd, next_dev, str2, nexthop_dev)
         If value = True Then
