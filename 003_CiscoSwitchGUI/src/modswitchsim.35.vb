@@ -42,10 +42,10 @@ Partial Module modswitchsim
             dcmd = New OleDbCommand("SELECT [" & eidevtble & "].[dev_name], [" & EigrpIpTable & "].[ip], [" & EigrpIpTable & "].[next_hopip],[" & EigrpIpTable & "].[next_hop_devname],[" & EigrpIpTable & "].[next_hop_intname],[" & EigrpIpTable & "].[int_status],[" & EigrpIpTable &
       "].[mask] FROM " & eidevtble & " INNER JOIN " & EigrpIpTable & " ON [" & eidevtble & "].[dev_no]=[" & EigrpIpTable & "].[ref] where [" & eidevtble & "].[dev_name] = '" & nexthop_dev_sql & "' ", Connection)
             dr = dcmd.ExecuteReader
-            ' Reads the first row only to get the device name for the AS-number lookup.
+            ' Reads the first row; the next-hop and current device AS numbers are then looked up.
             dr.Read()
             nxt_dev_as_num = fetchasnum(nexthop_dev1)
-            current_dev_as_num = fetchasnum(dr(0))
+            current_dev_as_num = fetchasnum(current_dev)
         Else
             strsql = "SELECT [" & osdevtble & "].[dev_name], [" & osiptbl & "].[ip], [" & osiptbl & "].[next_hopip],[" & osiptbl & "].[next_hop_devname],[" & osiptbl & "].[next_hop_intname],[" & osiptbl & "].[int_status],[" & osiptbl &
             "].[int_area_num],[" & osiptbl & "].[int_area_type],[" & osiptbl & "].[con_to_backbone],[" & osiptbl & "].[mask],[" & osdevtble & "].[virtual_link] FROM " & osdevtble & " INNER JOIN " & osiptbl & " ON [" & osdevtble & "].[dev_no]=[" & osiptbl & "].[ref] where [" & osdevtble & "].[dev_name] = '" & nexthop_dev_sql & "'  "
@@ -120,6 +120,7 @@ Partial Module modswitchsim
                 local_dest_int_name = functoret_destipintname(DestinationIp)
 
                 If InStr(UCase(local_dest_int_name), "LOOPBACK") > 0 Then
+                    dr.Close()
                     calculatepath()
                     Exit Function
                 End If
@@ -132,6 +133,7 @@ Partial Module modswitchsim
             If ((dr(1) = DestinationIp And dest_nat = False And src_nat = False) Or (dest_nat = True And destnatcheck) Or (dr(1) = DestinationIp And out_glob_des = True)) And
                 dest_nat_for_backbone And l_empty And l2_route = True And (nexthop_ip1 <> dr(1) And next_int_same_area = True Or
                 nexthop_ip1 = dr(1) And nxt_int_area_num = int_area_num) And (in_check = True Or nexthop_ip1 = DestinationIp) And (in_check1 = True Or nexthop_ip1 = DestinationIp) And (incheckforname = True Or nexthop_ip1 = DestinationIp) And nxt_dev_as_num = current_dev_as_num Then
+                dr.Close()
                 calculatepath()
                 Exit Function
             End If
@@ -213,6 +215,7 @@ Partial Module modswitchsim
                 End If
             End If
         End While
+        dr.Close()
         condfor_l_check1 = guip_index
 
     End Function
@@ -320,8 +323,8 @@ Partial Module modswitchsim
     ''' Drops the entry at k and steps back. It trims path to before that address and tries the
     ''' default gateway when the device owning the address changed.
     ''' </summary>
-    Private Sub procto_elsecheckfor_l(ByVal ipaddress() As String, ByVal k As Integer, ByVal used_ip() As String, ByVal nexthop_dev1 As String, ByVal uip_index As Integer)
-        Dim asnum_current_ip As Integer
+    Private Sub procto_elsecheckfor_l(ByVal ipaddress() As String, ByRef k As Integer, ByVal used_ip() As String, ByVal nexthop_dev1 As String, ByVal uip_index As Integer)
+        Dim asnum_current_ip As String
         Dim dr As OleDbDataReader
         Dim dcmd As OleDbCommand
         Dim nxt_ip_dev, cur_ip_dev, another_ip_dev, del_asnum_dev1 As String
@@ -340,12 +343,13 @@ Partial Module modswitchsim
         Dim b As Integer
         For b = k To UBound(ipaddress)
             another_ip_dev = ipaddress(b)
-            dcmd = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_name], [" & swiptbl & "].[ip] FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swiptbl & "].[ip] = '" & CStr(asnum_current_ip) & "'", Connection)
+            dcmd = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_name], [" & swiptbl & "].[ip] FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swiptbl & "].[ip] = '" & CStr(another_ip_dev) & "'", Connection)
             dr = dcmd.ExecuteReader
             If dr.HasRows Then
                 dr.Read()
                 If nxt_ip_dev <> dr(0) Then
                     cur_ip_dev = dr(0)
+                    dr.Close()
                     Exit For
                 End If
             End If
@@ -362,7 +366,7 @@ Partial Module modswitchsim
             End If
         Next
 
-        dcmd = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_name], [" & swiptbl & "].[ip] FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swiptbl & "].[ip] = '" & CStr(asnum_current_ip) & "'", Connection)
+        dcmd = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_name], [" & swiptbl & "].[ip] FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swiptbl & "].[ip] = '" & CStr(ipaddress(k)) & "'", Connection)
         dr = dcmd.ExecuteReader
         If dr.HasRows Then
             dr.Read()
