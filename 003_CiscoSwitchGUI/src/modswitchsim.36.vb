@@ -130,6 +130,7 @@ Partial Module modswitchsim
                     If drcmdtmp4.Item(1) = DestinationIp And loopcheck = True And interface_up_exists = True And condition_forosp_dest = True Then
                         ping_success = True
                         calculatepath()
+                        drcmdtmp4.Close()
                         GoTo point_1
                     End If
                 End While
@@ -330,7 +331,7 @@ point_1:
                     Dim interface_up_exists As Boolean
 
                     If StrComp(b, "Unassigned", vbTextCompare) <> 0 Then
-                        interface_up_exists = interfaceup_check(ip_add1)
+                        interface_up_exists = interfaceup_check(b)
                     End If   'Ckeck the interface is up
 
                     ' current_dev is saved before def_dev1 is replaced by the gateway's owner, so
@@ -544,6 +545,7 @@ point_1:
                     End If
                 End If
             End If
+            drcmdtmp4.Close()
 
         ElseIf InStr(nexthop_intname, "IsdnBri") <> 0 Then
             isdn_condition_valid = False
