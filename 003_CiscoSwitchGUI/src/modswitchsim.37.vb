@@ -52,6 +52,7 @@ Partial Module modswitchsim
                     End If
                 End If
             End If
+            myreader.Close()
         ElseIf InStr(enc_type, "IsdnBri") Then
             ' An IsdnBri interface passes only when l2_isdn is set for it.
             l2_routechecking2 = False
@@ -63,7 +64,7 @@ Partial Module modswitchsim
 
     'This function finds the candidate interfaces or the default gateway for forwarding the packet
     'Handles the ospf to ospf forwarding by checking the areas
-    Private Function default_gateway(ByVal ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal uip_index1 As Integer, ByVal used_ip() As String, ByVal path() As String, ByVal def_dev1 As String, ByVal current_dev As String, ByVal k As Integer)
+    Private Function default_gateway(ByRef ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByRef uip_index1 As Integer, ByVal used_ip() As String, ByRef path() As String, ByVal def_dev1 As String, ByVal current_dev As String, ByRef k As Integer)
         Dim mycommand As OleDbCommand
         Dim myreader As OleDbDataReader
         Dim myreader1 As OleDbDataReader
@@ -167,6 +168,7 @@ Partial Module modswitchsim
                 If (myreader(1) = DestinationIp And is_active = True And check_same_area = True) Then
                     ping_success = True
                     calculatepath()
+                    myreader.Close()
                     Exit Function
                 End If
             End While
@@ -221,9 +223,7 @@ Partial Module modswitchsim
                 End If
 
             End While
-
-            'Getting default gateway address
-            isdefountd = condfor_defgatewayaddress(def_dev1, used_ip, current_dev_int1, current_dev, prev_dev)
+            myreader.Close()
 
             If i > 0 Then
                 'cand= candidate 
@@ -283,10 +283,11 @@ Partial Module modswitchsim
                 'Since arrays index value starts from zero 
                 k = cand - 1
                 Exit While
-            ElseIf isdefountd = True Then
+            ElseIf condfor_defgatewayaddress(def_dev1, used_ip, current_dev_int1, current_dev, prev_dev) Then 'Getting default gateway address
 
                 'Setting the values for the updation of variables
                 prev_dev = current_dev
+                ipadd = defgateip_add
                 ip_add1 = ipadd
 
             Else 'Else condition is used when no route is determined
@@ -301,7 +302,7 @@ Partial Module modswitchsim
     End Function
 
     'This function is for getting default gateway address
-    Private Function condfor_defgatewayaddress(ByVal def_dev1 As String, ByVal used_ip() As String, ByVal current_dev_int1() As String, ByVal current_dev As String, ByVal def_dev_prev As String) As Boolean
+    Private Function condfor_defgatewayaddress(ByRef def_dev1 As String, ByVal used_ip() As String, ByVal current_dev_int1() As String, ByRef current_dev As String, ByVal def_dev_prev As String) As Boolean
         Dim mycommand As OleDbCommand 'Object for getting the sql statements
         Dim myreader As OleDbDataReader 'Object used to read the value from tables
         Dim myadapter As OleDbDataAdapter
@@ -356,7 +357,10 @@ Partial Module modswitchsim
 
                     ' current_dev becomes the device being left, and def_dev1 is replaced by the
                     ' device that owns the gateway address. If no interface has that address,
-                    ' def_dev1 keeps its old name.
+                    ' def_dev1 keeps its old name. When the gateway is rejected, both keep their
+                    ' old values.
+                    Dim prior_def_dev As String = def_dev1
+                    Dim prior_cur_dev As String = current_dev
                     current_dev = def_dev1
                     mycommand = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_name], [" & swiptbl & "].[ip] FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swiptbl & "].[ip] = ? ", Connection)
                     mycommand.Parameters.AddWithValue("?", If(defgateip_add, ""))
@@ -385,6 +389,9 @@ Partial Module modswitchsim
                     ' device are rejected as well.
                     If StrComp(defgateip_add, "Unassigned", CompareMethod.Text) <> 0 And defgateip_add <> "<>" And ips_rans <> True And def_dev1 <> def_dev_prev And ips_rancurent <> True And ips_rangatewayip <> True And isactive = True And defgateip_add <> ip_current And defgateip_add <> ip_prev And nextipadd = True Then
                         condfor_defgatewayaddress = True
+                    Else
+                        def_dev1 = prior_def_dev
+                        current_dev = prior_cur_dev
                     End If
                     Exit For
                 End If
@@ -430,6 +437,7 @@ Partial Module modswitchsim
             ' stnxthopip and sta_dev are module-level and stay set after this call, whatever the
             ' result.
             stnxthopip = myreader(2)
+            myreader.Close()
 
             For i = 0 To UBound(used_ip) Step 1
                 If stnxthopip = used_ip(i) Then
@@ -489,6 +497,8 @@ Partial Module modswitchsim
             If (StrComp(stnxthopip, "UA", CompareMethod.Text)) <> 0 And ips_ran <> True And def_dev <> current_dev And ips_rancurrent <> True And ips_rangatewayip <> True And isactive = True And nextipadd = True And samesubnet = True Then
                 condtocheck_staticrouting = True
             End If
+        Else
+            myreader.Close()
         End If
 
     End Function
