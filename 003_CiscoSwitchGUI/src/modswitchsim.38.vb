@@ -23,9 +23,9 @@ Partial Module modswitchsim
         ' leaves the row loop.
         For Each dcr In tmpdt.Rows
             For Each dc In tmpdt.Columns
-                ' The gateway address is kept in the column named after the next-hop device. For
-                ' other columns defgateip_add keeps its previous value, so the checks below repeat
-                ' on that value.
+                ' The gateway address is kept in the column named after the next-hop device. Other
+                ' columns are skipped.
+                If dc.ColumnName <> nexthop_dev Then Continue For
                 If dc.ColumnName = nexthop_dev Then
 
                     defgateip_add = dcr(dc)
@@ -489,7 +489,8 @@ Partial Module modswitchsim
         dr = cmdtopass.ExecuteReader
 
         While dr.Read
-            Dim chkipstatus1 As Boolean
+            Dim chkipstatus1 As Boolean = False
+            dectointsts = False
             ' "NA" is excluded here as well as "" and "UA", because the neighbour query returns
             ' next_hopip values, which can hold that marker.
             If dr.Item(1) <> "" And dr.Item(1) <> "UA" And dr.Item(1) <> "NA" Then
@@ -546,6 +547,7 @@ Partial Module modswitchsim
                 ' UCase makes this a case-insensitive substring test, so "Loopback0" and
                 ' "LOOPBACK1" both match.
                 If InStr(UCase(tmp1), "LOOPBACK") > 0 Then
+                    dr.Close()
                     calculatepath()
                     fetch_otherips = True
                     Exit Function
@@ -563,6 +565,7 @@ Partial Module modswitchsim
                         And dectosearchotherip = True And in_check = True _
                         And in_check1 = True And incheckforname = True _
                         And nxtdevasnum1 = nxtdevasnum Then
+                dr.Close()
                 calculatepath()
                 fetch_otherips = True
                 Exit Function
