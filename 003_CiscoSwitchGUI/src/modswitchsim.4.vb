@@ -15,6 +15,7 @@ Partial Module modswitchsim
         Dim syntaxtblecon As New OleDbCommand("select * from tblevalsyntax", Connection)
         Dim syntax_get As OleDbDataReader = syntaxtblecon.ExecuteReader
         Dim boolstat As Boolean
+        Try
         While syntax_get.Read
             If syntax_get.Item(1) = value Then
                 Select Case value
@@ -290,6 +291,9 @@ Partial Module modswitchsim
         End While
         syntax_get.Close()
         Return status
+        Finally
+            syntax_get.Close()
+        End Try
     End Function
     ''' <summary>
     ''' Accepts "dot1q" or "802.1Q" in any case and records the accepted spelling in routvalues.
@@ -326,6 +330,9 @@ Partial Module modswitchsim
                                 b = False
                                 Exit For
                             End If
+                        Else
+                            b = False
+                            Exit For
                         End If
                     Next
                 End If
@@ -457,6 +464,7 @@ Partial Module modswitchsim
             devno_read.Read()
             devno = devno_read(0)
         Else
+            devno_read.Close()
             deviceint = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             deviceint.Parameters.AddWithValue("?", If(deviceused, ""))
             devno_read = deviceint.ExecuteReader
@@ -585,10 +593,10 @@ Partial Module modswitchsim
                 intcommand.Parameters.AddWithValue("?", If(deviceused, ""))
                 reader = intcommand.ExecuteReader
                 While reader.Read
-                    ' Both sides of And are evaluated, so the subinterface range test (1 through
-                    ' 429497293) runs for every row read. A non-numeric subinterface part makes
-                    ' the string-to-number conversion throw.
-                    If StrComp(reader.Item(1), interface_type, CompareMethod.Text) = 0 And (portandsubint(1) >= 1 And portandsubint(1) <= 429497293) Then
+                    ' The subinterface part must be all digits before the range test (1 through
+                    ' 429497293) runs. An empty or non-numeric subinterface part is rejected
+                    ' without any string-to-number conversion.
+                    If condtocheck_numeric(portandsubint(1)) AndAlso (StrComp(reader.Item(1), interface_type, CompareMethod.Text) = 0 And (portandsubint(1) >= 1 And portandsubint(1) <= 429497293)) Then
                         validate_portsubint = True
                         int_num = portandsubint(0)
                         subint_num = portandsubint(1)
