@@ -251,13 +251,12 @@ Partial Module modswitchsim
         Dim tst_prot As Boolean
         Dim dr As OleDbDataReader
         Dim cmd As OleDbCommand
-        ' There is no HasRows check, so ipadd must have a row in rout_tabl or dr.Item(0) throws.
+        ' An ipadd with no row in rout_tabl gives False.
         ' rout_tabl is set only when the protocol came from one of the interface tables.
         cmd = New OleDbCommand("SELECT nw_protocol from " + rout_tabl + " where ip = ? ", Connection)
         cmd.Parameters.AddWithValue("@ip", If(ipadd, ""))
         dr = cmd.ExecuteReader
-        dr.Read()
-        If dr.Item(0) = prot Then
+        If dr.Read() AndAlso dr.Item(0) = prot Then
             tst_prot = True
         End If
         dr.Close()
@@ -397,9 +396,9 @@ Partial Module modswitchsim
                             Next
                             out_loc_mskarr = destin_mask
                             pat_dev_ip_split = Split(dev_src_nwadprot, ".")
-                            pat_dev_ip_split_or = pat_dev_ip_split(0)
+                            pat_dev_ip_split_or = Format(CInt(pat_dev_ip_split(0)), "000")
                             For i As Integer = 1 To 3
-                                pat_dev_ip_split_or = pat_dev_ip_split_or & pat_dev_ip_split(i)
+                                pat_dev_ip_split_or = pat_dev_ip_split_or & Format(CInt(pat_dev_ip_split(i)), "000")
                             Next
                             brk_cond = True
                             ' The first pass tests out_loc_mskarr as given, and later passes step
@@ -408,8 +407,11 @@ Partial Module modswitchsim
                                 If brk_cond = False Then
                                     itr_addfir_octet = Split(out_loc_mskarr, ".")
                                     If itr_addfir_octet(3) + 1 > 255 Then
+                                        itr_addfir_octet(3) = 0
                                         If itr_addfir_octet(2) + 1 > 255 Then
+                                            itr_addfir_octet(2) = 0
                                             If itr_addfir_octet(1) + 1 > 255 Then
+                                                itr_addfir_octet(1) = 0
                                                 itr_addfir_octet(0) = itr_addfir_octet(0) + 1
                                             Else
                                                 itr_addfir_octet(1) = itr_addfir_octet(1) + 1
@@ -420,12 +422,12 @@ Partial Module modswitchsim
                                     Else
                                         itr_addfir_octet(3) = itr_addfir_octet(3) + 1
                                     End If
-                                    itr_add_cal = itr_addfir_octet(0)
+                                    itr_add_cal = Format(CInt(itr_addfir_octet(0)), "000")
                                     For i As Integer = 1 To 3
-                                        itr_add_cal = itr_add_cal & itr_addfir_octet(i)
+                                        itr_add_cal = itr_add_cal & Format(CInt(itr_addfir_octet(i)), "000")
                                     Next
-                                    ' Both sides are Strings, so this compares text character by
-                                    ' character, not numeric value.
+                                    ' Both sides are Strings of three-digit octets, so the text
+                                    ' comparison follows numeric order.
                                     If itr_add_cal > pat_dev_ip_split_or Then
                                         Exit Do
                                     End If
@@ -453,6 +455,7 @@ Partial Module modswitchsim
                                 ElseIf (dr1.Item(2) = toret_type And toret_type <> "d") Then
                                     toret_ipadd(UBound(toret_ipadd)) = natdev_outint_nw
                                     ReDim Preserve toret_ipadd(UBound(toret_ipadd) + 1)
+                                    Exit Do
                                 End If
                             Loop
                         End While
