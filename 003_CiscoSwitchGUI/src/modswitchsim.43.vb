@@ -390,6 +390,7 @@ Partial Module modswitchsim
                 expfilepath = Mid(expfilepath, a)
                 expfilepath = "\" & expfilepath
             End If
+            b = InStr(expfilepath, "def_switchsim", CompareMethod.Binary)
             If b > 0 Then
                 expfilepath = Mid(expfilepath, b)
                 expfilepath = "\" & expfilepath
@@ -426,6 +427,7 @@ Partial Module modswitchsim
         ' Unlike the other loaders, this one uses LineInput without Trim. Headers and values here
         ' must not carry surrounding spaces.
         FileOpen(filenum, fname, OpenMode.Input)
+        Try
         While Not (EOF(filenum))
             strbuf = LineInput(filenum)
             If strbuf = "STP-Switchmac" Then
@@ -474,9 +476,11 @@ Partial Module modswitchsim
                 fieldnum = fieldnum + 1
             End If
         End While
+        Finally
         ' The reader stays open while the rows are inserted.
-        rd.Close()
+        If rd IsNot Nothing Then rd.Close()
         FileClose(filenum)
+        End Try
     End Sub
     Private Sub intdev_fromfile(ByVal fname As String)
         Dim ip As String
@@ -504,6 +508,7 @@ Partial Module modswitchsim
         If IO.File.Exists(fname) = True Then
             Dim f As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim strm As New StreamReader(f)
+            Try
 
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
@@ -553,7 +558,9 @@ Partial Module modswitchsim
                     fieldnum = fieldnum + 1
                 End If
             End While
+            Finally
             strm.Close()
+            End Try
         End If
     End Sub
     Private Sub intdet_fromfile(ByVal fname As String)
@@ -739,12 +746,11 @@ Partial Module modswitchsim
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
                 strbuf = Trim(strbuf)
-                ' Lines between "<port security>" and "framemap" are skipped here, and only the
-                ' line left in strbuf is handled below.
-                If strbuf = "framemap" Then
+                ' Each line between "<port security>" and "framemap" or "intdevice" is handled
+                ' below as a field value or an EOR marker.
+                If strbuf = "framemap" Or strbuf = "intdevice" Then
                     Exit While
                 End If
-            End While
 
             fieldcnt = InStr(strbuf, "EOR", CompareMethod.Binary)
 
@@ -773,9 +779,9 @@ Partial Module modswitchsim
                 End If
 
             End If
+            End While
             rd.Close()
             strm.Close()
-        End If
 
         ' Removes the working row and the temporary column, so port_security keeps its schema
         ' across loads.
@@ -784,6 +790,7 @@ Partial Module modswitchsim
 
         cmd = New OleDbCommand("ALTER TABLE port_security DROP COLUMN rec_index", Connection)
         cmd.ExecuteNonQuery()
+        End If
     End Sub
     Private Sub vlanadd_fromfile(ByVal fname As String)
         Dim strbuf As String = ""
