@@ -365,6 +365,7 @@ Partial Module modswitchsim
                 rec.Read()
                 CommandWords(0) = rec(3)
                 tblind(0) = rec(0)
+                rec.Close()
                 If plevel >= 0 Then check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), plevel)
 
                 Exit Sub
@@ -383,7 +384,9 @@ Partial Module modswitchsim
             tblind(0) = rec(0)
             ' Column 13 marks a first word that takes further words. Without it the lookup stops
             ' at level 0.
-            If rec(13) = True And plevel >= 0 Then check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), plevel)
+            tredirect = rec(13)
+            rec.Close()
+            If tredirect = True And plevel >= 0 Then check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), plevel)
         End If
         rval = 0
     End Sub
