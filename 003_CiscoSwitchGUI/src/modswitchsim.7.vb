@@ -15,10 +15,10 @@ Partial Module modswitchsim
         ' Matches entries whose command starts with "<". These are tried only when the typed word
         ' is not the prefix of any keyword.
         Dim wildcard As String = "<%"
+        Dim secondleveltyped As String = cmdtyped
         ' Doubling single quotes keeps a typed quote inside the SQL string literal.
         cmdtyped = Replace(cmdtyped, "'", "''")
         Dim syntaxtblstr As String
-        Dim secondleveltyped As String = cmdtyped
         Dim cmdtypedtodb As Object = secondleveltyped
         ' The trailing % makes the typed word a prefix, so "sh" becomes "sh%" and matches "show".
         cmdtyped = cmdtyped + "%"
