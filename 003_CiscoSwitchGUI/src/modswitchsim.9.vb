@@ -461,7 +461,7 @@ Partial Module modswitchsim
 
         int_sql_reader.Close()
 
-        If cnt_in_subnet = 1 Or get_ip = True Or chk_ifip = True Then  'device being caonfigured already has this ip
+        If cnt_in_subnet >= 1 Or get_ip = True Or chk_ifip = True Then  'device being caonfigured already has this ip
             Return True
         Else
             Return False
