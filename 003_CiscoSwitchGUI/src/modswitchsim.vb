@@ -149,6 +149,7 @@ Partial Module modswitchsim
             Connection = New OleDbConnection("provider=microsoft.jet.oledb.4.0;Data Source=" & gstrpath & "\switch_simulator_db.mdb;Persist Security Info=True;Jet OLEDB:Database Password=<database-password>")
             Connection.Open()
         Catch Ex As Exception
+            MsgBox("Not able to open the database: " & Ex.Message, MsgBoxStyle.Critical, "Database Error")
 
         End Try
 
@@ -629,6 +630,7 @@ Partial Module modswitchsim
                 msk = rech.Item(4)
             End If
             routdev = rech.Item(0)
+            rech.Close()
             devno = find_devind_fornexthopdev(routdev)
             ' A type 1 next-hop device with a real name goes to insert_etheriplist_table. "UA",
             ' "NA" and all other devices go to the other routine.
@@ -681,7 +683,7 @@ Partial Module modswitchsim
         Loop
         hdr_rec.Close()
         ' With no master address or mask, nothing is inserted.
-        If master_ip <> "UA" And master_mask <> "UA" Then
+        If master_ip <> "UA" And master_ip <> "NA" And master_ip <> "Unassigned" And master_mask <> "UA" And master_mask <> "NA" And master_mask <> "Unassigned" Then
             idsplit = Split(master_ip, ".")
             msksplit = Split(master_mask, ".")
             id = idsplit(0) And msksplit(0)
