@@ -21,6 +21,7 @@ Public Class NetworkDiagramForm
     'whenever the form gets closed through the close button or gets closed through the alt+f4 
     ' the gblnnetdgmclose is set to true or false
     Private Sub NetworkDiagramForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+        saveform_settingstoregistry()
         ' Neither flag set means Alt+F4 or the title-bar close, which counts as closing without a
         ' selection. Both flags True is never set by this class and would leave gblnnetdgmclose
         ' unchanged.
@@ -961,6 +962,7 @@ Public Class NetworkDiagramForm
 
             ' This drops the trailing comma: "CtlType,CtlLeft," becomes "CtlType,CtlLeft".
             strfield = Strings.Left(strfield, Len(strfield) - 1)
+            myreader1.Close()
 
             intcnt = 0
             Dim mycmddel = New Data.OleDb.OleDbCommand("delete * from netdgm_devcoord", Connection)
@@ -1137,6 +1139,15 @@ Public Class NetworkDiagramForm
         myreader3.Close()
     End Sub
 
+    Private handcursor As Cursor
+    Private Function gethandcursor() As Cursor
+        If handcursor Is Nothing Then
+            Dim ms As New System.IO.MemoryStream(My.Resources.Hand)
+            handcursor = New Cursor(ms)
+        End If
+        Return handcursor
+    End Function
+
     Private Sub DiagramPictureBox_MouseMove(sender As Object, e As MouseEventArgs) Handles DiagramPictureBox.MouseMove
         Dim clickx, clicky As Single
         Dim myreader3 As Data.OleDb.OleDbDataReader
@@ -1156,8 +1167,7 @@ Public Class NetworkDiagramForm
             If clickx >= leftvalue And clickx <= leftvalue + widthval And clicky >= topvalue And clicky <= topvalue + heightval Then
 
 
-                Dim ms As New System.IO.MemoryStream(My.Resources.Hand)
-                DiagramPictureBox.Cursor = New Cursor(ms)
+                DiagramPictureBox.Cursor = gethandcursor()
                 Exit While
             Else
 
