@@ -33,6 +33,7 @@ Partial Module modswitchsim
                             routvalues(rval) = cmndvalue
                             rval = rval + 1
                         End If
+                        dr.Close()
                         Return result
                     Case "<VLAN_NUM>"
                         result = False
@@ -56,6 +57,7 @@ Partial Module modswitchsim
                         ' result stays False unless a later row with the same token passes.
                         If condfor_vlanid("vlanid", cmndvalue) = True Then
                             result = True
+                            dr.Close()
                             Return result
                         End If
 
@@ -64,6 +66,7 @@ Partial Module modswitchsim
                         ' On failure this also falls through to the next row with result False.
                         If condfor_vlanrangechecking(cmndvalue) = True Then
                             result = True
+                            dr.Close()
                             Return result
                         End If
 
@@ -73,6 +76,7 @@ Partial Module modswitchsim
                             result = True
                         Else
                             result = False
+                            dr.Close()
                             Return result
                         End If
                         dr.Close()
@@ -86,11 +90,13 @@ Partial Module modswitchsim
                             Return result
                         Else
                             result = False
+                            dr.Close()
                             Return result
                         End If
 
                     Case "<SLOT_NUMBER>/<PORT_NUMBER>"
                         result = False
+                        dr.Close()
                         If slotnumportnumchecking(cmndvalue) = True Then
                             result = True
                         Else
@@ -155,6 +161,7 @@ Partial Module modswitchsim
                         Return result
 
                     Case "<LINE>"
+                        dr.Close()
                         If condfor_LINEcommand(cmndvalue) = True Then
                             result = True
                         Else
@@ -366,10 +373,8 @@ Partial Module modswitchsim
             ' An input such as "5-" or "-5" skips the checks and returns the default False.
             If scmdval(0) <> "" And scmdval(1) <> "" Then
 
-                ' The parts are not checked as digits first. CInt raises an exception on text such
-                ' as "a-5".
-                vlan_id1 = CInt(scmdval(0))
-                vlan_id2 = CInt(scmdval(1))
+                ' The parts are converted with TryParse. Text such as "a-5" returns False.
+                If Not Integer.TryParse(scmdval(0), vlan_id1) OrElse Not Integer.TryParse(scmdval(1), vlan_id2) Then Return False
 
                 ' "10-20" is accepted. "20-10" and "10-10" are rejected because the second id must
                 ' be larger than the first.
@@ -431,6 +436,8 @@ Partial Module modswitchsim
                         result = False
                         Exit For
                     End If
+                Else
+                    Exit For
                 End If
             Next
         End If
@@ -566,6 +573,7 @@ Partial Module modswitchsim
             devno = dr.Item(0)
         Else
             ' This is the fallback lookup when the first table has no row for the device.
+            dr.Close()
             Dim command As New OleDbCommand("select * from device where Device_Name = ?", Connection)
             command.Parameters.AddWithValue("?", If(deviceused, ""))
             dr = command.ExecuteReader
