@@ -302,7 +302,7 @@ Partial Module modswitchsim
             ' ip, dial and dialer may also be prefixes of longer commands. For these words an
             ' exact match is used instead of reporting ambiguity.
             If cmdtemp = "ip" Or cmdtemp = "dial" Or cmdtemp = "dialer" Then
-                Dim cmd_com As New OleDbCommand("SELECT * From tblsublabcmds WHERE command = '" & cmdtemp & "' and commandprompt = '" & Trim(prompt) & "' And ref = " & dev_used_ind, Connection)
+                Dim cmd_com As New OleDbCommand("SELECT * From tblsublabcmds WHERE command = '" & cmdtemp & "' and commandprompt = '" & If(strdocmd = "do" And prompt <> "#" And prompt <> ">", docmdpmt, Trim(prompt)) & "' And ref = " & dev_used_ind, Connection)
                 drcmd = cmd_com.ExecuteReader
 
                 If drcmd.HasRows Then
@@ -318,6 +318,8 @@ Partial Module modswitchsim
                     checkthecommand_inseclevel(cmdtypedsplit(1), tblind(0), promotemp, strdocmd, docmdpmt)
                     Exit Sub
                 End If
+                drcmd.Close()
+                incompcmd = False : CommandFound = True : AmbiguousCommand = True : cmdstatus = True
             Else
                 ' Two or more prefix matches mean the input is ambiguous; CommandFound is still
                 ' set so the caller reports ambiguity rather than an unknown command.
@@ -493,6 +495,11 @@ Partial Module modswitchsim
             checkthecondwhen_iiszero_forthirdlevel("SELECT * From tblsublabcmds2 WHERE tblsublabcmds2.command like '" & dev_indstr & "' and ref in (SELECT tblsublabcmds1.tbl_index  From tblsublabcmds1 WHERE tblsublabcmds1.tbl_index like '" & tblind(1) & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like '" & tblind(0) & "' and tblsublabcmds.ref = " & dev_used_ind & " )) order by tblsublabcmds2.command ", prompttemp)
             'End of the condition if records not found.
         ElseIf cmd_comm_level4 >= 2 And Trim(cmdtemp) = "vlan" Then
+            incompcmd = False
+            CommandWords(2) = "vlan"
+            CommandFound = True
+            cmdstatus = True
+        ElseIf cmd_comm_level4 >= 2 And Not Trim(cmdtemp) = "vlan" Then
             incompcmd = False
             CommandFound = True
             cmdstatus = True
