@@ -30,6 +30,7 @@ Partial Module modswitchsim
             sdatrdr.Read()
             sdevno = sdatrdr.Item(0)
         Else
+            sdatrdr.Close()
             Dim com4 As OleDb.OleDbCommand = New OleDb.OleDbCommand("select * from device where Device_Name = ?", Connection)
             com4.Parameters.AddWithValue("?", If(deviceused, ""))
             sdatrdr = com4.ExecuteReader()
@@ -436,9 +437,11 @@ Partial Module modswitchsim
             Dim com4 As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT * from " & swiptbl & " where int_name = ? and ref = " & dev_no & "   ", Connection)
             com4.Parameters.AddWithValue("?", If(interface_type, ""))
             dr = com4.ExecuteReader()
-            dr.Read()
-            next_hop_devname = dr.Item(5)
-            next_hop_intname = dr.Item(6)
+            If dr.Read() Then
+                next_hop_devname = dr.Item(5)
+                next_hop_intname = dr.Item(6)
+            End If
+            dr.Close()
             Dim com5 As OleDb.OleDbCommand = New OleDb.OleDbCommand("INSERT into " & swiptbl & " (nwnum,int_name,next_hop_devname,next_hop_intname,int_status,ref) values('UA',?,?,?,Yes, " & dev_no & ")  ", Connection)
             com5.Parameters.AddWithValue("?", subintvar)
             com5.Parameters.AddWithValue("?", If(next_hop_devname, ""))
@@ -494,6 +497,7 @@ Partial Module modswitchsim
                 Exit Do
             End If
         Loop
+        dr.Close()
 
         ' True means the caller must refuse the subinterface; either condition is enough.
         If flag = True Or flag1 = True Then
