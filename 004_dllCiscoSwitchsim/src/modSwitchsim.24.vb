@@ -453,7 +453,7 @@ dis1:
                             "VTP Traps Generation" & Space(12) & ": Disabled" & vbNewLine & _
                             "MD5 digest" & Space(22) & ": <removed>" & vbNewLine & _
                             "Configuration last modified by 0.0.0.0 at " &
-                             Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("hh:mm:ss") & vbNewLine
+                             Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("HH:mm:ss") & vbNewLine
 
 
     End Sub
