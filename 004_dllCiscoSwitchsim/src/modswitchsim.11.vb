@@ -80,14 +80,17 @@ Partial Module modswitchsim
                 comifupdate.ExecuteNonQuery()
 
                 Dim comdevinfo3 As OleDbCommand
-                qstrdevcom = "select int_name,ref from IPV6_OSPF_Info where int_name<>'UA'"
+                qstrdevcom = "select int_name,ref from IPV6_OSPF_Info where int_name<>'UA' and ref=" + CStr(refdevname)
                 comdevinfo3 = New OleDbCommand(qstrdevcom, Connection)
                 drdevinfo = comdevinfo3.ExecuteReader()
                 If drdevinfo.HasRows Then
                     drdevinfo.Read()
-                    Dim comifupdate2 As OleDbCommand = New OleDbCommand("update IPV6_OSPF_Info set router_id='" & readstr(1) & "' where int_name='" _
-                               & drdevinfo.Item(0) & "' and ref=" & drdevinfo.Item(1))
+                    Dim comifupdate2 As OleDbCommand = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & drdevinfo.Item(1), Connection)
+                    addparam_text(comifupdate2, readstr(1))
+                    addparam_text(comifupdate2, drdevinfo.Item(0))
+                    comifupdate2.ExecuteNonQuery()
                 End If
+                drdevinfo.Close()
 
             ElseIf readstr(0) = "no" And readstr(1) = "shutdown" Then
                 ' Sets shut_down on every row of the device.
@@ -155,6 +158,9 @@ Partial Module modswitchsim
         readipadd = False
         While ipdr.Read
             readvarable_value = ipdr(0)
+            For i As Integer = 0 To ipdr.FieldCount - 1
+                If Not IsDBNull(ipdr(i)) AndAlso CStr(ipdr(i)) = ip_address Then readipadd = True
+            Next
         End While
 
         ipdr.Close()
@@ -183,7 +189,7 @@ Partial Module modswitchsim
 
         End While
         ipdr.Close()
-        If intcount = 1 Or ipexists = True Or readipadd = True Then
+        If intcount >= 1 Or ipexists = True Or readipadd = True Then
             check_subint_iprepeat = True
         Else
             check_subint_iprepeat = False
@@ -243,7 +249,8 @@ Partial Module modswitchsim
                 insertcommand.ExecuteNonQuery()
             Else
                 Dim updatecommand As OleDbCommand
-                updatecommand = New OleDbCommand("update port_security set port=?,port_security=True where ref=" + CStr(intdevnum), Connection)
+                updatecommand = New OleDbCommand("update port_security set port=?,port_security=True where ref=" + CStr(intdevnum) & " and port=?", Connection)
+                addparam_text(updatecommand, ifaceport)
                 addparam_text(updatecommand, ifaceport)
                 updatecommand.ExecuteNonQuery()
 
@@ -259,13 +266,15 @@ Partial Module modswitchsim
                 insertcommand.ExecuteNonQuery()
             Else
                 Dim updatecommand As OleDbCommand
-                updatecommand = New OleDbCommand("update port_security set port=?,violation_mode=? where ref=" + CStr(intdevnum), Connection)
+                updatecommand = New OleDbCommand("update port_security set port=?,violation_mode=? where ref=" + CStr(intdevnum) & " and port=?", Connection)
                 addparam_text(updatecommand, ifaceport)
                 addparam_text(updatecommand, readstr(3))
+                addparam_text(updatecommand, ifaceport)
                 updatecommand.ExecuteNonQuery()
 
             End If
-        ElseIf readstr(0) = "switchport" And readstr(1) = "port-security" And readstr(2) = "mac-address" And UBound(readstr) = 3 Then
+        ElseIf readstr(0) = "switchport" And readstr(1) = "port-security" And readstr(2) = "mac-address" And UBound(readstr) = 3 _
+            AndAlso readstr(3) <> "sticky" Then
             If check_portsecuritydetails_exists(intdevnum) = False Then
                 Dim insertcommand As OleDbCommand
                 insertcommand = New OleDbCommand("INSERT INTO port_security (port,mac_addr,ref) VALUES (?,?," _
@@ -275,9 +284,10 @@ Partial Module modswitchsim
                 insertcommand.ExecuteNonQuery()
             Else
                 Dim updatecommand As OleDbCommand
-                updatecommand = New OleDbCommand("update port_security set port=?,mac_addr=? where ref=" + CStr(intdevnum), Connection)
+                updatecommand = New OleDbCommand("update port_security set port=?,mac_addr=? where ref=" + CStr(intdevnum) & " and port=?", Connection)
                 addparam_text(updatecommand, ifaceport)
                 addparam_text(updatecommand, readstr(3))
+                addparam_text(updatecommand, ifaceport)
                 updatecommand.ExecuteNonQuery()
 
 
@@ -294,9 +304,10 @@ Partial Module modswitchsim
                 insertcommand.ExecuteNonQuery()
             Else
                 Dim updatecommand As OleDbCommand
-                updatecommand = New OleDbCommand("update port_security set port=?,max_macaddr=? where ref=" + CStr(intdevnum), Connection)
+                updatecommand = New OleDbCommand("update port_security set port=?,max_macaddr=? where ref=" + CStr(intdevnum) & " and port=?", Connection)
                 addparam_text(updatecommand, ifaceport)
                 addparam_text(updatecommand, readstr(3))
+                addparam_text(updatecommand, ifaceport)
                 updatecommand.ExecuteNonQuery()
 
             End If
@@ -311,9 +322,10 @@ Partial Module modswitchsim
                 insertcommand.ExecuteNonQuery()
             Else
                 Dim updatecommand As OleDbCommand
-                updatecommand = New OleDbCommand("update port_security set port=?,sticky_macaddr=? where ref=" + CStr(intdevnum), Connection)
+                updatecommand = New OleDbCommand("update port_security set port=?,sticky_macaddr=? where ref=" + CStr(intdevnum) & " and port=?", Connection)
                 addparam_text(updatecommand, ifaceport)
                 addparam_text(updatecommand, readstr(4))
+                addparam_text(updatecommand, ifaceport)
                 updatecommand.ExecuteNonQuery()
 
             End If
@@ -329,9 +341,10 @@ Partial Module modswitchsim
                 insertcommand.ExecuteNonQuery()
             Else
                 Dim updatecommand As OleDbCommand
-                updatecommand = New OleDbCommand("update port_security set port=?,aging_time =? where ref=" + CStr(intdevnum), Connection)
+                updatecommand = New OleDbCommand("update port_security set port=?,aging_time =? where ref=" + CStr(intdevnum) & " and port=?", Connection)
                 addparam_text(updatecommand, ifaceport)
                 addparam_text(updatecommand, readstr(4))
+                addparam_text(updatecommand, ifaceport)
                 updatecommand.ExecuteNonQuery()
 
             End If
@@ -547,7 +560,9 @@ Partial Module modswitchsim
                     i_ipadd = "Not Set"
                     i_maskadd = "Not Set"
                 End If
+                drvble.Close()
 
+                vblecom = ""
                 lineconp = fetchlineconsolpass()
                 auxp = fetchauxpass()
                 vtyp = fetchvtypass()
@@ -569,12 +584,14 @@ Partial Module modswitchsim
                     vblecom = vblecom + vbNewLine + "line vty 0 4"
                 End If
 
-                intconfig = intconfig + vbNewLine + "hostname " + device + vbNewLine + "interface " + interface_type + vbNewLine + "ip address " + intipadd + vbNewLine + "mask address " + intmaskadd + vbNewLine + "ipv6 address " + i_ipadd + vbNewLine + "ipv6 mask address " + _
+                intconfig = vbNewLine + "hostname " + device + vbNewLine + "interface " + interface_type + vbNewLine + "ip address " + intipadd + vbNewLine + "mask address " + intmaskadd + vbNewLine + "ipv6 address " + i_ipadd + vbNewLine + "ipv6 mask address " + _
                        i_maskadd + vbNewLine + "description " + i_descadd
 
                 startconfig = startconfig + vbNewLine + intconfig
 
             End While
+            dr.Close()
+            startconfig = startconfig + vblecom
             ' The update happens only when swvblestbl has a column named after the device.
             ' Otherwise the built text is discarded without a message.
             vbleguidedataadapter = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = '" _
