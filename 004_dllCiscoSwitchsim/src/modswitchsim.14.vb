@@ -105,8 +105,9 @@ Partial Module modswitchsim
         sqlparameter_checkvar = "<%"
 
         ' The appended % makes this a prefix match, so "sh" finds every entry at this level
-        ' beginning with "sh". A word typed in full still counts as ambiguous when another entry
+        ' beginning with "sh". A word typed in full is taken as that entry even when another entry
         ' here starts with the same letters.
+        Dim exactword As String = ""
         cmdtyped = cmdtyped & "%"
         'find if the cmd typed exist in this command mode
         CommandFound = False
@@ -130,12 +131,17 @@ Partial Module modswitchsim
         checkifcommandfnd_cmd.Parameters.AddWithValue("@cmdtyped", cmdtyped)
         checkfcmdrdr = checkifcommandfnd_cmd.ExecuteReader
 
-        ' Rows are read only to count them: 0 means not found, 1 means unique, and 2 or more means
-        ' ambiguous.
+        ' Rows are read to count them: 0 means not found, 1 means unique, and 2 or more means
+        ' ambiguous unless one of them equals the typed word.
         Do While checkfcmdrdr.Read()
             rowscount = rowscount + 1
+            If String.Equals(CStr(checkfcmdrdr(1)), cmdtyped.Substring(0, cmdtyped.Length - 1), StringComparison.OrdinalIgnoreCase) Then exactword = CStr(checkfcmdrdr(1))
         Loop
         checkfcmdrdr.Close()
+        If rowscount >= 2 And exactword <> "" Then
+            cmdtyped = exactword
+            rowscount = 1
+        End If
 
         ' When no keyword matched, only rows whose command begins with "<" are passed on, so the
         ' typed word can still be tested against those entries.
@@ -333,8 +339,9 @@ Partial Module modswitchsim
 
         sqlparameter_checkvar = "<%"
 
-        ' The appended % makes this a prefix match, so a word typed in full still counts as
-        ' ambiguous when another entry at this level starts with the same letters.
+        ' The appended % makes this a prefix match, so a word typed in full is taken as that
+        ' entry even when another entry at this level starts with the same letters.
+        Dim exactword As String = ""
         cmdtyped = cmdtyped & "%"
         'find if the cmd typed exist in this command mode
         CommandFound = False
@@ -360,8 +367,13 @@ Partial Module modswitchsim
 
         Do While checkfcmdrdr.Read()
             rowscount = rowscount + 1
+            If String.Equals(CStr(checkfcmdrdr(1)), cmdtyped.Substring(0, cmdtyped.Length - 1), StringComparison.OrdinalIgnoreCase) Then exactword = CStr(checkfcmdrdr(1))
         Loop
         checkfcmdrdr.Close()
+        If rowscount >= 2 And exactword <> "" Then
+            cmdtyped = exactword
+            rowscount = 1
+        End If
 
         ' When no keyword matched, only rows whose command begins with "<" are passed on for
         ' checking.
