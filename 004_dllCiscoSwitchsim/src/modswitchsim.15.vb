@@ -111,8 +111,9 @@ condhere3:
     End Sub
 
     ''' <summary>
-    ''' Applies the variables of the first row returned by strsql. The row the caller matched is not
-    ''' passed in. Read's result is not checked, so an empty result makes dr(3) raise an exception.
+    ''' Applies the variables of the row returned by strsql whose command is cmd, the row the
+    ''' caller matched. Read's result is not checked, so an empty result makes dr(3) raise an
+    ''' exception.
     ''' </summary>
     Private Sub checkfor_incompcommand_ineigththlevel(ByVal strsql As String, ByVal prompttemp As String)
 
@@ -124,7 +125,9 @@ condhere3:
         j = 0
         Dim dbcmd As New OleDb.OleDbCommand(strsql, Connection)
         dr = dbcmd.ExecuteReader
-        dr.Read()
+        Do While dr.Read()
+            If dr(1) = cmd Then Exit Do
+        Loop
         Dim n As Integer
         n = dr(3)
 
@@ -466,7 +469,7 @@ condhere3:
                             j = j + 1
                             cnt = cnt + 1
                         Next
-                        prtdispstr = CommandWords(0) & " " & CommandWords(1) & " " & CommandWords(2) & " " & CommandWords(3) & " " & CommandWords(4) & " " & CommandWords(5) & " " & CommandWords(6) & " " & CommandWords(7) & " " & CommandWords(8)
+                        prtdispstr = CommandWords(0) & " " & CommandWords(1) & " " & CommandWords(2) & " " & CommandWords(3) & " " & CommandWords(4) & " " & CommandWords(5) & " " & CommandWords(6) & " " & CommandWords(7) & " " & CommandWords(8) & " " & CommandWords(9)
                         If (prompt = "(config-if)#" Or prompt = "(config-subif)#") And dev_used_ind <> 2 Then
                             Call add_int_details(rvbles, prtdispstr)
                         Else
