@@ -81,7 +81,7 @@ Partial Module modswitchsim
 
     End Sub
     ''' <summary>
-    ''' This reads the variable values of the first row from strsql and hands them, with the command
+    ''' This reads the variable values of the matched row from strsql and hands them, with the command
     ''' text, to the interface or device configuration.
     ''' </summary>
     Private Sub checkfor_incompcommand_intenthlevel(ByVal strsql As String, ByVal prompttemp As String)
@@ -91,9 +91,11 @@ Partial Module modswitchsim
         Dim rvariable As Integer
         Dim cmd1 As New OleDbCommand(strsql, Connection)
         Dim ds1 As OleDbDataReader = cmd1.ExecuteReader
-        ' This runs strsql again and reads only the first row it returns. It does not reuse the
-        ' row the caller matched. With no rows, the ds1(3) read fails.
-        ds1.Read()
+        ' This runs strsql again and reads up to the first row whose command equals cmd, the
+        ' row the caller matched. With no such row, the ds1(3) read fails.
+        Do While ds1.Read()
+            If ds1(1) = cmd Then Exit Do
+        Loop
         rvariable = ds1(3)
 
 
@@ -117,9 +119,9 @@ Partial Module modswitchsim
         Next
 
 
-        ' CommandWords(0) to (8) are joined with single spaces. CommandWords must hold at least
-        ' nine entries.
-        varriablesstring = CommandWords(0) & " " & CommandWords(1) & " " & CommandWords(2) & " " & CommandWords(3) & " " & CommandWords(4) & " " & CommandWords(5) & " " & CommandWords(6) & " " & CommandWords(7) & " " & CommandWords(8)
+        ' CommandWords(0) to (9) are joined with single spaces. CommandWords must hold at least
+        ' ten entries.
+        varriablesstring = CommandWords(0) & " " & CommandWords(1) & " " & CommandWords(2) & " " & CommandWords(3) & " " & CommandWords(4) & " " & CommandWords(5) & " " & CommandWords(6) & " " & CommandWords(7) & " " & CommandWords(8) & " " & CommandWords(9)
 
         ' The mode is checked before prompt is reset below. Interface and subinterface modes send
         ' the values to the interface routine, except when dev_used_ind is 2. Everything else goes
@@ -230,7 +232,9 @@ Partial Module modswitchsim
         Dim rvariable As Integer
         Dim cmd1 As New OleDbCommand(strsql, Connection)
         Dim ds1 As OleDbDataReader = cmd1.ExecuteReader
-        ds1.Read()
+        Do While ds1.Read()
+            If ds1(1) = cmd Then Exit Do
+        Loop
         rvariable = ds1(3)
 
 
@@ -350,7 +354,9 @@ Partial Module modswitchsim
         Dim rvariable As Integer
         Dim cmd1 As New OleDbCommand(strsql, Connection)
         Dim ds1 As OleDbDataReader = cmd1.ExecuteReader
-        ds1.Read()
+        Do While ds1.Read()
+            If ds1(1) = cmd Then Exit Do
+        Loop
         rvariable = ds1(3)
 
 
@@ -488,15 +494,13 @@ Partial Module modswitchsim
                     tblind(5) = ds5(0)
 
                     checkthecommand_inseventhlevel(cmdtypedsplit(6), prompttemp)
-                End If
-                If ds5(2) = True And UBound(cmdtypedsplit) = 5 Then
+                ElseIf ds5(2) = True And UBound(cmdtypedsplit) = 5 Then
                     incompcmd = False
                     CommandFound = True
                     checkfor_incompcommand_insixthlevel(strsql, prompttemp)
 
                     Exit Do
-                End If
-                If ds5(7) = True Then
+                ElseIf ds5(7) = True Then
 
 
                     tblind(5) = ds5(0)
