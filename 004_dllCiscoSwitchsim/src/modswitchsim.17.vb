@@ -206,7 +206,7 @@ Partial Module modswitchsim
                 If dt(2) = True And UBound(cmdtypedsplit) = 3 Then
                     incompcmd = False
                     CommandFound = True
-                    ' Re-runs the caller's query and applies its first row.
+                    ' Re-runs the caller's query and applies the row whose command is cmd.
                     checkfor_incompcommand_infourthlevel(strsql, prompttemp)
                     Exit While
                 End If
@@ -317,7 +317,9 @@ Partial Module modswitchsim
         sql = ""
         Dim SqlCmd = New OleDbCommand(strsql, Connection)
         Dim dt = SqlCmd.ExecuteReader
-        dt.Read()
+        Do While dt.Read()
+            If dt(1) = cmd Then Exit Do
+        Loop
         Dim varcount As Integer = dt(3)
         ReDim rvbles(varcount - 1)
         i = 4
@@ -355,7 +357,9 @@ Partial Module modswitchsim
         sql = ""
         Dim SqlCmd = New OleDbCommand(strsql, Connection)
         Dim dt = SqlCmd.ExecuteReader
-        dt.Read()
+        Do While dt.Read()
+            If dt(1) = cmd Then Exit Do
+        Loop
         Dim varcount As Integer = dt(3)
         ReDim rvbles(varcount - 1)
         i = 4
