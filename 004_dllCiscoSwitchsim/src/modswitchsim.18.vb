@@ -80,7 +80,7 @@ Partial Module modswitchsim
         sqlrdr2.Close()
     End Sub
     ''' <summary>
-    ''' Uses only the first row of strsql. Column 3 gives the number of values to pass on.
+    ''' Uses the row of strsql whose command is cmd, the one the caller matched. Column 3 gives the number of values to pass on.
     ''' </summary>
     Private Sub checkfor_incompcommand_inseclevel(strsql As String, prompttemp As String, strdocmd As String, docmdpmt As String)
         Dim sqlrdr4 As OleDbDataReader
@@ -92,7 +92,9 @@ Partial Module modswitchsim
         j = 0
         Dim cmd As New OleDbCommand(strsql, Connection)
         sqlrdr4 = cmd.ExecuteReader
-        sqlrdr4.Read()
+        While sqlrdr4.Read()
+            If sqlrdr4.Item(1) = modswitchsim.cmd Then Exit While
+        End While
         Dim rvbleno As Integer
         rvbleno = sqlrdr4.Item(3)
         ReDim rvbles(rvbleno - 1)
@@ -232,7 +234,7 @@ Partial Module modswitchsim
 
     ''' <summary>
     ''' Puts a space between an interface type and its number. The space goes before the character
-    ''' just ahead of the first "/", else the first ".", else the last character. For example,
+    ''' just ahead of the first "/", else the first ".", else the trailing number (two words) or the last character. For example,
     ''' "interface fa0/1" becomes "interface fa 0/1", and "interface vlan1" becomes "interface vlan
     ''' 1".
     ''' </summary>
@@ -259,8 +261,12 @@ Partial Module modswitchsim
                         rem40_48 = Mid(remstr, dot_index - 1)
                         respstr = Left(remstr, Len(remstr) - Len(rem40_48))
                     Else
-                        respstr = Left(remstr, Len(remstr) - 1)
-                        rem40_48 = Right(remstr, 1)
+                        Dim dig_index As Integer = Len(remstr)
+                        Do While dig_index > 1 AndAlso Char.IsDigit(remstr, dig_index - 2)
+                            dig_index = dig_index - 1
+                        Loop
+                        respstr = Left(remstr, dig_index - 1)
+                        rem40_48 = Mid(remstr, dig_index)
                     End If
                     respstr = respstr & " " & rem40_48
                 Else
@@ -467,9 +473,9 @@ Partial Module modswitchsim
                             ConfigureDevice(rvbles, con_query)
                         End If
                     End If
-                    sqlrdr2.Close()
                 End If
             End If
+            sqlrdr2.Close()
 
         End If
 
@@ -522,6 +528,7 @@ Partial Module modswitchsim
                 Next
             End If
         End If
+        sqlrdr2.Close()
     End Sub
 
 
