@@ -67,8 +67,8 @@ Partial Module modswitchsim
                     ' is larger, nothing is inserted. These entries get no name, and intvlan_num
                     ' is not changed.
                     For i = firstvalnum To secondvalnum
-                        ' check_vlan_numberexists looks at the rows of every device, so a number
-                        ' already used on any device is skipped.
+                        ' check_vlan_numberexists looks at the rows of the current device, so a
+                        ' number it already has is skipped.
                         Dim valexists As Boolean = check_vlan_numberexists(i)
                         If valexists = False Then
                             cmd = New OleDbCommand("INSERT INTO vlan_info (vlan_num,ref_dev) VALUES ( " & i & "," & devid & ")", Connection)
@@ -104,7 +104,7 @@ Partial Module modswitchsim
             dr.Close()
             'if num exists
             If exists = True Then
-                cmd = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & num, Connection)
+                cmd = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & num & " and ref_dev=" & devid, Connection)
                 cmd.ExecuteNonQuery()
 
             End If
@@ -150,11 +150,12 @@ Partial Module modswitchsim
     Private Function check_vlan_numberexists(ByVal intvalnum As Integer) As Boolean
         Dim cmd As OleDbCommand
         Dim dr As OleDbDataReader
+        Dim devid As Integer = functoret_finddeviceid()
         cmd = New OleDbCommand("SELECT * from vlan_info  ", Connection)
         dr = cmd.ExecuteReader()
         Dim exists As Boolean = False
         Do While dr.Read
-            If intvalnum = dr(0) Then
+            If intvalnum = dr(0) And devid = dr(2) Then
                 exists = True
                 Exit Do
             End If
@@ -192,6 +193,8 @@ Partial Module modswitchsim
             ElseIf UBound(cmdarry) = 3 Then
                 num = cmdarry(1)
                 nam = cmdarry(3)
+            Else
+                Exit Sub
             End If
 
             'Check if vlan number already exists
@@ -245,7 +248,7 @@ Partial Module modswitchsim
             dr.Close()
             'if num exists
             If exists = True Then
-                cmd = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & num, Connection)
+                cmd = New OleDbCommand("DELETE * from vlan_info where vlan_num = " & num & " and ref_dev=" & devid, Connection)
                 cmd.ExecuteNonQuery()
                 cmd = New OleDbCommand("DELETE * from pvst_info where vlan_num = " & num & " and devnum=" & devid, Connection)
                 cmd.ExecuteNonQuery()
@@ -300,6 +303,7 @@ Partial Module modswitchsim
             deviceid = dr(0)
 
         Else
+            dr.Close()
             Dim cmd1 As New OleDbCommand("select * from device where Device_Name = ?", Connection)
             cmd1.Parameters.AddWithValue("?", If(deviceused, ""))
             dr = cmd1.ExecuteReader
@@ -410,7 +414,7 @@ Partial Module modswitchsim
             End If
         ElseIf prot_used = "o" Then
             'check if extra arguements are typed
-            If UBound(cmdary) <= 1 Then
+            If UBound(cmdary) < 4 Then
                 CommandFound = False
             Else
                 wild_mask = cmdary(2)
@@ -460,6 +464,7 @@ Partial Module modswitchsim
                 End If
             End If
         Loop
+        dr.Close()
     End Sub
 
     ''' <summary>
@@ -567,6 +572,7 @@ Partial Module modswitchsim
             End If
 
         Else
+            ping_success = False
             procfor_telnet_whenipaddresstyped(ip_add)
         End If
     End Sub
