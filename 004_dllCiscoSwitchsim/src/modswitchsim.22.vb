@@ -26,7 +26,9 @@ Partial Module modswitchsim
         Dim cmdswitchint1, cmdswitchint As OleDbCommand
         Dim rsswint1, rsswint As OleDbDataReader
         rsvlaninfo = cmdvlanentry.ExecuteReader()
-        If rsvlaninfo.HasRows Then
+        Dim hasvlanrows As Boolean = rsvlaninfo.HasRows
+        rsvlaninfo.Close()
+        If hasvlanrows Then
             ' Table names are joined into the SQL text, so DeviceTable and swiptbl must be set
             ' before this runs. Rows whose next hop is 'UA' are skipped.
             cmdswitchint1 = New OleDbCommand("SELECT next_hop_devname,next_hop_intname,next_hopip,dev_no FROM " & DeviceTable & " INNER JOIN " & swiptbl & " ON [" & DeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & DeviceTable & "].[dev_name] = ? and next_hop_devname <>'UA' ", Connection)
@@ -58,8 +60,8 @@ Partial Module modswitchsim
                 tempstr = des_nxt_inf_dev & "_vlan"
                 Dim tempstr1 As String = des_nxt_inf_dev & "_trunk_opmode"
 
-                ' This test uses src_nxt_dev from the first loop, not des_nxt_dev from this row.
-                If fetch_deviceid(src_nxt_dev) = 2 Then
+                ' This test uses des_nxt_dev from this row.
+                If fetch_deviceid(des_nxt_dev) = 2 Then
                     desnextdevice_vlannum = srcvlan_numfor_switch(tempstr, des_nxt_dev)
                 End If
             End While
