@@ -61,7 +61,7 @@ Partial Module modswitchsim
                         If value(newvlan_num) = Val(vlinfono) Then
                             value(newvlan_num) = vlinfono
                         Else
-                            value(intr) = 1
+                            value(newvlan_num) = 1
                         End If
                         GoTo exitloop
                     End If
@@ -201,8 +201,8 @@ exitloop:
         Dim vlanbuffmainname As String
         Dim paramcheck As Boolean
         Dim int_req As Integer
-        ' intchk is never reset between VLANs, so line wrapping depends on the running count of
-        ' ports over all VLANs listed so far.
+        ' intchk is reset for each VLAN, so line wrapping depends on the count of ports listed
+        ' for that VLAN.
         Dim intchk As Integer
         Dim trunkbuffer As String
         trunkbuffer = ""
@@ -220,6 +220,7 @@ exitloop:
         Do While result.Read()
             vlanbuffmainno = result.Item(0)
             vlanbuffmainname = result.Item(1)
+            intchk = 0
             If StrComp(vlanbuffmainname, "UA") = 0 Then
                 vlanbuffmainname = CStr(vlanbuffmainno)
                 int_req = Len(vlanbuffmainname)
@@ -350,7 +351,7 @@ exitloop:
         result.Close()
         ' When no neighbour qualified, vtpmodeneigh is Nothing and this branch is skipped.
         If vtpmodeneigh = "transparent" Then
-            cmd = New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & swvblestbl & " INNER JOIN " & swiptbl & " ON [" & swvblestbl & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swvblestbl & "].[dev_name] = ? and next_hop_devname <>'UA'", Connection)
+            cmd = New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & DeviceTable & " INNER JOIN " & swiptbl & " ON [" & DeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & DeviceTable & "].[dev_name] = ? and next_hop_devname <>'UA'", Connection)
             cmd.Parameters.AddWithValue("?", If(devname, ""))
             result = cmd.ExecuteReader
             Do While result.Read()
@@ -361,11 +362,12 @@ exitloop:
                 If fetch_deviceid(neigh_fast) = 2 Then
                     fetch_vtpmode(devname)
                     neighvtpname = fetch_vtpdomainname(neigh_fast)
-                    neighvtppass = fetch_vtppass(devname)
-                    neightrunkingop = fetch_trunkmode(neigh_fast, trunkingop_local)
+                    neighvtppass = fetch_vtppass(neigh_fast)
+                    neightrunkingop = fetch_trunkmode(neigh_fast, neighsystname)
 
                 End If
             Loop
+            result.Close()
         End If
         If vtpmodeneigh = "transparent" Then
             If StrComp(vtpname, neighvtpname) = 0 And StrComp(vtppass, neighvtppass) = 0 And (StrComp(trunkingmode_local, "trunk") = 0 And StrComp(neightrunkingop, "trunk") = 0 And StrComp(trunkingopneigh, "trunk") = 0) Then
@@ -638,6 +640,7 @@ exitloop:
             Dim cmd14 As OleDbCommand
             cmd14 = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             cmd14.Parameters.AddWithValue("?", If(deviceused, ""))
+            result1.Close()
             result1 = cmd14.ExecuteReader
 
             If result1.HasRows Then
