@@ -43,14 +43,16 @@ Partial Module modswitchsim
             vlanname = oledbdrtemp(1)
             Dim oledbcmdinner As New OleDbCommand("select devname from temppvst where vlannum=" & vlanid & " and rootswitch=Yes", Connection)
             Dim oledbdrinner As OleDbDataReader = oledbcmdinner.ExecuteReader
+            Dim vlanroot As String = ""
             If oledbdrinner.HasRows Then
                 oledbdrinner.Read()
-                tmprtswt = oledbdrinner(0)
+                vlanroot = oledbdrinner(0)
+                tmprtswt = vlanroot
             End If
             oledbdrinner.Close()
             ' Each VLAN whose root is this device is appended, comma separated, after any earlier
             ' entries.
-            If tmprtswt = deviceused Then
+            If vlanroot = deviceused Then
                 If rootswitch <> "none" Then
                     rootswitch = rootswitch & "," & vlanname
                 Else
@@ -217,6 +219,8 @@ Partial Module modswitchsim
             remdev = Split(functofind_rootswitchforpvst(vlannum), "#")
             If UBound(remdev) > 0 Then
                 rtswt = remdev(0)
+            Else
+                rtswt = ""
             End If
 
             tmp = functofnddevid(rtswt)
@@ -286,6 +290,8 @@ Partial Module modswitchsim
                             conncid = functofnddevid(oledbdrtemp1(1))
                             Dim oledbcmdtemp21 As New OleDbCommand("select int_name,next_hop_devname,next_hop_intname from temptbl where ref=" & conncid & " and next_hop_devname<>'UA' order by next_hop_devname", Connection)
                             oledbdrouter = oledbcmdtemp21.ExecuteReader
+                            ReDim definfy(0)
+                            ReDim definfrtmacadd(0)
 
                             While oledbdrouter.Read
 
@@ -304,6 +310,7 @@ Partial Module modswitchsim
 
                                             definfrtmacadd(UBound(definfrtmacadd)) = functofndmacadd(oledbdrouter(1))
                                             ReDim Preserve definfrtmacadd(UBound(definfrtmacadd) + 1)
+                                            oledbcmddtemp1.Close()
                                             Exit For
                                         End If
                                         oledbcmddtemp1.Close()
@@ -359,7 +366,7 @@ Partial Module modswitchsim
                                         If oledbdrtemp21.HasRows Then
                                             oledbdrtemp21.Read()
                                             Dim oledbcmdtemp13 As New OleDbCommand("insert into temppvst(devname,ports,rootport,vlannum) values(?,?," & True & "," & vlannum & ")", Connection)
-                                            oledbcmdtemp13.Parameters.AddWithValue("?", oledbdr(1) & "")
+                                            oledbcmdtemp13.Parameters.AddWithValue("?", local1 & "")
                                             oledbcmdtemp13.Parameters.AddWithValue("?", oledbdrtemp21(0) & "")
                                             oledbcmdtemp13.ExecuteNonQuery()
                                         End If
@@ -382,7 +389,7 @@ Partial Module modswitchsim
                                     If oledbdrtemp21.HasRows Then
                                         oledbdrtemp21.Read()
                                         Dim oledbcmdtemp13 As New OleDbCommand("insert into temppvst(devname,ports,rootport,vlannum) values(?,?," & True & "," & vlannum & ")", Connection)
-                                        oledbcmdtemp13.Parameters.AddWithValue("?", oledbdr(1) & "")
+                                        oledbcmdtemp13.Parameters.AddWithValue("?", local1 & "")
                                         oledbcmdtemp13.Parameters.AddWithValue("?", oledbdrtemp21(0) & "")
                                         oledbcmdtemp13.ExecuteNonQuery()
                                     End If
@@ -419,6 +426,7 @@ Partial Module modswitchsim
                     Call display_spanningtree_pvstinfo(vlannum)
 
                 Else
+                    oledbdr.Close()
                     Exit Sub
                 End If
             End If
@@ -495,8 +503,14 @@ Partial Module modswitchsim
 
         rtsrtindex = functofnddevid(deviceused)
 
-        ' "VLAN000" is joined to the number as is. For example, VLAN 5 prints as VLAN0005.
-        spvlanprtinfo = "VLAN000" & vlannum & vbNewLine & "Spanning tree enabled protocol ieee" & vbNewLine & "Root ID Priority " & spvlanprio & vbNewLine & "Address " & rtmacaddr & vbNewLine & "Cost 19" & vbNewLine & "Hello Time " & hellotime & " sec Max Age " & maxage & " sec Forward Delay " & fwdtime & " sec"
+        ' The VLAN number is padded to four digits. For example, VLAN 5 prints as VLAN0005.
+        Dim rootparam() As String
+        spvlanprio = func_tofindpriority(Split(strpvstinfo, "#")(0), vlannum)
+        rootparam = Split(functofindtimedelay(Split(strpvstinfo, "#")(0), vlannum), "#")
+        hellotime = rootparam(0)
+        fwdtime = rootparam(1)
+        maxage = rootparam(2)
+        spvlanprtinfo = "VLAN" & vlannum.ToString("0000") & vbNewLine & "Spanning tree enabled protocol ieee" & vbNewLine & "Root ID Priority " & spvlanprio & vbNewLine & "Address " & rtmacaddr & vbNewLine & "Cost 19" & vbNewLine & "Hello Time " & hellotime & " sec Max Age " & maxage & " sec Forward Delay " & fwdtime & " sec"
 
         'code to display info of only spanning tree enabled in tha device
 
@@ -587,6 +601,7 @@ Partial Module modswitchsim
                 End If
                 oledbdr2.Close()
             End If
+            oledbdrtemp1.Close()
         End While
         oledbdr.Close()
         tmppt1 = display_otherdesportdet(tmpdevind, vlannum)
