@@ -110,7 +110,7 @@ Partial Module modswitchsim
     ''' This builds the port lines for the current device. The first loop formats the tempstp ports
     ''' marked desport as Desg FWD. The second loop takes every temptbl interface whose ref equals
     ''' tmpdevind and tests whether it has a tempstp row for deviceused. A port with no such row is
-    ''' formatted as NDP BLK. Only the last line formatted is returned.
+    ''' formatted as NDP BLK. All formatted lines are returned, joined by newlines.
     ''' </summary>
     Private Function functoretdesportdet(ByVal tmpdevind As Integer) As String
         Dim ports() As String
@@ -140,7 +140,7 @@ Partial Module modswitchsim
             rd1.Close()
             portscnt = portpriority
             portscnt = Len(CStr(portscnt))
-            tmpstr1 = portname & Space(2) & "Desg    FWD   19    " & portpriority & Space(10 - portscnt) & "P2p"
+            tmpstr1 = tmpstr1 & If(tmpstr1 = "", "", vbNewLine) & portname & Space(2) & "Desg    FWD   19    " & portpriority & Space(10 - portscnt) & "P2p"
         End While
         rd.Close()
 
@@ -175,7 +175,7 @@ Partial Module modswitchsim
             rd = selcmd3.ExecuteReader()
             If Not rd.HasRows Then
                 rd.Read()
-                tmpstr1 = ports(intvar) & Space(2) & "NDP     BLK   19    " & portpriority & Space(10 - portscnt) & "P2p"
+                tmpstr1 = tmpstr1 & If(tmpstr1 = "", "", vbNewLine) & ports(intvar) & Space(2) & "NDP     BLK   19    " & portpriority & Space(10 - portscnt) & "P2p"
             End If
             rd.Close()
         Next
@@ -314,6 +314,7 @@ Partial Module modswitchsim
         Else
             portpriority = 128
         End If
+        rd.Close()
         functo_retportpriority = portpriority
     End Function
 
@@ -373,6 +374,7 @@ Partial Module modswitchsim
                 rf = 15
                 tmppriority = 32768
             End If
+            rd2.Close()
         End If
         rd.Close()
         ret = sp_devname & "#" & rh & "#" & rf & "#" & ra & "#" & tmppriority
@@ -441,6 +443,7 @@ Partial Module modswitchsim
                     rd.Read()
                     statusflag = rd(0)
                 End If
+                rd.Close()
                 If statusflag = True Then tmpstr2 = tmpstr2 & vbNewLine & tmpstr1
             End While
             sptslctrd.Close()
@@ -471,6 +474,7 @@ Partial Module modswitchsim
             functofind_rootswitch = sp_devname & "#" & sp_macaddr
             rd.Close()
         Else
+            rd.Close()
             ' Only the first row returned is kept. The count below decides whether the tie-break
             ' is needed.
             strquery = "select devnum,devname,switch_priority from stp_info where switch_priority=(select min(switch_priority) from stp_info)"
@@ -494,15 +498,16 @@ Partial Module modswitchsim
             sptslctrd.Close()
             If tot <> 0 Then
                 If tot > 1 Then 'more than one switch exists with max priority
-                    ' This compares against every switch_macaddr row, not only the switches that
-                    ' tied.
-                    Dim selcmd1 As New OleDbCommand("select dev_name,mac_addr from switch_macaddr where mac_addr=(select min(mac_addr) from switch_macaddr)", Connection)
+                    ' This compares only the switches that tied, lowest mac_addr first.
+                    Dim selcmd1 As New OleDbCommand("select dev_name,mac_addr from switch_macaddr where dev_name in (select devname from stp_info where switch_priority=?) order by mac_addr", Connection)
+                    selcmd1.Parameters.AddWithValue("?", tmppriority)
                     sptslctrd = selcmd1.ExecuteReader()
                     If sptslctrd.HasRows Then
                         sptslctrd.Read()
                         sp_devname = sptslctrd(0)
                         sp_macaddr = sptslctrd(1)
                     End If
+                    sptslctrd.Close()
                 ElseIf tot = 1 Then 'only one switch has the max priority
                     sp_macaddr = find_macaddressof_switch(sp_devname)
                 End If
@@ -626,6 +631,7 @@ Partial Module modswitchsim
                 If ra = 0 Then ra = 20
                 If rf = 0 Then rf = 15
             End If
+            sptslctrd.Close()
         End If
         functofindrootswitchdet = macaddr & "#" & tmppriority & "#" & rh & "#" & rf & "#" & ra
     End Function
