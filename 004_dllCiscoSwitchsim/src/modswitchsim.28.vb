@@ -98,6 +98,7 @@ Module modswitchsim
                         fdagetime = 15
                     End If
                 End If
+                dr1.Close()
 
                 ' The helper returns priority#hello#forward#max, so index 2 is forward delay and
                 ' index 3 is max age. For example, "32768#2#15#20" prints Max Age 20 and Forward
@@ -145,13 +146,14 @@ Module modswitchsim
                 fdagetime = 15
             End If
         End If
+        dr.Close()
         functofindrootswitchdetforpvst = rpriority & "#" & hellotime & "#" & fdagetime & "#" & maxage
     End Function
 
 
     ''' <summary>
     ''' Picks the VLAN root. A row flagged root_switch wins outright. Otherwise the lowest
-    ''' switch_priority wins, and when more than one switch has it, the lowest MAC among the VLAN's
+    ''' switch_priority wins, and when more than one switch has it, the lowest MAC among those
     ''' devices decides. The result is "name#mac", or "#" when the VLAN has no rows.
     ''' </summary>
     Private Function functofind_rootswitchforpvst(vlnum As Integer) As String
@@ -175,10 +177,13 @@ Module modswitchsim
             functofind_rootswitchforpvst = rootname & "#" & rootmac
             dr.Close()
         Else
+            dr.Close()
 
             mincomm = "select devnum,devname,switch_priority from pvst_info" _
-            & " where switch_priority=(select min(switch_priority) from pvst_info where vlan_num=" & vlnum & ")"
+            & " where switch_priority=(select min(switch_priority) from pvst_info where vlan_num=?) and vlan_num=?"
             Dim comm1 As New OleDbCommand(mincomm, Connection)
+            comm1.Parameters.AddWithValue("?", vlnum)
+            comm1.Parameters.AddWithValue("?", vlnum)
             dr = comm1.ExecuteReader
 
             If dr.HasRows = True Then
@@ -203,9 +208,11 @@ Module modswitchsim
             If Not cnt = 0 Then
 
                 If cnt > 1 Then
-                    ' Collects every device name in the VLAN. The array keeps one unused last
-                    ' slot, which is why int counts the rows and the loops stop at UBound - 1.
-                    Dim comm3 As New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum, Connection)
+                    ' Collects the names of the VLAN's devices that have the lowest priority. The
+                    ' array keeps one unused last slot, which is why int counts the rows and the
+                    ' loops stop at UBound - 1.
+                    Dim comm3 As New OleDbCommand("select devname from pvst_info where vlan_num=" & vlnum & " and switch_priority=?", Connection)
+                    comm3.Parameters.AddWithValue("?", priority)
 
                     dr = comm3.ExecuteReader
                     Do While dr.Read
@@ -236,6 +243,7 @@ Module modswitchsim
                                 b(UBound(b)) = dr(0)
 
                             End If
+                            dr.Close()
                             ReDim Preserve b(UBound(b) + 1)
 
                         Next
