@@ -42,10 +42,13 @@ Partial Module modswitchsim
                     blkedports = blkedports + 1
 
                 End If
+                rdr4.Close()
             End If
+            rdr3.Close()
 
 
         End While
+        rdr2.Close()
         ' Returns "forwarding#blocked", for example "3#1" for three forwarding ports and one
         ' blocked port. Ports with no temptbl row for this device are counted in neither total.
         func_tofindfwdandblkedports = fwdports & "#" & blkedports
@@ -147,6 +150,7 @@ Partial Module modswitchsim
                 bports = "disabled"
             End If
         End If
+        rdr1.Close()
         fetch_fromstptable = spports & "#" & sports & "#" & bports
     End Function
 
@@ -283,6 +287,9 @@ Partial Module modswitchsim
         Dim routetype As String
         Dim interfaceupstate As Boolean
         routetype = funct_toret_sourceprot1()
+        nexthop_ip = ""
+        nexthop_mask = ""
+        next_hop_devid = 0
         If dev_used_ind = 1 Then
             ' Only the ip value is a parameter. DeviceTable and swiptbl are joined into the SQL
             ' text and must be set before this call.
