@@ -106,11 +106,12 @@ Partial Module modswitchsim
             If cmdtyped = "ip" Or cmdtyped = "dial" Or cmdtyped = "dialer" Then
                 ' Exact equality picks the one row that is the word itself out of the several
                 ' prefix matches.
-                qcmd1 = NewCommand("SELECT * From tblsublabcmds WHERE command = ? and commandprompt = ? And ref = " & dev_used_ind & " ", cmdtyped, prompt)
+                qcmd1 = NewCommand("SELECT * From tblsublabcmds WHERE command = ? and commandprompt = ? And ref = " & dev_used_ind & " ", cmdtyped, doprompt)
                 qrdr = qcmd1.ExecuteReader()
                 qrdr.Read()
                 CommandWords(0) = qrdr.Item(3)
                 tblind(0) = qrdr.Item(0)
+                qrdr.Close()
                 If spcmds >= 0 Then
                     check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), spcmds)
                 End If
@@ -130,6 +131,7 @@ Partial Module modswitchsim
             If qrdr.Item(13) = True And spcmds >= 0 Then
                 check_commandin_secondlevel(cmdtypedsplit(1), tblind(0), spcmds)
             End If
+            qrdr.Close()
         End If
         rval = 0
     End Sub
