@@ -16,6 +16,7 @@ Partial Module modswitchsim
 
             Dim fs As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim sr As New StreamReader(fs)
+            Try
 
             While sr.Peek <> -1
                 strline = sr.ReadLine()
@@ -55,7 +56,9 @@ Partial Module modswitchsim
                     I = I + 1
                 End If
             End While
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         End If
     End Sub
     Public Function functocheck_waninterfaces(ByVal strtmpinterfacetype As String) As String
@@ -63,7 +66,7 @@ Partial Module modswitchsim
             Dim I As Integer
             I = InStrRev(strtmpinterfacetype, "/")
             Dim S As String
-            S = Mid(strtmpinterfacetype, I - 1)
+            S = Mid(strtmpinterfacetype, InStrRev(strtmpinterfacetype, " ", I) + 1)
             Dim newn() As String
             newn = Split(S, "/")
             Dim slotnumber As String
@@ -72,11 +75,11 @@ Partial Module modswitchsim
             portnumber = newn(1)
             Dim port1, port2 As String
             If InStr(portnumber, ".") > 0 Then
-                port1 = Left(portnumber, Len(portnumber) - 3)
-                port2 = Right(portnumber, 3)
+                port1 = Left(portnumber, funcfirstdigitpos(portnumber) - 1)
+                port2 = Mid(portnumber, funcfirstdigitpos(portnumber))
             Else
-                port1 = Left(portnumber, Len(portnumber) - 1)
-                port2 = Right(portnumber, 1)
+                port1 = Left(portnumber, funcfirstdigitpos(portnumber) - 1)
+                port2 = Mid(portnumber, funcfirstdigitpos(portnumber))
             End If
             strtmpinterfacetype = port1 & slotnumber & "/" & port2
             functocheck_waninterfaces = strtmpinterfacetype
