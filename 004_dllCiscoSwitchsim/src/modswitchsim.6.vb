@@ -104,11 +104,10 @@ Partial Module modswitchsim
         End While
         comp_reader.Close()
 
-        ' The result is True in three cases: exactly one row from the first query counted, or the
+        ' The result is True in three cases: one or more rows from the first query counted, or the
         ' first variables row holds this address under another device's column, or any frame
-        ' subinterface on any device already uses it. Otherwise, with a count of zero or of two or
-        ' more, it is False.
-        If (row_repeat = 1 Or no_conflict = True Or is_framesubinterface) Then
+        ' subinterface on any device already uses it. Otherwise, with a count of zero, it is False.
+        If (row_repeat >= 1 Or no_conflict = True Or is_framesubinterface) Then
             check_iprepeat = True
         Else
             check_iprepeat = False
@@ -556,10 +555,10 @@ Partial Module modswitchsim
 
         Dim updaterepeat_command As OleDbCommand
 
-        ' l2_frame is written for the row named interface_type, the parent interface, even when
-        ' the check ran at the subinterface prompt.
+        ' l2_frame is written for the row named interface_type at the interface prompt, and for the
+        ' subinterface row, interface and number joined by a dot, at the subinterface prompt.
         updaterepeat_command = New OleDbCommand("UPDATE " & swiptbl & " SET  l2_frame  = " & l2frame & " where int_name = ? and ref = " & CInt(dev_num), Connection)
-        updaterepeat_command.Parameters.AddWithValue("?", If(interface_type, ""))
+        updaterepeat_command.Parameters.AddWithValue("?", If(prompt = "(config-subif)#", interface_type & "." & subint_num, If(interface_type, "")))
         updaterepeat_command.ExecuteNonQuery()
 
     End Sub
@@ -639,7 +638,7 @@ Partial Module modswitchsim
     Public Function RandomLetter() As String
         'The function Chr(AscW("a")) helps typecasting generates code representation of character
         'ascii value for 'a' is 97 to 'f' is 102
-        RandomLetter = Chr(AscW("a") + Rnd() * 862150000 Mod 6)
+        RandomLetter = Chr(AscW("a") + Int(Rnd() * 862150000 Mod 6))
 
     End Function
     'Description:
@@ -648,7 +647,7 @@ Partial Module modswitchsim
     Public Function zerotoNine() As String
         'The function Chr(AscW("0")) helps typecasting generates code representation of the character
         'ascii value for '0' is 48 to '9' 57
-        zerotoNine = Chr(AscW("0") + Rnd() * 862150000 Mod 10)
+        zerotoNine = Chr(AscW("0") + Int(Rnd() * 862150000 Mod 10))
 
 
     End Function
