@@ -119,14 +119,13 @@ Partial Module modswitchsim
             Call update_confvariablefor_noshutdown(strCmdTyped, routlen, routvbles)
         ElseIf StrComp(strCmdTyped, "login", vbTextCompare) = 0 Or StrComp(strCmdTyped, "ip routing", vbTextCompare) = 0 Or StrComp(strCmdTyped, "ipx routing", vbTextCompare) = 0 _
                 Or StrComp(strCmdTyped, "cdp run", vbTextCompare) = 0 Or StrComp(strCmdTyped, "cdp advertise-v2", vbTextCompare) = 0 Or StrComp(strCmdTyped, "vtp pruning", vbTextCompare) = 0 _
-                Or StrComp(strCmdTyped, "snmp-server enable traps vtp", vbTextCompare) = 0 Or StrComp(strCmdTyped, "switchport port-security", vbTextCompare) = 0 _
-                Or StrComp(strCmdTyped, "interface loopback", vbTextCompare) = 0 Then
+                Or StrComp(strCmdTyped, "snmp-server enable traps vtp", vbTextCompare) = 0 Or StrComp(strCmdTyped, "switchport port-security", vbTextCompare) = 0 Then
             Call update_confvariable_loginandothercommand(strCmdTyped, routlen, routvbles)
         ElseIf StrComp(strCmdTyped, "interface loopback", vbTextCompare) = 0 Then
             Call update_confvariablefor_loopbackinterface()
         ElseIf StrComp(strCmdTyped, "no switchport port-security", vbTextCompare) = 0 Then
             Call update_confvariablefor_noswitchportsecurity(routvbles)
-        ElseIf StrComp(strCmdTyped, "no ip routing", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no ip domain-lookup", vbTextCompare) = 0 Or StrComp(strCmdTyped, "ipx routing", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no cdp run", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no cdp run", vbTextCompare) = 0 And ifacetype = "loopback0" Then
+        ElseIf StrComp(strCmdTyped, "no ip routing", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no ip domain-lookup", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no ipx routing", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no cdp run", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no cdp run", vbTextCompare) = 0 And ifacetype = "loopback0" Then
             Call update_confvariable_noiproutingandothercommand(routlen, routvbles)
         ElseIf StrComp(strCmdTyped, "no ip route", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no banner motd", vbTextCompare) = 0 Or StrComp(strCmdTyped, "no ip address", vbTextCompare) = 0 Then
             Call update_confvariable_noiprouteandnobanner(routlen, routvbles, strCmdTyped)
@@ -149,9 +148,11 @@ Partial Module modswitchsim
 
         End If
 
-        ' These run after every command that was not rejected. Each one filters itself by command
+        ' These run after every command that was not rejected. Each one is filtered by command
         ' text or by a non-empty range entry.
-        Call updateconfvariablefor_switchportaccvlannum()
+        If StrComp(strCmdTyped, "switchport access vlan", vbTextCompare) = 0 Then
+            Call updateconfvariablefor_switchportaccvlannum()
+        End If
         Call updateconfvariablefor_switchportmodeaccess_intrange(strCmdTyped)
         Call updateconfvariablefor_switchportshutdown_intrange(strCmdTyped)
         ' This must stay last, so that device picks up the hostname just written by
@@ -355,7 +356,7 @@ Continueloop:
         Dim count, lencount As Integer
 
         For count = _rangeStart To _rangeEnd
-            ' This is not filtered by command. Any non-empty first value is written to the _vlan
+            ' The caller filters by command. Any non-empty first value is written to the _vlan
             ' row of every range interface.
             If ifacetype_range(count) <> "" And routvalues(0) <> "" Then
                 con_varswitchaccvlan = ifacetype_range(count) & "_vlan"
@@ -413,6 +414,7 @@ Continueloop:
                     Else
                         ' This fallback reads the first column of the device table when
                         ' DeviceTable has no row for deviceused.
+                        dataReader1.Close()
                         devtblreadercmd = New OleDbCommand("select * from device where Device_Name = ?", Connection)
                         devtblreadercmd.Parameters.AddWithValue("?", deviceused)
                         dataReader1 = devtblreadercmd.ExecuteReader()
@@ -435,6 +437,7 @@ Continueloop:
                     If Not dataReader1.HasRows Then
                         dataReader1.Read()
                         response = "This Vlan number doesn't exist,so you cant assign this no. to a port"
+                        dataReader1.Close()
                         Exit Sub
                     End If
                     dataReader1.Close()
@@ -468,6 +471,7 @@ Continueloop:
 
                 Dim da As New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = ? ", Connection)
                 da.SelectCommand.Parameters.AddWithValue("?", routvbles(j))
+                dt.Rows.Clear()
                 da.Fill(dt)
                 For Each row As DataRow In dt.Rows
                     For Each column As DataColumn In dt.Columns
