@@ -73,8 +73,10 @@ Partial Module modswitchsim
             Next
 
         Next
-        ' Runs even when routlen is negative and the loop did nothing.
-        static_route_remove(deviceused)
+        ' Static routes are removed only for a "no ip route" command.
+        If StrComp(strcmdtyped, "no ip route", vbTextCompare) = 0 Or InStr(1, strcmdtyped, "no ip route ", vbTextCompare) = 1 Then
+            static_route_remove(deviceused)
+        End If
 
     End Sub
     Public Sub static_route_remove(ByVal dev_use As String)
@@ -364,13 +366,13 @@ Partial Module modswitchsim
 
                 Dim ole As New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = ? ", Connection)
                 ole.SelectCommand.Parameters.AddWithValue("@Config_Variable", If(routvbles(i), ""))
+                dt.Clear()
                 ole.Fill(dt)
 
                 For Each row As DataRow In dt.Rows
                     For Each column As DataColumn In dt.Columns
-                        ' Here the column is chosen by value, not by device name. Since dt
-                        ' accumulates and only its first row is checked, the column found in the
-                        ' first pass is the one used for every later variable.
+                        ' Here the column is chosen by value, not by device name. dt is cleared
+                        ' each pass, so the row checked is the current variable's own row.
                         If row(column) = strmes1 Then
                             colnm = column.ColumnName
                             Dim Olecmd As New OleDbCommand("UPDATE " & swvblestbl & " SET " & colnm & " = 'nill' where Config_Variable = ? ", Connection)
