@@ -76,6 +76,7 @@ loopexit1:      'Step1
                 End If
             Else
                 CommandFound = False
+                drr.Close()
                 Exit Sub
             End If
 
@@ -115,6 +116,7 @@ loopexit1:      'Step1
             If drr.Item(13) = True Then
                 incompcmd = True
                 cmdind = drr.Item(0)
+                drr.Close()
                 checkcondfor_incompcommand(last_cmd, cmdind)
                 Exit Sub
             ElseIf drr.Item(5) = True Then
@@ -280,13 +282,18 @@ loopexit1:      'Step1
                 cmd_line = cmd_line & " " & CommandWords(ulmt)
             Next
             Dim enumber As String = ""
-            ' The last character is dropped. With a slash, only the text after the first slash is
-            ' used, so "0/24x" gives "24".
+            ' The last character is dropped. With a slash, the segment holding the type is used: the
+            ' first one, or the second after "WAN Slot", so "serial0/1" and "WAN Slot 0/serial1" give
+            ' "serial".
             If InStr(interface_type, "/") = 0 And interface_type <> "" Then
                 enumber = Left(interface_type, Len(interface_type) - 1)
             ElseIf interface_type <> "" Then
                 ttemp = Split(interface_type, "/")
-                enumber = Left(ttemp(1), Len(ttemp(1)) - 1)
+                If InStr(ttemp(0), "WAN Slot") = 1 Then
+                    enumber = Left(ttemp(1), Len(ttemp(1)) - 1)
+                Else
+                    enumber = Left(ttemp(0), Len(ttemp(0)) - 1)
+                End If
             End If
             procto_checkthecomandtyped(enumber, cmd_line)
         End If
