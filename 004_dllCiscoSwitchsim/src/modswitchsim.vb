@@ -35,9 +35,9 @@ Private CurrentCommandValue As String
                 If InStr(rec2(1), "WAN Slot") > 0 Then
                     interface_type = "WAN Slot " & cmdval(0) & "/" & int_port
                 ElseIf InStr(rec2(1), "/") > 0 Then
-                    interface_type = CommandWords(2) & cmndvalue
+                    interface_type = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) & cmndvalue
                 Else
-                    interface_type = CommandWords(2) & cmndvalue
+                    interface_type = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) & cmndvalue
                 End If
                 If StrComp(rec2(1), interface_type, CompareMethod.Text) = 0 Then
                     sqrec = True
@@ -69,7 +69,7 @@ Private CurrentCommandValue As String
                 Do While rec2.Read()
                     ' And does not short-circuit, so the range test runs for every row. The
                     ' subinterface must lie between 1 and 429497293.
-                    If (StrComp(rec2(1), interface_type, CompareMethod.Text) = 0) And
+                    If (StrComp(rec2(1), interface_type, CompareMethod.Text) = 0) AndAlso IsNumeric(cmdv(1)) AndAlso
                             ((cmdv(1) >= 1) And (cmdv(1) <= 429497293)) Then
                         resadd = True
                         int_num = cmdv(0)
@@ -150,15 +150,19 @@ Private CurrentCommandValue As String
             Dim cmd As New OleDbCommand("SELECT [int_device].[dev_name], [int_det].[int_name] FROM int_device INNER JOIN int_det ON [int_device].[int_index]=[int_det].[ref] where [int_device].[dev_name] = ? ", Connection)
             cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
             Dim rec2 As OleDbDataReader = cmd.ExecuteReader()
-            Do While rec2.Read()
-                If (StrComp(rec2(1), interface_type, CompareMethod.Text) = 0) And ((int_cmd_dot(1) >= 1) And (int_cmd_dot(1) <= 429497293)) Then
-                    res_add = True
-                    int_num = int_ele_slash(1)
-                    subint_num = int_cmd_dot(1)
-                    Exit Do
-                End If
-            Loop
-            rec2.Close()
+            Try
+                Do While rec2.Read()
+                    If (StrComp(rec2(1), interface_type, CompareMethod.Text) = 0) AndAlso IsNumeric(int_cmd_dot(1)) AndAlso ((int_cmd_dot(1) >= 1) And (int_cmd_dot(1) <= 429497293)) Then
+                        res_add = True
+                        int_num = int_ele_slash(1)
+                        subint_num = int_cmd_dot(1)
+                        Exit Do
+                    End If
+                Loop
+            Finally
+                rec2.Close()
+                cmd.Dispose()
+            End Try
         End If
         Return res_add
 
@@ -246,7 +250,7 @@ Private CurrentCommandValue As String
                 ' A stored "FastEthernet0/0" is compared as "FastEthernet0", so "0/0.10" matches
                 ' it. On a match, interface_type takes the stored name.
                 If old_int_type = "FastEthernet0/0" Then old_int_type = "FastEthernet0"
-                If (StrComp(old_int_type, interface_type, CompareMethod.Text) = 0) And ((int_cmd_dot(1) >= 1) And (int_cmd_dot(1) <= 429497293)) Then
+                If (StrComp(old_int_type, interface_type, CompareMethod.Text) = 0) AndAlso IsNumeric(int_cmd_dot(1)) AndAlso ((int_cmd_dot(1) >= 1) And (int_cmd_dot(1) <= 429497293)) Then
                     resadd = True
                     int_num = int_ele_slash(1)
                     subint_num = int_cmd_dot(1)
@@ -287,7 +291,7 @@ Private CurrentCommandValue As String
             cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
             Dim rec2 As OleDbDataReader = cmd.ExecuteReader()
             Do While rec2.Read()
-                If (StrComp(rec2(1), interface_type, CompareMethod.Text) = 0) And ((int_cmd_dot(1) >= 1) And (int_cmd_dot(1) <= 429497293)) Then
+                If (StrComp(rec2(1), interface_type, CompareMethod.Text) = 0) AndAlso IsNumeric(int_cmd_dot(1)) AndAlso ((int_cmd_dot(1) >= 1) And (int_cmd_dot(1) <= 429497293)) Then
                     resadd = True
                     int_num = int_ele_slash(1)
                     subint_num = int_cmd_dot(1)
@@ -383,6 +387,7 @@ Private CurrentCommandValue As String
             postdelim = Left(postdelim, index - 1)
             postdelim = LTrim(postdelim)
             postdelim = RTrim(postdelim)
+            cnstrlen = Len(postdelim)
             If cnstrlen <= 255 Then
                 resadd = True
                 routvalues(rval) = postdelim
