@@ -7,6 +7,7 @@ Public Class frmNetdgm
     Dim blnselcloseclk As Boolean = False
     Dim strnetlabel As String
     Dim strnetdes As String
+    Dim handcursor As Cursor
 
 
     Private Sub cboDevicelist_DropDownClosed(sender As Object, e As EventArgs) Handles cboDevicelist.DropDownClosed
@@ -276,8 +277,9 @@ Public Class frmNetdgm
         "interface_details_pmt.interface_mask from dev_names inner join interface_details_pmt on dev_names.dev_num=interface_details_pmt.dev_num where dev_names.dev_name=?", con)
         ocmddevicefrmnetdgm2.Parameters.AddWithValue("@dev_name", If(sel_netdevice, ""))
         Dim oread2 As OleDb.OleDbDataReader = ocmddevicefrmnetdgm2.ExecuteReader
-        oread2.Read()
-        devname = oread2(0)
+        If oread2.Read() Then
+            devname = oread2(0)
+        End If
         oread2.Close()
         'DEBUGMODE('frmNetdgm_Load (frmnetdgm)') -begin
         'NOTIFYTRACE(('dev_name in context values are assigned to the lstdevconfdet listbox'))
@@ -417,6 +419,7 @@ Public Class frmNetdgm
                 Fieldname(count) = oread5.GetFieldType(count).ToString
             Next
             Strfields = Microsoft.VisualBasic.Left(Strfields, Microsoft.VisualBasic.Len(Strfields) - 1)
+            oread5.Close()
 
             Ival = 0
 
@@ -634,8 +637,11 @@ Public Class frmNetdgm
                 'DEBUGMODE('picnetdgm_MouseMove (frmnetdgm)') -begin
                 'NOTIFYTRACE(('if coordinated are in range ,then the cursor icon is changed to hand shape'))
                 'DEBUGMODE('picnetdgm_MouseMove (frmnetdgm)') -end
-                Dim pointerback As New System.IO.MemoryStream(My.Resources.Hand)
-                picnetdgm.Cursor = New Cursor(pointerback)
+                If handcursor Is Nothing Then
+                    Dim pointerback As New System.IO.MemoryStream(My.Resources.Hand)
+                    handcursor = New Cursor(pointerback)
+                End If
+                picnetdgm.Cursor = handcursor
                 Exit While
             Else
                 picnetdgm.Cursor = Cursors.Default
