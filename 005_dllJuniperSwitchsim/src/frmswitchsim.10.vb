@@ -232,8 +232,9 @@ Partial Public Class frmswitchsim
         ' commands(1) is the interface name and commands(8) the VLAN it joins. An interface
         ' already listed gets its VLAN replaced rather than a second row.
         If commands(6) = "vlan" And commands(8) <> "" Then
-            Dim vlancmd As New OleDbCommand("select * from vlan_interfacedet_temp where int_name=?", con)
+            Dim vlancmd As New OleDbCommand("select * from vlan_interfacedet_temp where int_name=? and dev_ref=?", con)
             vlancmd.Parameters.AddWithValue("?", commands(1))
+            vlancmd.Parameters.AddWithValue("?", dev_num)
             devres = vlancmd.ExecuteReader
             If Not devres.HasRows Then
                 devres.Read()
