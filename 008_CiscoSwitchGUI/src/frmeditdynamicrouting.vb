@@ -166,9 +166,7 @@ Public Class frmeditdynamicrouting
             stripadd = dbRead.Item(0)
             strmaskadd = dbRead.Item(1)
             strnwno = functoret_netnum(stripadd, strmaskadd)
-            ' Only a row whose network equals the previous row's is skipped, so the same network
-            ' returned in non-adjacent rows is listed twice.
-            If strnwno <> strtmpnwno Then
+            If strnwno <> strtmpnwno And InStr(vbCrLf & txtripnetwork.Text, vbCrLf & strnwno & vbCrLf) = 0 Then
                 txtripnetwork.Text = txtripnetwork.Text & strnwno & Chr(13) & Chr(10)
             End If
             strtmpnwno = strnwno
