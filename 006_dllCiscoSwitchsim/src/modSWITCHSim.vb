@@ -289,6 +289,7 @@ line_exit:
                 expfilepath = Mid(expfilepath, ps11)
                 expfilepath = "\" & expfilepath
             End If
+            pc12 = InStr(expfilepath, "def_switchsim")
 
             If pc12 > 0 Then
                 expfilepath = Mid(expfilepath, pc12)
