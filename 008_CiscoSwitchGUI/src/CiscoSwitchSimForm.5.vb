@@ -904,6 +904,7 @@ Partial Public Class CiscoSwitchSimForm
                 expfilepath = Mid(expfilepath, pos1)
                 expfilepath = "\" & expfilepath
             End If
+            pos2 = InStr(expfilepath, "def_switchsim")
 
             If pos2 > 0 Then
                 expfilepath = Mid(expfilepath, pos2)
