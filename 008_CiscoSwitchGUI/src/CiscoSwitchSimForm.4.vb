@@ -324,12 +324,11 @@ Partial Public Class CiscoSwitchSimForm
 
                 card = mytext.ReadLine()
                 card = Trim(card)
-                If card = "framemap" Then
+                If card = "framemap" Or card = "intdevice" Then
 
                     Exit While
                 End If
 
-            End While
 
 
             schar = InStr(card, "EOR")
@@ -363,18 +362,19 @@ Partial Public Class CiscoSwitchSimForm
                 End If
 
             End If
+            End While
 
 
             dr.Close()
 
             mytext.Close()
-        End If
         ' The row opened after the last EOR receives no fields, so it is deleted by its index
         ' before the key column is dropped.
         cmd1 = New OleDbCommand("DELETE * from port_security where rec_index = " & rec_index, con)
         cmd1.ExecuteNonQuery()
         cmd1 = New OleDbCommand("ALTER TABLE port_security DROP COLUMN rec_index", con)
         cmd1.ExecuteNonQuery()
+        End If
 
     End Sub
     ''' <summary>
@@ -403,7 +403,7 @@ Partial Public Class CiscoSwitchSimForm
 
                 card = mytext.ReadLine()
                 card = Trim(card)
-                If card = "framemap" Then
+                If card = "framemap" Or card = "intdevice" Then
 
                     Exit While
                 End If
