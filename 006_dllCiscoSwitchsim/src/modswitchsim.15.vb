@@ -58,7 +58,7 @@ Partial Module modswitchsim
             ' Worked example: priority 128 becomes "128", length 3, so Space(10 - 3) pads the
             ' Prio.Nbr column to 10 characters.
             lensportpriority = CStr(sportpriority)
-            lensportpriority = Len(lensportpriority)
+            lensportpriority = Len(CStr(lensportpriority))
 
 
             ''checking whether the neighbor dev and intf is a designated port of that switch,for that vlan number.
@@ -136,7 +136,7 @@ Partial Module modswitchsim
 
 
             lensportpriority = CStr(sportpriority)
-            lensportpriority = Len(lensportpriority)
+            lensportpriority = Len(CStr(lensportpriority))
             scmd1 = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & tmpdevind, Connection)
             scmd1.Parameters.AddWithValue("?", tempport)
             rdstp = scmd1.ExecuteReader()
@@ -177,7 +177,7 @@ Partial Module modswitchsim
         Dim rswtch_indx As Integer = functofnddevid(rswitchname)
 
         ' VLAN 1 gives "VLAN0001".
-        rbrdgnw = "VLAN000" & vlannum & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & rbrdgpriority & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & rbrdghlotime & " sec" & " Max Age " & rbrdgmaxage & " sec Forward Delay " & rbrdgfwdtime & " sec"
+        rbrdgnw = "VLAN" & vlannum.ToString("0000") & vbCrLf & "Spanning tree enabled protocol ieee" & vbCrLf & "Root ID Priority " & rbrdgpriority & vbCrLf & "Address " & rtmacaddr & vbCrLf & "Cost 19" & vbCrLf & "Hello Time " & rbrdghlotime & " sec" & " Max Age " & rbrdgmaxage & " sec Forward Delay " & rbrdgfwdtime & " sec"
         rbrdgnw = rbrdgnw & vbCrLf & "Interface        Role    Sts   Cost  Prio.Nbr  Type"
         Dim scmd As OleDbCommand
         Dim sportpriority As Long
@@ -203,7 +203,7 @@ Partial Module modswitchsim
             End If
             rd.Close()
             lensportpriority = CStr(sportpriority)
-            lensportpriority = Len(lensportpriority)
+            lensportpriority = Len(CStr(lensportpriority))
             scmd = New OleDbCommand("select next_hop_devname from temptbl where int_name=? and ref=" & rswtch_indx, Connection)
             scmd.Parameters.AddWithValue("?", If(rswintname, ""))
 
