@@ -329,6 +329,9 @@ Public Class frminterfacefeatureedit
                             validateipaddandmask = False
                             Exit Function
                         End If
+                    Else
+                        validateipaddandmask = False
+                        Exit Function
                     End If
                 Next
             End If
