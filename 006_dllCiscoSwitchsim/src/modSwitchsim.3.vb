@@ -134,7 +134,7 @@ Partial Module modswitchsim
         End While
         rd.Close()
 
-        If master_ip <> "UA" And master_mask <> "UA" Then
+        If master_ip <> "UA" And master_ip <> "NA" And master_ip <> "Unassigned" And master_mask <> "UA" And master_mask <> "NA" And master_mask <> "Unassigned" Then
             ip1 = Split(master_ip, ".")
             mask1 = Split(master_mask, ".")
             net_add1 = (CLng(ip1(0)) And CLng(mask1(0)))
@@ -217,7 +217,7 @@ Partial Module modswitchsim
                 End While
                 rd1.Close()
 
-                If master_ip <> "UA" And master_mask <> "UA" Then
+                If master_ip <> "UA" And master_ip <> "NA" And master_ip <> "Unassigned" And master_mask <> "UA" And master_mask <> "NA" And master_mask <> "Unassigned" Then
                     ip1 = Split(master_ip, ".")
                     mask1 = Split(master_mask, ".")
                     sub_net_add1 = (CLng(ip1(0)) And CLng(mask1(0)))
@@ -345,7 +345,7 @@ Partial Module modswitchsim
                             End While
                             rd1.Close()
 
-                            If master_ip <> "UA" And master_mask <> "UA" Then
+                            If master_ip <> "UA" And master_ip <> "NA" And master_ip <> "Unassigned" And master_mask <> "UA" And master_mask <> "NA" And master_mask <> "Unassigned" Then
                                 ip1 = Split(master_ip, ".")
                                 mask1 = Split(master_mask, ".")
                                 sub_net_add1 = (CLng(ip1(0)) And CLng(mask1(0)))
