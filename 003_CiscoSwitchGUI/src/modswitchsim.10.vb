@@ -96,10 +96,10 @@ Partial Module modswitchsim
     Private Sub update_ripospfandeigrp_tableforl2frame(ByVal l2frame As Integer, ByVal dev_num As Integer)
         Dim rec_add As OleDbCommand
         ' l2frame and dev_num are Integers, so concatenating them adds only digits to the SQL. The
-        ' row is matched on interface_type alone, without the sub-interface number, so a
-        ' sub-interface check writes to its parent interface's row.
+        ' row is interface_type at the interface prompt, and the sub-interface row, interface and
+        ' number joined by a dot, at the sub-interface prompt.
         rec_add = New OleDbCommand("UPDATE " & swiptbl & " SET " & " l2_frame " & " = " & CStr(l2frame) & " where int_name = ? and ref = " & dev_num, Connection)
-        rec_add.Parameters.AddWithValue("?", If(interface_type, ""))
+        rec_add.Parameters.AddWithValue("?", If(prompt = "(config-subif)#", interface_type & "." & subint_num, If(interface_type, "")))
 
         rec_add.ExecuteNonQuery()
 
@@ -346,9 +346,10 @@ Partial Module modswitchsim
             End If
             update_otherconfiguredevicetable(routvbles, routlen, strCmdTyped)
         End If
-        ' Runs for every accepted command, not only vlan ones, and writes nothing when
-        ' routvalues(0) is empty.
-        updateconfvariablefor_switchportaccvlannum()
+        ' Runs for switchport access vlan only, and writes nothing when routvalues(0) is empty.
+        If StrComp(strCmdTyped, "switchport access vlan", CompareMethod.Text) = 0 Then
+            updateconfvariablefor_switchportaccvlannum()
+        End If
         fetch_devicenamefor_assignedhostname(strCmdTyped)
     End Sub
     ''' <summary>
@@ -514,6 +515,7 @@ Partial Module modswitchsim
 
                 oda_sm = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = ? ", Connection)
                 oda_sm.SelectCommand.Parameters.AddWithValue("?", If(routvbles(iter), ""))
+                dt_sm.Rows.Clear()
                 oda_sm.Fill(dt_sm)
                 For Each rowsm As DataRow In dt_sm.Rows
 
