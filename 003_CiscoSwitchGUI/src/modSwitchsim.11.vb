@@ -67,9 +67,10 @@ Partial Module modswitchsim
             Next
 
         Next
-        ' Static routes of the current device are cleared every time this runs, whichever
-        ' variables were reset.
-        static_route_remove(deviceused)
+        ' Static routes are removed only for a "no ip route" command.
+        If StrComp(strcmdtyped, "no ip route", CompareMethod.Text) = 0 Or InStr(1, strcmdtyped, "no ip route ", CompareMethod.Text) = 1 Then
+            static_route_remove(deviceused)
+        End If
     End Sub
 
     Sub static_route_remove(ByVal dev_use As String)
