@@ -230,7 +230,7 @@ Partial Module modswitchsim
                 End If
             Next
         Else
-            For n As Integer = 2 To field_cnt Step 2
+            For n As Integer = 2 To field_cnt - 1 Step 2
                 If rdr.Item(n) = host_name1 Then
                     loc = rdr.GetName(n)
                     GoTo 11
@@ -285,6 +285,7 @@ Partial Module modswitchsim
         ReDim dpath_end(0)
         ' For local source 
         If dev_used_ind <> 1 Then
+            ping_success = False
             dpath_begin = mast_rout_lookup()
             If UBound(dpath_begin) > 0 Then
                 For j = 1 To UBound(dpath_begin)
