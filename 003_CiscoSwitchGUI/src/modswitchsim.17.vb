@@ -24,12 +24,18 @@ Partial Module modswitchsim
         eventhlvlcmdcmd = New OleDbCommand(seventh_lvlstr, Connection)
         eventhlvlcmdcmd.Parameters.AddWithValue("?", cmdtyped)
         eventhlvlcmdrdr = eventhlvlcmdcmd.ExecuteReader()
-        ' Only the number of rows is needed here: 0 means unknown, 2 or more means ambiguous, and
-        ' exactly 1 is handled below.
+        ' Only the number of rows is needed here: 0 means unknown, 2 or more means ambiguous unless
+        ' one equals the typed word, and exactly 1 is handled below.
+        Dim exactword As String = ""
         While eventhlvlcmdrdr.Read
             rct = rct + 1
+            If String.Equals(CStr(eventhlvlcmdrdr(1)), sqq, StringComparison.OrdinalIgnoreCase) Then exactword = CStr(eventhlvlcmdrdr(1))
         End While
         eventhlvlcmdrdr.Close()
+        If rct >= 2 And exactword <> "" Then
+            cmdtyped = exactword
+            rct = 1
+        End If
 
         If rct = 0 Then
             CommandFound = False
@@ -199,10 +205,16 @@ Partial Module modswitchsim
         eighthlvlcmdcmd = New OleDbCommand(eighth_lvlstr, Connection)
         eighthlvlcmdcmd.Parameters.AddWithValue("?", cmdtyped)
         eighthlvlcmdrdr = eighthlvlcmdcmd.ExecuteReader()
+        Dim exactword As String = ""
         While eighthlvlcmdrdr.Read
             rct = rct + 1
+            If String.Equals(CStr(eighthlvlcmdrdr(1)), sqq, StringComparison.OrdinalIgnoreCase) Then exactword = CStr(eighthlvlcmdrdr(1))
         End While
         eighthlvlcmdrdr.Close()
+        If rct >= 2 And exactword <> "" Then
+            cmdtyped = exactword
+            rct = 1
+        End If
         If rct = 0 Then
             CommandFound = False
             eighth_lvlstrb = "SELECT * From tblsublabcmds7 WHERE tblsublabcmds7.command like '" & sq & "' and ref in(SELECT tblsublabcmds6.tbl_index From tblsublabcmds6 WHERE tblsublabcmds6.tbl_index like '" & tblind(6) & "' and ref in(SELECT tblsublabcmds5.tbl_index From tblsublabcmds5 WHERE tblsublabcmds5.tbl_index like '" & tblind(5) & "' and ref in(SELECT tblsublabcmds4.tbl_index From tblsublabcmds4 WHERE tblsublabcmds4.tbl_index like '" & tblind(4) & "' " & " and ref in(SELECT tblsublabcmds3.tbl_index From tblsublabcmds3 WHERE tblsublabcmds3.tbl_index like '" & tblind(3) & "' and ref in(SELECT tblsublabcmds2.tbl_index From tblsublabcmds2 WHERE tblsublabcmds2.tbl_index " & " like '" & tblind(2) & "' and ref in(SELECT tblsublabcmds1.tbl_index " & " From tblsublabcmds1 WHERE tblsublabcmds1.tbl_index like '" & tblind(1) & "' and ref in(select tblsublabcmds.tbl_index from tblsublabcmds where tblsublabcmds.tbl_index like '" & tblind(0) & "' and tblsublabcmds.ref = " & dev_used_ind & " ))))))) "
