@@ -258,10 +258,14 @@ Partial Module modswitchsim
                     Else
                         'Here means the command has neither sl nor po
                         'Extracting the port only
-                        trimmedcmd = Left(cmd, Len(cmd) - 1)
-                        ' With no "/" or "." only the last character is split off, so "interface
-                        ' vlan1" becomes "interface vlan 1".
-                        intf = Right(cmd, 1)
+                        ' With no "/" or "." the trailing digits are split off, so "interface
+                        ' vlan10" becomes "interface vlan 10".
+                        Dim dig_index As Integer = Len(cmd)
+                        Do While dig_index > 1 AndAlso Char.IsDigit(cmd, dig_index - 2)
+                            dig_index = dig_index - 1
+                        Loop
+                        trimmedcmd = Left(cmd, dig_index - 1)
+                        intf = Mid(cmd, dig_index)
                     End If
                     cmdtobesent = trimmedcmd + " " + intf
                 Else : cmdtobesent = qrec
