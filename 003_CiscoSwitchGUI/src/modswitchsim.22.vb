@@ -360,13 +360,14 @@ Partial Module modswitchsim
         If InStr(UCase(interface_type), "ETHERNET") > 0 Or InStr(UCase(interface_type), "FASTETHERNET") > 0 Then
             cmd = New OleDbCommand("SELECT * from " & swiptbl & " where int_name = ? and ref = " & dev_no & "   ", Connection)
             cmd.Parameters.AddWithValue("?", If(interface_type, ""))
-            ' The Read result is not checked, so the parent interface must already have a row in
-            ' swiptbl for this device. Otherwise reading Item(5) throws.
+            ' When the parent interface has no row in swiptbl for this device, the next-hop fields
+            ' are stored empty.
             reader = cmd.ExecuteReader
-            reader.Read()
             Dim next_hop_devname, next_hop_int As String
-            next_hop_devname = reader.Item(5)
-            next_hop_int = reader.Item(6)
+            If reader.Read() Then
+                next_hop_devname = reader.Item(5)
+                next_hop_int = reader.Item(6)
+            End If
             reader.Close()
             cmd = New OleDbCommand("INSERT into " & swiptbl & " (nwnum,int_name,next_hop_devname,next_hop_intname,int_status,ref) values('UA',?,?,?,Yes, " & dev_no & ")  ", Connection)
             cmd.Parameters.AddWithValue("?", subintname)
