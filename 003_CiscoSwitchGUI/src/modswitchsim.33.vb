@@ -304,6 +304,9 @@ Partial Module modswitchsim
 
         Dim staticout_default As Boolean
         Dim sourceprot As String = funct_toret_sourceprot1()
+        nexthop_ip = ""
+        nexthop_mask = ""
+        next_hop_devid = 0
 
 
         If dev_used_ind = 1 Then
@@ -383,8 +386,8 @@ Partial Module modswitchsim
             If dev_used_ind = 1 Then
                 bool_val = False
 
-                ' next_hop_devid is module state that is reassigned only when next_hopip was NA or
-                ' UA, so otherwise this test sees the value from an earlier call.
+                ' next_hop_devid is reset for each call and reassigned only when next_hopip was NA
+                ' or UA.
                 If Not next_hop_devid = 2 Then
                     bool_val = route_subnetcal(temp_nexthop_ip)
                 ElseIf next_hop_devid = 2 Then
