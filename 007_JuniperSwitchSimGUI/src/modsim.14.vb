@@ -416,8 +416,9 @@ Partial Module modsim
         ' Branch order matters: commands(6) is checked first. The hold-time form needs "up" in
         ' commands(3) and "down" in commands(5).
         If commands(6) = "vlan" And commands(8) <> "" Then
-            rcmd = New OleDbCommand("select * from vlan_interfacedet_temp where int_name=?", Connection)
+            rcmd = New OleDbCommand("select * from vlan_interfacedet_temp where int_name=? and dev_ref=?", Connection)
             add_textparam(rcmd, commands(1))
+            rcmd.Parameters.AddWithValue("?", str_devnum)
             rrs = rcmd.ExecuteReader
             If rrs.HasRows = False Then
                 rrs.Read()
