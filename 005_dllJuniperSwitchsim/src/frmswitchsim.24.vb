@@ -54,10 +54,11 @@ Partial Public Class frmswitchsim
             ' result is just "#".
             If prioritycount <> 0 Then
                 If prioritycount > 1 Then
-                    ' A tie on the lowest priority is settled by the smallest mac_addr in
-                    ' switch_macaddr. min compares text, so it follows numeric order only when all
-                    ' addresses share one width and letter case.
-                    cmd = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where mac_addr=(select min(mac_addr) from switch_macaddr)", modswitchsim.con)
+                    ' A tie on the lowest priority is settled by the smallest mac_addr of the tied
+                    ' devices in switch_macaddr. The order compares text, so it follows numeric
+                    ' order only when all addresses share one width and letter case.
+                    cmd = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where dev_name in (select dev_name from stp_details_pmt where bridge_priority=?) order by mac_addr", modswitchsim.con)
+                    cmd.Parameters.AddWithValue("?", devpriority)
                     cmdreader = cmd.ExecuteReader()
                     If cmdreader.HasRows Then
                         cmdreader.Read()
