@@ -175,10 +175,10 @@ Partial Module modsim
             ' result is just "#".
             If shtprioreccount <> 0 Then
                 If shtprioreccount > 1 Then 'if selcted device priority value is repeated
-                    ' With several devices sharing the lowest priority, the device with the
-                    ' smallest mac_addr in the whole switch_macaddr table becomes root, not only
-                    ' among the tied devices.
-                    stpcmd = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where mac_addr=(select min(mac_addr) from switch_macaddr)", Connection)
+                    ' With several devices sharing the lowest priority, the tied device with the
+                    ' smallest mac_addr in switch_macaddr becomes root.
+                    stpcmd = New OleDbCommand("select dev_name,mac_addr from switch_macaddr where dev_name in (select dev_name from stp_details_pmt where bridge_priority=?) order by mac_addr", Connection)
+                    stpcmd.Parameters.AddWithValue("?", selprio)
                     stpdevreader = stpcmd.ExecuteReader()
                     If stpdevreader.HasRows Then
                         stpdevreader.Read()
