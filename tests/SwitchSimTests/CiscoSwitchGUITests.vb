@@ -299,6 +299,13 @@ Public Class CiscoSwitchGUITests
         Assert.Contains("!!!!!", c.txtconsole.Text)
         c.txtconsole.AppendText("enable")
         key(Keys.Enter)
+        ' An address with an empty octet is refused, not taken.
+        For Each line In {"configure terminal", "interface vlan 1", "ip address 10..1.1 255.255.255.0"}
+            c.txtconsole.AppendText(line)
+            key(Keys.Enter)
+        Next
+        Assert.Contains("% Invalid input", c.txtconsole.Text.Substring(c.txtconsole.Text.LastIndexOf("10..1.1")))
+        key(Keys.Control Or Keys.Z)
         c.txtconsole.AppendText("sh ")
         key(Keys.Shift Or Keys.OemQuestion)
         Assert.Contains("running-config", c.txtconsole.Text)
@@ -324,11 +331,15 @@ Public Class CiscoSwitchGUITests
     Public Sub ASavedLabConfigurationLoadsBack()
         Dim f = OpenGui(True)
         Scalar("update switchvariables set SW1='Saved' where Config_Variable='hostname'")
+        Scalar("insert into port_security (port, mac_addr, ref_dev) values ('FastEthernet0/1', '0001.0002.0003', 1)")
         TestSupport.Messages(MsgBoxResult.Ok, Sub() f.Close())
         Scalar("update switchvariables set SW1='Other' where Config_Variable='hostname'")
+        Scalar("delete from port_security")
         Dim sim As New clsciscoswitchgui
         Assert.Contains("Configuration file loaded successfully into the simulator", TestSupport.Messages(MsgBoxResult.Ok, Sub() sim.loadthelab(LabPath, LabName)))
         Assert.Equal("Saved", Scalar("select SW1 from switchvariables where Config_Variable='hostname'"))
+        ' The port-security records come back, and nothing of the sections after them.
+        Assert.Equal("FastEthernet0/1:0001.0002.0003", Scalar("select group_concat(port||':'||mac_addr) from port_security"))
         CloseAll()
     End Sub
 
@@ -336,12 +347,15 @@ Public Class CiscoSwitchGUITests
     Public Sub SaveConfigurationThenLoadConfigurationRestoresTheTables()
         Dim f = OpenGui()
         Scalar("insert into vlan_info (vlan_num, vlan_name, ref_dev) values (10, 'lab', 1)")
+        Scalar("insert into port_security (port, mac_addr, ref_dev) values ('FastEthernet0/1', '0001.0002.0003', 1)")
         Assert.Contains("Configuration saved", TestSupport.WithFile("mine", Sub() ClickNode(f, "Save Configuration")))
         Scalar("update switchvariables set SW1='Other' where Config_Variable='hostname'")
         Scalar("delete from vlan_info")
+        Scalar("delete from port_security")
         Assert.Contains("Configuration file loaded successfully into the simulator", TestSupport.WithFile("mine.con", Sub() ClickNode(f, "Load Configuration")))
         Assert.Equal("SW1", Scalar("select SW1 from switchvariables where Config_Variable='hostname'"))
         Assert.Equal("lab", Scalar("select vlan_name from vlan_info where vlan_num=10"))
+        Assert.Equal("FastEthernet0/1:0001.0002.0003", Scalar("select group_concat(port||':'||mac_addr) from port_security"))
         CloseAll()
     End Sub
 

@@ -87,8 +87,13 @@ Public Class DllCiscoSwitchsimTests
         Typed("enable")
         Typed("configure terminal")
         Assert.Contains("this host name is already assigned", Typed("hostname SW2"))
+        Typed("interface range fastethernet 0/1 - 4")
+        Typed("switchport mode access")
+        Typed("exit")
         Typed("hostname Core")
         Assert.Equal("Core(config)#", LastLine())
+        ' The name is not written into the ports' vlan rows of the range left before.
+        Assert.Equal("1", Sql("select SW1 from switchvariables where Config_Variable='FastEthernet0/1_vlan'"))
     End Sub
 
     <Fact>
@@ -167,6 +172,11 @@ Public Class DllCiscoSwitchsimTests
         Typed("switchport port-security violation restrict")
         Typed("switchport port-security mac-address 0011.2233.4455")
         Typed("exit")
+        Typed("interface fa0/6")
+        Typed("switchport mode access")
+        Typed("switchport port-security")
+        Typed("switchport port-security maximum 3")
+        Typed("exit")
         Typed("interface fa0/7")
         Typed("switchport mode trunk")
         Typed("switchport trunk encapsulation dot1q")
@@ -182,6 +192,8 @@ Public Class DllCiscoSwitchsimTests
         Assert.Contains("switchport port-security mac-address 0011.2233.4455", strrun)
         Assert.Contains("192.168.1.20", strrun)
         Assert.Contains("FastEthernet0/5 is down , line protocol is down", Typed("show interfaces"))
+        ' Each port keeps its own port-security row.
+        Assert.Equal("0/5:2,0/6:3", Sql("select group_concat(port||':'||max_macaddr, ',') from (select * from port_security order by port)"))
     End Sub
 
     <Fact>
@@ -217,6 +229,18 @@ Public Class DllCiscoSwitchsimTests
         Typed("no vlan 10")
         Typed("end")
         Assert.DoesNotContain("Sales", Typed("show vlan"))
+        ' A number removed on one switch stays on another.
+        Typed("configure terminal")
+        Typed("vlan 20")
+        Typed("end")
+        ChooseInDiagram("SW2")
+        Typed("enable")
+        Typed("configure terminal")
+        Typed("vlan 20")
+        Typed("exit")
+        Typed("no vlan 20")
+        Typed("end")
+        Assert.Equal(1, Convert.ToInt32(Sql("select count(*) from vlan_info where vlan_num=20")))
     End Sub
 
     <Fact>
@@ -348,6 +372,8 @@ Public Class DllCiscoSwitchsimTests
         Assert.Contains("Configuration register is 0xF", Typed("show version"))
         Assert.Contains("Success rate is 100 percent", Typed("ping SW1"))
         Assert.Equal("R1#", LastLine())
+        ' A telnet after a ping that succeeded still refuses an unknown address.
+        Assert.Contains("% Unrecognized host", Typed("telnet 10.9.9.9"))
         Assert.Contains("!!!!!", Typed("telnet SW1"))
     End Sub
 
