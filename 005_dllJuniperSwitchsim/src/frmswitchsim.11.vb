@@ -347,159 +347,191 @@ Partial Public Class frmswitchsim
     ''' <summary>
     ''' commands(3) selects the VLAN, commands(5) is the interface name, commands(6) is the setting
     ''' and commands(7) is its value. Rows are matched by dev_name text rather than dev_num, and a
-    ''' Nothing device name is sent as an empty string. Nothing is inserted, so only existing rows
-    ''' change.
+    ''' Nothing device name is sent as an empty string. Only the interface's own row changes; an
+    ''' interface with no row yet first gets one, copied from the VLAN's rows.
     ''' </summary>
     Private Sub update_vstpinterfacetable()
+        Dim vlancol As String = "vlan_name", vlanval As Object = commands(3)
+        If number_check(commands(3)) = True Then vlancol = "vlan_id" : vlanval = CDbl(commands(3))
+        Dim rowcmd As New OleDbCommand("select int_name from vstp_interfacedet_temp where " & vlancol & "=? and dev_name=? and int_name=?", con)
+        rowcmd.Parameters.AddWithValue("?", vlanval)
+        rowcmd.Parameters.AddWithValue("?", If(system_device, ""))
+        rowcmd.Parameters.AddWithValue("?", commands(5))
+        Dim rowreader As OleDbDataReader = rowcmd.ExecuteReader()
+        Dim blnrow As Boolean = rowreader.HasRows
+        rowreader.Close()
+        If blnrow = False Then
+            rowcmd = New OleDbCommand("insert into vstp_interfacedet_temp(dev_num,dev_name,vlan_id,vlan_name,int_name) select distinct dev_num,dev_name,vlan_id,vlan_name,? from vstp_interfacedet_temp where " & vlancol & "=? and dev_name=?", con)
+            rowcmd.Parameters.AddWithValue("?", commands(5))
+            rowcmd.Parameters.AddWithValue("?", vlanval)
+            rowcmd.Parameters.AddWithValue("?", If(system_device, ""))
+            rowcmd.ExecuteNonQuery()
+        End If
         If commands(6) = "bpdu-timeout-action" Then
             ' block and log store the keyword text in the column of the same name. With any other
             ' bpdu-timeout-action value, nothing is written.
             If commands(7) = "block" Then
                 If number_check(commands(3)) = True Then
                     Dim cmd As OleDbCommand
-                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_id=? and dev_name=?", con)
+                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_id=? and dev_name=? and int_name=?", con)
                     cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.Parameters.AddWithValue("?", commands(7))
                     cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                     cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                    cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.ExecuteNonQuery()
                 Else
                     Dim cmd As OleDbCommand
-                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_name=? and dev_name=?", con)
+                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_name=? and dev_name=? and int_name=?", con)
                     cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.Parameters.AddWithValue("?", commands(7))
                     cmd.Parameters.AddWithValue("?", commands(3))
                     cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                    cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.ExecuteNonQuery()
                 End If
             ElseIf commands(7) = "log" Then
                 If number_check(commands(3)) = True Then
                     Dim cmd As OleDbCommand
-                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_id=? and dev_name=?", con)
+                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_id=? and dev_name=? and int_name=?", con)
                     cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.Parameters.AddWithValue("?", commands(7))
                     cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                     cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                    cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.ExecuteNonQuery()
                 Else
                     Dim cmd As OleDbCommand
-                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_name=? and dev_name=?", con)
+                    cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_name=? and dev_name=? and int_name=?", con)
                     cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.Parameters.AddWithValue("?", commands(7))
                     cmd.Parameters.AddWithValue("?", commands(3))
                     cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                    cmd.Parameters.AddWithValue("?", commands(5))
                     cmd.ExecuteNonQuery()
                 End If
             End If
         ElseIf commands(6) = "cost" Then
             If number_check(commands(3)) = True Then
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_id=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_id=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 ' cost and priority go through CDbl, so non-numeric text throws before the update
                 ' runs.
                 cmd.Parameters.AddWithValue("?", CDbl(commands(7)))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             Else
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_name=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_name=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(7)))
                 cmd.Parameters.AddWithValue("?", commands(3))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "disable" Then
             If number_check(commands(3)) = True Then
                 Dim cmd As OleDbCommand
                 ' disable is stored as int_status = 1, not as the keyword.
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_id=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_id=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             Else
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_name=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_name=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", commands(3))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "edge" Then
             If number_check(commands(3)) = True Then
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_id=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_id=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 ' edge and no-root-port store the setting keyword from commands(6) as the value,
                 ' because these settings take no argument in commands(7).
                 cmd.Parameters.AddWithValue("?", commands(6))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             Else
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_name=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_name=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", commands(6))
                 cmd.Parameters.AddWithValue("?", commands(3))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "mode" Then
             If number_check(commands(3)) = True Then
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_id=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_id=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", commands(7))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             Else
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_name=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_name=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", commands(7))
                 cmd.Parameters.AddWithValue("?", commands(3))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "no-root-port" Then
             If number_check(commands(3)) = True Then
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_id=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_id=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", commands(6))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             Else
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_name=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_name=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", commands(6))
                 cmd.Parameters.AddWithValue("?", commands(3))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "priority" Then
             If number_check(commands(3)) = True Then
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_id=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_id=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(7)))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(3)))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             Else
                 Dim cmd As OleDbCommand
-                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_name=? and dev_name=?", con)
+                cmd = New OleDbCommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_name=? and dev_name=? and int_name=?", con)
                 cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.Parameters.AddWithValue("?", CDbl(commands(7)))
                 cmd.Parameters.AddWithValue("?", commands(3))
                 cmd.Parameters.AddWithValue("?", If(system_device, ""))
+                cmd.Parameters.AddWithValue("?", commands(5))
                 cmd.ExecuteNonQuery()
             End If
         End If
