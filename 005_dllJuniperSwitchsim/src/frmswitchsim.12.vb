@@ -95,6 +95,7 @@ Partial Public Class frmswitchsim
         command_vlan_det.Parameters.AddWithValue("@vlan_id", reader.Item(0))
         command_vlan_det.Parameters.AddWithValue("@vlan_name", reader.Item(1))
         command_vlan_det.ExecuteNonQuery()
+        reader.Close()
     End Sub
     Public Function find_host_ips(ByVal hostname As String) As String()
         ' Slot 0 is always "", and addresses start at index 1. With no usable rows the result is a
@@ -229,6 +230,7 @@ Partial Public Class frmswitchsim
             If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                 If Not config_rename_check(routvbles, Path, cmd_typed_split(1)) Then
                     statementpathcheck = False
+                    dr.Close()
                     Return statementpathcheck
                 End If
             Else
@@ -259,6 +261,7 @@ Partial Public Class frmswitchsim
                     If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                         If Not config_rename_check(routvbles, Path, cmd_typed_split(1)) Then
                             statementpathcheck = False
+                            dr.Close()
                             Return statementpathcheck
                         End If
                     Else
@@ -280,6 +283,8 @@ Partial Public Class frmswitchsim
                     If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                         If Not config_rename_check(routvbles, Path, "") Then
                             statementpathcheck = False
+                            dr1.Close()
+                            dr.Close()
                             Return statementpathcheck
                         End If
                     Else
@@ -348,6 +353,7 @@ Partial Public Class frmswitchsim
             If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                 If Not config_rename_check(routvbles, cmd_Path, cmd_typed_split(2)) Then
                     statementpathcheck = False
+                    dr.Close()
                     Exit Sub
                 End If
             Else
@@ -386,6 +392,7 @@ Partial Public Class frmswitchsim
                     If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                         If Not config_rename_check(routvbles, cmd_Path, cmd_typed_split(2)) Then
                             statementpathcheck = False
+                            dr.Close()
                             Exit Sub
                         End If
                     Else
@@ -398,6 +405,7 @@ Partial Public Class frmswitchsim
                 nxtcmdher = dr.Item("nextcmd_same_hierarchy")
                 checkfor_endcommandin_thirdlevel(leafstmt, nxtcmdher)
             End If
+            dr.Close()
         End If
     End Sub
     Private Sub checkfor_endcommandin_thirdlevel(ByVal leafstmt As Boolean, ByVal nxtcmdher As Boolean)
@@ -437,6 +445,7 @@ Partial Public Class frmswitchsim
             If (cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate") Then
                 If Not config_rename_check(routvbles, cmd_Path, "") Then
                     statementpathcheck = False
+                    dr3.Close()
                     Exit Sub
                 End If
             Else
@@ -453,6 +462,7 @@ Partial Public Class frmswitchsim
             End If
 
         End If
+        dr3.Close()
     End Sub
 
 End Class
