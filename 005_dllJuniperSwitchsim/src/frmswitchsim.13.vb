@@ -81,6 +81,7 @@ Partial Public Class frmswitchsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, identifadderlevelcheck, cmd_typed_split(2)) = False Then
                         statementpathcheck = False
+                        reader.Close()
                         Exit Sub
                     End If
                 Else
@@ -112,6 +113,8 @@ Partial Public Class frmswitchsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, identifadderlevelcheck, "") = False Then
                                 statementpathcheck = False
+                                readerthirdlev.Close()
+                                reader.Close()
                                 Exit Sub
                             End If
                         Else
@@ -148,6 +151,7 @@ Partial Public Class frmswitchsim
                     cmdindex(2) = CInt(reader("cmd_index"))
                     leaf_stmt = CBool(reader("leaf_stmt"))
                     check_commandinthirdlevel(leaf_stmt)
+                    Exit While
                 End If
             End If
         End While
@@ -223,6 +227,7 @@ Partial Public Class frmswitchsim
                 ' reader.
                 Dim cmd1 As OleDbCommand = New OleDbCommand(query, con)
                 readerthirdlev = cmd1.ExecuteReader()
+                Try
                 readerthirdlev.Read()
                 ' Stores the full keyword from the table, so an abbreviated typed word is recorded
                 ' in expanded form.
@@ -310,6 +315,9 @@ Partial Public Class frmswitchsim
                     nxtcmdher = CBool(readerthirdlev("nextcmd_same_hierarchy"))
                     checkfor_endcommandin_fourthlevel(leaf_stmt, nxtcmdher)
                 End If
+                Finally
+                    readerthirdlev.Close()
+                End Try
             End If
         Else
             ' The verb is edit and the level-2 row is a leaf.
@@ -340,6 +348,7 @@ Partial Public Class frmswitchsim
                            "where commands1.cmd_index like '" & cmdindex(1) & "')) "
         Dim cmd As OleDbCommand = New OleDbCommand(query, con)
         readerthirdlev = cmd.ExecuteReader()
+        Try
         While (readerthirdlev.Read = True)
             identfier = CStr(readerthirdlev("command"))
             ident_syntax = cmd_typed_split(3)
@@ -390,9 +399,13 @@ Partial Public Class frmswitchsim
                     cmdindex(3) = CInt(readerthirdlev("cmd_index"))
                     leaf_stmt = CBool(readerthirdlev("leaf_stmt"))
                     check_commandinfourthlevel(leaf_stmt)
+                    Exit While
                 End If
             End If
         End While
+        Finally
+            readerthirdlev.Close()
+        End Try
 
     End Sub
 
@@ -428,6 +441,7 @@ Partial Public Class frmswitchsim
         Dim reader As OleDbDataReader = cmd2.ExecuteReader()
 
         If reader.HasRows = True Then
+            reader.Close()
             cmd_status = ""
             For j = 0 To UBound(routvbles, 1)
                 routvbles(j) = ""
@@ -452,6 +466,7 @@ Partial Public Class frmswitchsim
             End If
 
         Else
+            reader.Close()
             If cmd_typed_split(0) = "edit" And leafstmt = True Then
                 cmd_status = "Synatx error,cannot move to that hiererchy"
             ElseIf nxtcmdher = False And cmd_typed_split(0) <> "set" Then
@@ -520,6 +535,7 @@ Partial Public Class frmswitchsim
                 ' The query runs again because counting consumed the forward-only reader.
                 Dim cmd1 As OleDbCommand = New OleDbCommand(queryforthidentifier4thlev, con)
                 reader = cmd1.ExecuteReader()
+                Try
                 reader.Read()
 
                 cmd_status = ""
@@ -597,6 +613,9 @@ Partial Public Class frmswitchsim
                     nxtcmdher = CBool(reader("nextcmd_same_hierarchy"))
                     checkfor_endcommandin_fifthlevel(leaf_stmt, nxtcmdher)
                 End If
+                Finally
+                    reader.Close()
+                End Try
 
             End If
         Else
