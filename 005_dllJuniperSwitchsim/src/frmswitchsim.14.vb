@@ -72,6 +72,7 @@ Partial Public Class frmswitchsim
                         ' Tells the caller the rename or annotate check failed; this command is
                         ' not processed further.
                         statementpathcheck = False
+                        rd_tm.Close()
                         Exit Sub
                     End If
 
@@ -175,6 +176,7 @@ Partial Public Class frmswitchsim
 
                 Dim Command31 As OleDbCommand = New OleDbCommand(syntaxSQL, con)
                 rd_tm = Command31.ExecuteReader
+                Try
                 rd_tm.Read()
 
 
@@ -275,6 +277,9 @@ Partial Public Class frmswitchsim
                     Exit Sub
 
                 End If
+                Finally
+                    rd_tm.Close()
+                End Try
 
             End If
 
@@ -338,6 +343,7 @@ Partial Public Class frmswitchsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, common, cmd_typed_split(5)) = False Then
                         statementpathcheck = False
+                        rd_tm.Close()
                         Exit Sub
                     End If
 
@@ -409,9 +415,11 @@ Partial Public Class frmswitchsim
         Dim Command124 As OleDbCommand = New OleDbCommand(syntaxSQL, con)
 
         rd_tm = Command124.ExecuteReader
+        Dim has_rows As Boolean = rd_tm.HasRows
+        rd_tm.Close()
         ' The command is complete as typed. The change is applied with an empty value on the
         ' parent level's path.
-        If rd_tm.HasRows Then
+        If has_rows Then
 
             cmd_status = ""
             For i = 0 To UBound(routvbles)
@@ -477,9 +485,11 @@ Partial Public Class frmswitchsim
         Dim Command124 As OleDbCommand = New OleDbCommand(syntaxSQL, con)
 
         rd_tm = Command124.ExecuteReader
+        Dim has_rows As Boolean = rd_tm.HasRows
+        rd_tm.Close()
         ' A literal end_cmd child under level 4 means typing may stop here. The path uses tokens 1
         ' to 2 (or 3), as at level 4.
-        If rd_tm.HasRows Then
+        If has_rows Then
 
             cmd_status = ""
             For i = 0 To UBound(routvbles)
@@ -566,6 +576,7 @@ Partial Public Class frmswitchsim
             ElseIf commd_index = 1 Then
                 Dim Command31 As OleDbCommand = New OleDbCommand(syntaxSQL, con)
                 rd_tm = Command31.ExecuteReader
+                Try
                 rd_tm.Read()
 
                 cmd_status = ""
@@ -662,6 +673,9 @@ Partial Public Class frmswitchsim
 
                     Exit Sub
                 End If
+                Finally
+                    rd_tm.Close()
+                End Try
 
             End If
 
