@@ -55,6 +55,7 @@ Partial Public Class frmswitchsim
                     ' any deeper level.
                     If config_rename_check(routvbles, rout_cmd, cmd_typed_split(6)) = False Then
                         statementpathcheck = False
+                        datareader.Close()
                         Exit Sub
                     End If
 
@@ -118,7 +119,10 @@ Partial Public Class frmswitchsim
                          " From commands2 WHERE commands2.cmd_index like " & "'" & cmdindex(2) & "'" & " and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like " & "'" & cmdindex(1) & "'" & ")))))) "
 
         command1 = New OleDbCommand(strsql1, con)
-        If command1.ExecuteReader.HasRows = True Then
+        Dim endreader As OleDbDataReader = command1.ExecuteReader()
+        Dim blnEndFound As Boolean = endreader.HasRows
+        endreader.Close()
+        If blnEndFound = True Then
             cmd_status = ""
             For y = 0 To UBound(routvbles)
                 routvbles(y) = ""
@@ -225,6 +229,7 @@ Partial Public Class frmswitchsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, rout_cmd, cmd_typed_split(7)) = False Then
                         statementpathcheck = False
+                        scnd_command.Close()
                         Exit Sub
                     End If
 
@@ -267,11 +272,13 @@ Partial Public Class frmswitchsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, rout_cmd, cmd_typed_split(7)) = False Then
                                 statementpathcheck = False
+                                scnd_command.Close()
                                 Exit Sub
                             End If
 
                         Else
                             config_modify(routvbles, rout_cmd, cmd_typed_split(7))
+                            scnd_command.Close()
                             Exit Sub
                         End If
 
@@ -283,9 +290,11 @@ Partial Public Class frmswitchsim
                     Dim blnLeafState As Boolean = scnd_command("leaf_stmt")
                     Dim nxtcmdher As Boolean = scnd_command("nextcmd_same_hierarchy")
                     Call checkfor_endcommandin_eighthlevel(blnLeafState, nxtcmdher)
+                    scnd_command.Close()
                     Exit Sub
 
                 End If
+                scnd_command.Close()
             End If
 
         End If
@@ -330,6 +339,7 @@ Partial Public Class frmswitchsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, rout_cmd, cmd_typed_split(7)) = False Then
                         statementpathcheck = False
+                        datareader.Close()
                         Exit Sub
                     End If
 
@@ -366,6 +376,7 @@ Partial Public Class frmswitchsim
             End If
 
         Loop
+        datareader.Close()
 
 
     End Sub
@@ -383,7 +394,10 @@ Partial Public Class frmswitchsim
                          " From commands2 WHERE commands2.cmd_index like " & "'" & cmdindex(2) & "'" & " and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like " & "'" & cmdindex(1) & "'" & "))))))) "
 
         command1 = New OleDbCommand(strsql1, con)
-        If command1.ExecuteReader.HasRows = True Then
+        Dim endreader As OleDbDataReader = command1.ExecuteReader()
+        Dim blnEndFound As Boolean = endreader.HasRows
+        endreader.Close()
+        If blnEndFound = True Then
             cmd_status = ""
             For y = 0 To UBound(routvbles)
                 routvbles(y) = ""
