@@ -41,6 +41,7 @@ Partial Public Class frmswitchsim
                 'if the command typed by the user is a valid command the flag cmd_status is made empty
                 Dim cmdcmd8_v As New OleDbCommand(strsql_cmd8, con)
                 rec_cmd8 = cmdcmd8_v.ExecuteReader
+                Try
                 rec_cmd8.Read()
                 cmd_status = ""
                 'the stored invalid command is removed from the array and the valid command typed by the user is stored in its place
@@ -129,6 +130,9 @@ Partial Public Class frmswitchsim
                     'if the command typed is an incomplete command the hierarchies from the ninth level are called and displayed as much as possible
                     checkfor_endcommandin_ninethlevel(leaf_stmt, ns_same_hier)
                 End If
+                Finally
+                    rec_cmd8.Close()
+                End Try
             End If
         Else
             ' Reached when the verb is edit and the previous level is a leaf statement. edit
@@ -255,6 +259,7 @@ Partial Public Class frmswitchsim
                 cmd_status = ""
                 Dim cmdcmd9_re As New OleDbCommand(strsql_cmd9, con)
                 rec_cmd9 = cmdcmd9_re.ExecuteReader
+                Try
                 rec_cmd9.Read()
                 commands(8) = rec_cmd9("command")
                 cmd_smae_hier(8) = rec_cmd9("nextcmd_same_hierarchy")
@@ -288,6 +293,7 @@ Partial Public Class frmswitchsim
                 If (rec_cmd9("nextlevel") = True And UBound(cmd_typed_split) > 9) Then
                     cmdindex(9) = rec_cmd9("cmd_index")
                     leaf_stmt = rec_cmd9("leaf_stmt")
+                    check_commandintenthlevel(leaf_stmt)
                 ElseIf (rec_cmd9("nextlevel") = False And UBound(cmd_typed_split) >= 10) Then
                     cmd_status = "Command Not Found"
                 ElseIf (rec_cmd9("nextlevel") = False And UBound(cmd_typed_split) = 9) Then
@@ -326,6 +332,9 @@ Partial Public Class frmswitchsim
                     ns_same_hier = rec_cmd9("nextcmd_same_hierarchy")
                     checkfor_endcommandin_tenthlevel(leaf_stmt, ns_same_hier)
                 End If
+                Finally
+                    rec_cmd9.Close()
+                End Try
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
