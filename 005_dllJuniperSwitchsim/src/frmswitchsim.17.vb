@@ -53,6 +53,7 @@ Partial Public Class frmswitchsim
 				commands(9) = rs_cmd_readr("command")
 				cmd_smae_hier(9) = rs_cmd_readr("nextcmd_same_hierarchy")
 				blnLeafStmt(9) = rs_cmd_readr("leaf_stmt")
+				rs_cmd_readr.Close()
 				
 				'Check for edit encloses itself
 				ChkForHieriarchy(cmd_smae_hier(9), blnLeafStmt(9), 9)
@@ -124,7 +125,10 @@ Partial Public Class frmswitchsim
                     routvbles(i) = "" 'Added due to ping command(because output of this command is changing)
 				Next 
 				
-                find_rout_vbles(strsql)
+                routvbles(0) = VB.IIf(IsDBNull(rs_cmd_readr("routvar1")) = True, "", rs_cmd_readr("routvar1"))
+                routvbles(1) = VB.IIf(IsDBNull(rs_cmd_readr("routvar2")) = True, "", rs_cmd_readr("routvar2"))
+                routvbles(2) = VB.IIf(IsDBNull(rs_cmd_readr("routvar3")) = True, "", rs_cmd_readr("routvar3"))
+                routvbles(3) = VB.IIf(IsDBNull(rs_cmd_readr("routvar4")) = True, "", rs_cmd_readr("routvar4"))
 				
 				cmd_smae_syntax = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & " " & cmd_typed_split(8)
 				If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
@@ -134,6 +138,7 @@ Partial Public Class frmswitchsim
 				If StrComp(cmd_typed_split(0), "rename") = 0 Or StrComp(cmd_typed_split(0), "annotate") = 0 Then
 					If config_rename_check(routvbles, cmd_smae_syntax, cmd_typed_split(10)) = False Then
 						statementpathcheck = False
+						rs_cmd_readr.Close()
 						Exit Sub
 					End If
 				Else 
@@ -224,6 +229,7 @@ Partial Public Class frmswitchsim
 				cmd_status = ""
 			End If 
 		End If 
+		rs_cmd_readr.Close()
 	End Sub
 
 	Private Sub checkfor_endcommandin_ninethlevel(ByVal leaf_stmt As Boolean, ByVal nxtcmdher As Boolean)
@@ -269,6 +275,7 @@ Partial Public Class frmswitchsim
 			End If 
 		End If 
 		
+		rs_cmd_readr.Close()
 	End Sub
 
 	Public Sub find_rout_vbles(ByVal strsql As String)
@@ -301,6 +308,7 @@ Partial Public Class frmswitchsim
 			routvbles(3) = ""
 		End If 
 		
+		rs.Close()
 	End Sub
 
 	''' <summary>
@@ -352,7 +360,7 @@ Partial Public Class frmswitchsim
 								' InStr allows a partial path that lies on the way to
 								' search_string. nest_level 0 keeps this from matching inside a
 								' block that is off the path.
-								If InStr(search_string, hierarchy_string) <> 0 And nest_level = 0 Then
+								If InStr(search_string & " ", hierarchy_string & " ") <> 0 And nest_level = 0 Then
 									prev_hierarchy = hierarchy_string
 									If StrComp(search_string, hierarchy_string, CompareMethod.Text) <> 0 Then
 										' This continues the line-reading loop without raising
