@@ -47,6 +47,8 @@ Partial Public Class frmswitchsim
 
 
             If router_vbles(line_subble_counter) <> "" Then
+                reconstr_line_string = ""
+                opt_line_counter = 0
                 file_temp = FreeFile()
                 FileOpen(file_temp, gstrpath + "\jconfig_tmp.jcf", OpenMode.Input)
 
@@ -205,11 +207,13 @@ last_line:
                 Loop
                 FileClose(file_temp)
                 FileClose(file_temp1)
+                FileCopy(gstrpath + "\jconfig_tmp1.jcf", gstrpath + "\jconfig_tmp.jcf")
             End If
         Next
 
-        ' Each pass reads jconfig_tmp.jcf and rewrites jconfig_tmp1.jcf from it. Only this final
-        ' copy moves the result back into jconfig_tmp.jcf, the file that show_search_rvble reads.
+        ' Each pass reads jconfig_tmp.jcf, rewrites jconfig_tmp1.jcf from it and copies that back,
+        ' so the next pass sees the change. This final copy moves the result back into
+        ' jconfig_tmp.jcf, the file that show_search_rvble reads.
         file_temp = FreeFile()
         FileOpen(file_temp, gstrpath + "\jconfig_tmp.jcf", OpenMode.Output)
         file_temp1 = FreeFile()
@@ -365,7 +369,6 @@ last_line:
                     quot_diff = quot_diff + 1
                 Else
                     cmd_status = cmd_status & vbCrLf & Space((hier_level_cntr - 1) * 4) & cmds_show(i)
-                    hier_level_cntr = hier_level_cntr + 1
                 End If
 
             Next
@@ -375,13 +378,14 @@ last_line:
             If i = UBound(cmds_show) Then
                 If InStr(cmds_show(i - 1), ";") = 0 Then
                     cmd_status = cmd_status + " {" & vbCrLf & Space((hier_level_cntr) * 4) + cmds_show(UBound(cmds_show))
+                    hier_level_cntr = hier_level_cntr + 1
                     quot_diff = quot_diff + 1
                 Else
                     cmd_status = cmd_status & vbCrLf & Space((hier_level_cntr - 1) * 4) & cmds_show(UBound(cmds_show))
                 End If
             End If
 
-            hier_level_cntr = hier_level_cntr - 1
+            hier_level_cntr = hier_level_cntr - 2
 
             ' Closes quot_diff - 1 braces with indentation and the last one at column 0. Three
             ' open braces give two indented "}" and then a bare "}".
@@ -411,6 +415,7 @@ last_line:
         Dim opt_line_counter As Integer
         Dim line_string_arr() As String
         Dim isFileOpen As Integer
+        Dim change_string_arr() As String
 
         isFileOpen = FreeFile()
         router_vble_value = ""
@@ -450,7 +455,9 @@ last_line:
                             Next
                         End If
 
-                        If InStr(search_string, prefix_string) <> 0 And opt_line_counter = 0 Then
+                        change_string_arr = Split(prefix_string, " ")
+
+                        If InStr(search_string, prefix_string) <> 0 And opt_line_counter = 0 AndAlso search_substrings(UBound(change_string_arr)) = change_string_arr(UBound(change_string_arr)) Then
 
                             nextsearch_string = prefix_string
 
