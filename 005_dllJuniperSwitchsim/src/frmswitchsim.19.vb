@@ -78,8 +78,8 @@ Partial Public Class frmswitchsim
                                 ' the one below always pass.
                                 If negstrins <> "" Then
                                     ' The output order is routing-options, then protocols, then
-                                    ' the policy-options header line.
-                                    strreadline = strdeviceclausefull & vbCrLf & negstrins & vbCrLf & strreadline
+                                    ' the policy-options header line, then the policy statements.
+                                    strreadline = strdeviceclausefull & vbCrLf & negstrins & vbCrLf & strreadline & vbCrLf & policystr
                                 End If
                             Else
                                 If strdeviceclausefull = "" Then
@@ -299,7 +299,10 @@ Partial Public Class frmswitchsim
         While inrec_findbgpgro.Read()
 
             retnegstr = retnegstr & vbCrLf & Space(15) & "group " & inrec_findbgpgro.Item(0) & "{" & vbCrLf & Space(20) & "type " & inrec_findbgpgro.Item(1)
-            Dim cmd_findbgppraddre As New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdevnum, con)
+            dbpeeras = 0
+            Dim cmd_findbgppraddre As New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdevnum & " and group_name=? and type_name=?", con)
+            cmd_findbgppraddre.Parameters.AddWithValue("@group_name", inrec_findbgpgro.Item(0).ToString())
+            cmd_findbgppraddre.Parameters.AddWithValue("@type_name", inrec_findbgpgro.Item(1).ToString())
             Dim inrec_findbgppraddre As OleDbDataReader
             inrec_findbgppraddre = cmd_findbgppraddre.ExecuteReader()
             While inrec_findbgppraddre.Read()
@@ -378,10 +381,14 @@ Partial Public Class frmswitchsim
 
         inrec_getripoutput = cmd_getriproutput.ExecuteReader
         While inrec_getripoutput.Read()
-            ' Column 1 is the group name and column 2 is the export policy. A group is not closed
-            ' here; the single closing brace at column 15 is added after the neighbors.
+            ' Column 1 is the group name and column 2 is the export policy. An earlier group is
+            ' closed when the next one starts; the last group's closing brace at column 15 is
+            ' added after the neighbors.
             rdbgropus = inrec_getripoutput.Item(1)
             rdbperrsp = inrec_getripoutput.Item(2)
+            If dbperrsp <> "" Then
+                dbperrsp = dbperrsp & vbCrLf & Space(15) & "}" & vbCrLf
+            End If
             dbperrsp = dbperrsp & Space(15) & "group " & rdbgropus & "{" & vbCrLf & Space(20) & "export " & rdbperrsp
         End While
         inrec_getripoutput.Close()
@@ -433,6 +440,7 @@ Partial Public Class frmswitchsim
             ' of the match-condition row.
             cmd_getactions.Parameters.AddWithValue("@policy_name", inrec_policystatement.Item(1).ToString())
             inrec_actions = cmd_getactions.ExecuteReader()
+            dbthen = ""
             If inrec_actions.HasRows Then
                 inrec_actions.Read()
                 ' Only the first action row for a policy is used, and its column 3 holds the
