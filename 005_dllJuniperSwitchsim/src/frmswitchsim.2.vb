@@ -56,7 +56,6 @@ Partial Public Class frmswitchsim
         ' Doubling the quote stops a typed ' from ending the SQL string literal. Every typed word
         ' ends up inside the LIKE literals below.
         cmd_typed_banner = Replace(cmd_typed_banner, "'", "''") 'replace all ' character with ''
-        cmd_typed_banner = Replace(cmd_typed_banner, "[", "''") 'replace all [ character with ''
 
         cmd_typed_split = Split(cmd_typed_banner, " ")
 
@@ -317,9 +316,9 @@ Partial Public Class frmswitchsim
         Else
 
             If counter >= 2 Then 'more than one second level command found
-                ' Only cmd_status records the ambiguity. status stays unassigned, so this function
-                ' returns Nothing.
+                ' cmd_status records the ambiguity, and the same text is returned as status.
                 cmd_status = "Ambigiuos Command"
+                status = "Ambigiuos Command"
             Else
 
                 'only one second level command found
@@ -500,9 +499,10 @@ Partial Public Class frmswitchsim
 
         Else
             If counter >= 2 Then
-                ' As at the second level, only cmd_status is set here, and the returned status
-                ' stays Nothing.
+                ' As at the second level, cmd_status is set here and the same text is returned
+                ' as status.
                 cmd_status = "Ambigiuos Command"
+                status = "Ambigiuos Command"
 
             Else
                 If counter = 1 Then
