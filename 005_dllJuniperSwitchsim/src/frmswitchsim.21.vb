@@ -139,7 +139,7 @@ Partial Public Class frmswitchsim
             Dim peeras As Int64
             peeras = tmprd2.Item(0)
             peeraddress = tmprd2.Item(1)
-            tmpstr = tmpstr & vbCrLf & tmprd2.Item(1) & Space(18 - Len(peeraddress)) & peeras & Space(7 - Len(CStr(peeras))) & "NA     " & "NA      " & "NA    " & "NA"
+            tmpstr = tmpstr & vbCrLf & tmprd2.Item(1) & Space(Math.Max(0, 18 - Len(peeraddress))) & peeras & Space(Math.Max(0, 7 - Len(CStr(peeras)))) & "NA     " & "NA      " & "NA    " & "NA"
         End While
         tmprd2.Close()
         ' tmpstr already holds the header here, so the trailer is always appended, even with no
@@ -198,7 +198,7 @@ Partial Public Class frmswitchsim
             End If
             tmprd5.Close()
 
-            Dim tmpcmd4 As New OleDbCommand("select peer_address from BGP_negdetails_pmt where dev_num=" & devnum & " and group_name=?", con)
+            Dim tmpcmd4 As New OleDbCommand("select peer_address from BGP_negdetails_pmt where dev_num=" & devnum & " and group_name=? and peer_address <>'UA'", con)
             tmpcmd4.Parameters.AddWithValue("@grpname", grpname & "")
             tmprd5 = tmpcmd4.ExecuteReader
 
