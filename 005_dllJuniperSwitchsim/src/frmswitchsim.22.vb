@@ -115,6 +115,8 @@ Partial Public Class frmswitchsim
                     ' choosing its upstream switch. Its link back to x(z) marks the port on x(z)
                     ' designated.
                     If Not (existing) Then
+                        ReDim priority(0)
+                        ReDim macs(0)
 
                         ' connected_id now refers to the far switch, and both later root-port
                         ' queries depend on this.
@@ -142,6 +144,7 @@ Partial Public Class frmswitchsim
                                         ReDim Preserve priority(UBound(priority) + 1)
                                         macs(UBound(macs)) = functofndmacadd(reader1.Item(1))
                                         ReDim Preserve macs(UBound(macs) + 1)
+                                        reader2.Close()
                                         Exit For
                                     End If
                                     reader2.Close()
@@ -226,14 +229,20 @@ Partial Public Class frmswitchsim
 
 
                                 End If
-                                reader1.Close()
 
                             End If
+                            reader1.Close()
 
                         Else
 
 
-                            If functofinddevnameforvstp(lowest_priority) = x(z) Then
+                            connectedrootswitch = ""
+                            For i = 0 To UBound(priority) - 1
+                                If priority(i) = lowest_priority And (connectedrootswitch = "" Or macs(i) < connectedrootswitch) Then
+                                    connectedrootswitch = macs(i)
+                                End If
+                            Next
+                            If connectedrootswitch = functofndmacadd(x(z)) Then
 
 
                                 Dim cmd2 As New OleDbCommand("select interface_name,next_interface_name from interface_details_pmt where next_dev=? and dev_num=" & connected_id, con)
@@ -428,7 +437,7 @@ Partial Public Class frmswitchsim
         Dim rootdev_arr(0) As String
 
         Dim tempmacarr(0) As String
-        str = "select dev_num,dev_name,bridge_priority from vstp_details_temp where bridge_priority=(select min(bridge_priority) from vstp_details_pmt where vlan_id=" & vlnum & ")"
+        str = "select dev_num,dev_name,bridge_priority from vstp_details_temp where vlan_id=" & vlnum & " and bridge_priority=(select min(bridge_priority) from vstp_details_pmt where vlan_id=" & vlnum & ")"
 
         Dim cmd As New OleDbCommand(str, con)
         Dim count1 As Integer
@@ -598,8 +607,8 @@ Partial Public Class frmswitchsim
 
             ' select * is read by position: 2 is the port, 3 the root-port flag and 4 the
             ' designated flag. Changing the table's column order changes what is printed.
-            table_port = reader.Item(2)
-            table_priority = reader.Item(2) & ".0"
+            table_port = reader.Item(2) & ".0"
+            table_priority = findportpriority(reader.Item(2))
             Dim roothelp As Boolean
             Dim deshelp As Boolean
             roothelp = reader.Item(3)
