@@ -358,11 +358,13 @@ Partial Public Class frmswitchsim
                         If tmpflg = False Then
                             ntnodedevnum = functofnddevid(stpintreader(1))
                             Dim tmpcmd4 As New OleDbCommand("select interface_name,next_dev,next_interface_name from interface_details_pmt where dev_num=" & ntnodedevnum & " and next_dev<>'UA' order by next_dev", con)
+                            ReDim tmpintarry(0)
+                            ReDim tmpintmacaddarry(0)
                             nextdevreader = tmpcmd4.ExecuteReader
                             While nextdevreader.Read
-                                ' The priorities and MACs collected here are not cleared between
-                                ' candidates, so the minimum below covers every far-end neighbour
-                                ' seen so far in this run.
+                                ' The priorities and MACs are collected afresh for each far device,
+                                ' so the minimum below covers only that device's root-neighbour
+                                ' candidates.
                                 For j = 0 To UBound(tmparry) - 1
                                     If nextdevreader(1) = tmparry(j) Then
                                         tmpintarry(UBound(tmpintarry)) = findswitchpriority(nextdevreader(1))
@@ -392,14 +394,14 @@ Partial Public Class frmswitchsim
                                 End If
                             Next
                             ' A minimum of 0 or of the default 32768 is treated as a tie on
-                            ' priority, and the lowest MAC decides instead.
+                            ' priority, and the lowest MAC of the neighbours at that priority
+                            ' decides instead.
                             If exteminpri = 0 Or exteminpri = 32768 Then
-                                exteminpri = 32768
-                                winmacadd = tmpintmacaddarry(0)
+                                winmacadd = ""
                                 ' MACs are compared as text, so they must all share one format for
                                 ' the smallest string to be the smallest address.
                                 For k = 0 To UBound(tmpintmacaddarry) - 1
-                                    If tmpintmacaddarry(k) < winmacadd Then
+                                    If tmpintarry(k) = exteminpri And (winmacadd = "" Or tmpintmacaddarry(k) < winmacadd) Then
                                         winmacadd = tmpintmacaddarry(k)
                                     End If
                                 Next
@@ -442,6 +444,7 @@ Partial Public Class frmswitchsim
                         End If
                     End If
                 End While
+                stpintreader.Close()
             Next
 
         End If
