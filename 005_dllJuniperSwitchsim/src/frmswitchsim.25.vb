@@ -177,6 +177,7 @@ Partial Public Class frmswitchsim
         Dim usercount As Integer
         drcountruserslogininfo.Read()
         usercount = drcountruserslogininfo(0)
+        drcountruserslogininfo.Close()
         strus = Date.Now & " up, " & usercount & " users, load averages: 0.07, 0.02, 0.01 " & vbCrLf & _
         "USER      TTY FROM          LOGIN@         IDLE    WHAT"
         Dim cmdruserslogininfo As OleDbCommand
@@ -213,6 +214,7 @@ Partial Public Class frmswitchsim
         Dim phyinterface, speedinterface As String
         While drsib.Read()
             phyinterface = drsib(0)
+            interfacetype = ""
             ' The speed comes from the saved configuration file, which is reopened and scanned for
             ' every interface row.
             speedinterface = fndspeedofinterfacetype(phyinterface)
@@ -301,7 +303,7 @@ Partial Public Class frmswitchsim
         FileClose(filenum)
         ' The first 23 characters of the speed line are dropped, so the value must start at column
         ' 24. A line of 23 leading characters followed by "100m" yields "100m".
-        speedofinterface = Strings.Right(speedofinterface, Len(speedofinterface) - 23)
+        If Len(speedofinterface) >= 23 Then speedofinterface = Strings.Right(speedofinterface, Len(speedofinterface) - 23) Else speedofinterface = ""
         speedofinterface = Trim(speedofinterface)
         fndspeedofinterfacetype = speedofinterface
     End Function
@@ -403,6 +405,7 @@ Partial Public Class frmswitchsim
         While dr.Read()
             strintname = dr(0)
             nextintip = dr(1)
+            nbrid = ""
             ' Finds the OSPF interface, on any device, that owns the next-hop address, to learn
             ' which device is the neighbour.
             Dim cmdcopy As OleDbCommand = New OleDbCommand("SELECT interface_protocol,dev_num FROM interface_details_pmt where interface_protocol = 'o' and interface_ip = ? ", con)
@@ -430,11 +433,11 @@ Partial Public Class frmswitchsim
                     Dim splitvalueneigh() As String = Split(drneighbourid("interface_ip"), ".")
                     ' Only four-part dotted addresses are compared. Others leave nbrid unchanged.
                     If UBound(splitvaluebr) = 3 And UBound(splitvalueneigh) = 3 Then
-                        bigadd = splitvaluebr(0)
-                        smalladd = splitvalueneigh(0)
+                        bigadd = splitvaluebr(0).PadLeft(3, "0"c)
+                        smalladd = splitvalueneigh(0).PadLeft(3, "0"c)
                         For i = 1 To 3
-                            bigadd = bigadd & splitvaluebr(i)
-                            smalladd = smalladd & splitvalueneigh(i)
+                            bigadd = bigadd & splitvaluebr(i).PadLeft(3, "0"c)
+                            smalladd = smalladd & splitvalueneigh(i).PadLeft(3, "0"c)
                         Next
                         If bigadd < smalladd Then
                             nbrid = drneighbourid("interface_ip")
