@@ -342,7 +342,7 @@ skipline:
         dr.Close()
         record_count_temp = record_count_temp + 1
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         ' Names are separated by the literal text "SPACE". The appended marker makes the last
         ' split piece empty, and the loop stops before it, so "p1SPACEp2" gives rows for p1 and p2
         ' only.
@@ -379,7 +379,7 @@ skipline:
         da2.Parameters.AddWithValue("?", If(strNeigName, ""))
         da2.Parameters.AddWithValue("?", l1)
         Dim dr2 As System.Data.OleDb.OleDbDataReader = da2.ExecuteReader
-        If Not dr2.HasRows Then
+        If dr2.HasRows Then
             Dim da5 As New OleDbCommand("DELETE * from neighbors_temp where neighbor_name = ? and dev_num = ?", con)
             da5.Parameters.AddWithValue("?", If(strNeigName, ""))
             da5.Parameters.AddWithValue("?", l1)
@@ -396,7 +396,7 @@ skipline:
         ' As with groups, the next index follows the highest neigh_index over all devices.
         record_count_temp = record_count_temp + 1
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         strPolicy = strPolicy & "SPACE"
         larray = Split(strPolicy, "SPACE")
         For lM5 = 0 To UBound(larray) - 1
@@ -441,7 +441,7 @@ skipline:
         dr1.Close()
         ' Any row with the same policy, term and value on this device is removed first, so
         ' repeating the command does not add a duplicate.
-        Dim da5 As New OleDbCommand("DELETE * from from_matchconditions_temp where policy_name = ? and term_name = ? and protocol = ? and dev_num = ?", con)
+        Dim da5 As New OleDbCommand("DELETE * from from_matchconditions_temp where policy_name = ? and term_name = ? and " & If(commands(6) = "prefix-list", "prefix_list", "protocol") & " = ? and dev_num = ?", con)
         da5.Parameters.AddWithValue("?", If(strPolicy, ""))
         da5.Parameters.AddWithValue("?", If(strTerm, ""))
         da5.Parameters.AddWithValue("?", larray(1))
