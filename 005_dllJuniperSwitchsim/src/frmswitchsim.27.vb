@@ -177,7 +177,7 @@ Partial Public Class frmswitchsim
             Do While objReaderCmd.Read()
                 Dim cmdUpdateActiveAreaBack As New OleDb.OleDbCommand("UPDATE area_temp" _
                         & " SET con_to_backbone = false" _
-                        & " where dev_num = " & objReaderCmd.Item(0), con)
+                        & " where area_num = " & objReaderCmd.Item(0) & " and dev_num = " & intDevNumTemp, con)
                 cmdUpdateActiveAreaBack.ExecuteNonQuery()
             Loop
             objReaderCmd.Close()
@@ -235,6 +235,7 @@ Partial Public Class frmswitchsim
             objReaderCmd.Close()
             Exit Sub
         End If
+        objReaderCmd.Close()
 
         Dim cmdGetOspfIfNeighbor As New OleDb.OleDbCommand("select max(ospf_index) from ospf_neighbors_temp", con)
         objReaderCmd = cmdGetOspfIfNeighbor.ExecuteReader()
@@ -327,6 +328,7 @@ Partial Public Class frmswitchsim
             If m_objreadercmd.Item(0) = "T" Or m_objreadercmd.Item(0) = "S" Then
                 blnIsInter = False
                 strError = "Stub areas cannot act as transit areas"
+                m_objreadercmd.Close()
                 GoTo skip_ISIT
 
             End If
@@ -409,13 +411,17 @@ Partial Public Class frmswitchsim
                        & " where area_num = " & m_objreadercmd.Item(0), con)
                         cmdSelect.ExecuteNonQuery()
                     Loop
+                    m_objreadercmd.Close()
 
                     ' This shifts later entries left to remove entry j, then shrinks the array by
                     ' one.
                     For m = j To UBound(gstrVLinkPair) - 1
                         gstrVLinkPair(m) = gstrVLinkPair(m + 1)
                     Next m
-                    If UBound(gstrVLinkPair) <= 0 Then Exit For
+                    If UBound(gstrVLinkPair) <= 0 Then
+                        gstrVLinkPair(0) = ""
+                        Exit For
+                    End If
                     ReDim Preserve gstrVLinkPair(UBound(gstrVLinkPair) - 1)
                     Exit For
                 End If
@@ -467,7 +473,7 @@ skip_ISIT:
             objReadercmd = cmdGetCommands.ExecuteReader()
             Do While objReadercmd.Read
                 Dim strtemp As String
-                strtemp = objReadercmd("command_desc")
+                strtemp = IIf(IsDBNull(objReadercmd("command_desc")), "", objReadercmd("command_desc"))
                 ' Descriptions of 93 or more characters are cut after 80 and continued on a new
                 ' line indented 13 spaces. Example: 100 characters gives 80, a line break, 13
                 ' spaces, then 20. Descriptions of 81 to 92 characters stay on one line.
@@ -546,6 +552,8 @@ skip_ISIT:
 
                 Loop
                 objReadercmd.Close()
+            Else
+                objReadercmd.Close()
             End If
         End If
 
@@ -575,9 +583,9 @@ skip_ISIT:
             cmd_typed_banner = "omcmd " & cmd_typed_banner
         End If
 
-        ' Quotes are doubled, and "[" is also replaced by two quotes before splitting.
+        ' Quotes are doubled, and "[" is written "[[]" so LIKE matches it literally.
         cmd_typed_banner = VB.Replace(cmd_typed_banner, "'", "''")
-        cmd_typed_banner = VB.Replace(cmd_typed_banner, "[", "''")
+        cmd_typed_banner = VB.Replace(cmd_typed_banner, "[", "[[]")
         cmd_typed_split = VB.Split(cmd_typed_banner, " ")
         Dim cmd_words() As String
         cmd_words = VB.Split(cmd_typed_banner, " ")
