@@ -306,6 +306,7 @@ Partial Public Class frmswitchsim
             End If
 
         Loop
+        reader.Close()
         Return cmd_help
     End Function
     Private Sub check_help_commandinsixthlevel(ByVal cmd_typed As String, ByVal leaf_stmt As Boolean)
@@ -315,7 +316,7 @@ Partial Public Class frmswitchsim
         Dim reader As OleDbDataReader
         Dim Cmd_comp As OleDbCommand
         Dim matchedcommand As Integer
-        Dim slash As String = "'"
+        Dim slash As String = ""
         Dim nxtcmdhrchy As Boolean
 
         Dim Command_searching As String
