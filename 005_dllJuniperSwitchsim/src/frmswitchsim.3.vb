@@ -115,6 +115,7 @@ Partial Public Class frmswitchsim
                 ElseIf cmdread("nextlevel") = True And cmd_typed_words = 3 Then
                     cmdindex(3) = cmdread(0)
                     anglebrac_checkfor_fourthlevel = check_nextcommandin_fifthlevel()
+                    cmdread.Close() 'Close the reader
                     Exit Function
                 End If
                 Exit While
