@@ -56,6 +56,7 @@ Partial Public Class frmswitchsim
                     cmdindex(6) = anglebracreader("cmd_index")
                     anglebracskipopt = anglebracreader("leaf_stmt")
                     check_help_commandinseventhlevel(cmd_typed, anglebracskipopt)
+                    Exit While
 
 
                 End If
@@ -235,6 +236,7 @@ Partial Public Class frmswitchsim
                     cmdindex(7) = anglebracreader("cmd_index")
                     anglebracskipopt = anglebracreader("leaf_stmt")
                     check_help_commandineighthlevel(cmd_typed, anglebracskipopt)
+                    Exit While
 
 
                 End If
@@ -388,6 +390,7 @@ Partial Public Class frmswitchsim
                     anglebracskipopt = anglebracreader("leaf_stmt")
 
                     check_help_commandinninethlevel(cmd_typed, anglebracskipopt)
+                    Exit While
 
 
                 End If
