@@ -108,6 +108,7 @@ Partial Public Class frmswitchsim
                     nxtlevel = reader5("leaf_stmt")
 
                     check_help_commandintenthlevel(cmd_typed, nxtlevel)
+                    Exit Do
                 End If
 
             End If
@@ -240,7 +241,7 @@ Partial Public Class frmswitchsim
         If mode = "om" Then cmd_typed_banner = "omcmd " & cmd_typed_banner
         cmd_typed_banner = Replace(cmd_typed_banner, "'", "''")
 
-        cmd_typed_banner = Replace(cmd_typed_banner, "[", "''")
+        cmd_typed_banner = Replace(cmd_typed_banner, "[", "[[]")
 
         cmd_typed_split = Split(cmd_typed_banner, " ")
         Dim cmd_typed_while_splitting() As String
