@@ -56,12 +56,13 @@ Partial Public Class frmswitchsim
 
                             ' Pads so the description starts at column 41. For example, a
                             ' 4-character name gets 36 spaces.
-                            cmd_help &= Space(40 - Len(dbRd.Item("command"))) & dbRd.Item("command_desc")
+                            cmd_help &= Space(40 - If(dbRd.Item("command") = "end_cmd", Len("carriage return"), Len(dbRd.Item("command")))) & dbRd.Item("command_desc")
 
                         End If
                     End While
                     dbRd.Close()
                 ElseIf UBound(cmd_typed_split) > 2 Then
+                    dbRd.Close()
 
                 End If
             ElseIf counter = 1 Then
