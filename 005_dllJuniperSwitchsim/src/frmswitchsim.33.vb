@@ -68,7 +68,20 @@ Partial Public Class frmswitchsim
                     Loop
                     ib.Close()
                 Else
-                    Call UBound(cmd_typed_split)
+                    com = New OleDbCommand(CMD, con)
+                    com.Parameters.AddWithValue("?", cmddata)
+                    ib = com.ExecuteReader
+                    Do While ib.Read
+                        If ib("command") = cmd_typed_split(5) Then
+                            commands(4) = ib("command")
+                            cmdindex(5) = ib("cmd_index")
+                            If ib("nextlevel") = True Then
+                                Call check_help_commandinsixthlevel_withoutspace(ib("leaf_stmt"))
+                            End If
+                            Exit Do
+                        End If
+                    Loop
+                    ib.Close()
                 End If
 
 
@@ -195,7 +208,20 @@ Partial Public Class frmswitchsim
                     Loop
                     ib.Close()
                 Else
-                    Call UBound(cmd_typed_split)
+                    com = New OleDbCommand(CMD, con)
+                    com.Parameters.AddWithValue("?", cmddata)
+                    ib = com.ExecuteReader
+                    Do While ib.Read
+                        If ib("command") = cmd_typed_split(6) Then
+                            commands(5) = ib("command")
+                            cmdindex(6) = ib("cmd_index")
+                            If ib("nextlevel") = True Then
+                                Call check_help_commandinseventhlevel_withoutspace(ib("leaf_stmt"))
+                            End If
+                            Exit Do
+                        End If
+                    Loop
+                    ib.Close()
                 End If
 
 
@@ -310,7 +336,20 @@ Partial Public Class frmswitchsim
                     Loop
                     ib.Close()
                 Else
-                    Call UBound(cmd_typed_split)
+                    com = New OleDbCommand(CMD, con)
+                    com.Parameters.AddWithValue("?", cmddata)
+                    ib = com.ExecuteReader
+                    Do While ib.Read
+                        If ib("command") = cmd_typed_split(7) Then
+                            commands(6) = ib("command")
+                            cmdindex(7) = ib("cmd_index")
+                            If ib("nextlevel") = True Then
+                                Call check_help_commandineighthlevel_withoutspace(ib("leaf_stmt"))
+                            End If
+                            Exit Do
+                        End If
+                    Loop
+                    ib.Close()
                 End If
 
 
