@@ -141,8 +141,8 @@ Partial Public Class frmswitchsim
         End If
     End Sub
     ''' <summary>
-    ''' This is the same "&lt;" fallback as for level 7, applied to commands8 and word 8. It has no
-    ''' Exit While, so every "&lt;" row that validates the word adds its own listing or descent.
+    ''' This is the same "&lt;" fallback as for level 7, applied to commands8 and word 8. Only the
+    ''' first "&lt;" row that validates the word adds its listing or descent, then the loop ends.
     ''' </summary>
     Private Sub anglebrac_checkfor_helpcmdineigthlevel_withoutspace()
         Dim dr10 As OleDb.OleDbDataReader
@@ -173,6 +173,7 @@ Partial Public Class frmswitchsim
                     End If
                     cmd_help = cmd_help & Space(40 - Len(dr10.Item("command"))) & dr10.Item("command_desc")
                 End If
+                Exit While
             End If
         End While
         dr10.Close()
