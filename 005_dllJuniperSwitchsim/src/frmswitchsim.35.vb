@@ -22,7 +22,7 @@ Partial Public Class frmswitchsim
         ' word is bound as a parameter, while the indexes are concatenated into the text.
         sqlquery = ("SELECT * From commands10 WHERE commands10.command like ? and ref in(SELECT commands9.cmd_index From commands9 WHERE commands9.cmd_index like '" + CStr(cmdindex(9)) + "' and ref in(SELECT commands8.cmd_index From commands8 WHERE commands8.cmd_index like '" + CStr(cmdindex(8)) + "' and ref in(SELECT commands7.cmd_index From commands7 WHERE commands7.cmd_index like '" + CStr(cmdindex(7)) + "' and ref in(SELECT commands6.cmd_index From commands6 WHERE commands6.cmd_index like '" + CStr(cmdindex(6)) + "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" + CStr(cmdindex(5)) + "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" + CStr(cmdindex(4)) + "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" + CStr(cmdindex(3)) + "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" + CStr(cmdindex(2)) + "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" + CStr(cmdindex(1)) + "'))))))))) ")
         Dim command As New OleDbCommand(sqlquery, con)
-        command.Parameters.AddWithValue("?", cmd_typed_split(10))
+        command.Parameters.AddWithValue("?", search_pattern)
         ' The reader is forward-only, so this pass only counts the rows. The same query is
         ' executed again below to read them.
         reader = command.ExecuteReader
@@ -38,7 +38,7 @@ Partial Public Class frmswitchsim
         ElseIf count >= 2 Then
             If UBound(cmd_typed_split) = 10 Then
                 Dim command1 As New OleDbCommand(sqlquery, con)
-                command1.Parameters.AddWithValue("?", cmd_typed_split(10))
+                command1.Parameters.AddWithValue("?", search_pattern)
                 reader = command1.ExecuteReader
 
                 While reader.Read
@@ -64,7 +64,7 @@ Partial Public Class frmswitchsim
         Else
             If count = 1 Then
                 Dim command1 As New OleDbCommand(sqlquery, con)
-                command1.Parameters.AddWithValue("?", cmd_typed_split(10))
+                command1.Parameters.AddWithValue("?", search_pattern)
                 reader = command1.ExecuteReader
                 reader.Read()
                 If UBound(cmd_typed_split) = 10 Then
@@ -379,7 +379,8 @@ brace_before_write:
         Dim banner_search As String
 
         banner_Line = False
-        dev_hirarchy = ""
+        dev_hirarchy = system_device
+        dev_hirarchy = "Begin " + dev_hirarchy
         banner_hstr = ""
         banner_hirarchy = ""
         banner_search = ""
@@ -504,6 +505,8 @@ brace_before_write:
                         PrintLine(FileOut, Line)
                     End If
                 Loop
+            Else
+                PrintLine(FileOut, Line)
             End If
         Loop
         FileClose(FileIn)
