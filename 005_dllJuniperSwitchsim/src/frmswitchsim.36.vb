@@ -84,7 +84,7 @@ Partial Public Class frmswitchsim
                                     inner_level = 0
                                     Do While Not EOF(file_in)
                                         line_read = LineInput(file_in)
-                                        trimmed_line = Trim(trimmed_line)
+                                        trimmed_line = Trim(line_read)
                                         If trimmed_line = strStmtToSearch Then
                                             PrintLine(file_out, line_read)
                                             Do While Not EOF(file_in)
@@ -100,6 +100,9 @@ Partial Public Class frmswitchsim
                                             PrintLine(file_out, line_read)
                                             inner_level = inner_level - 1
                                         ElseIf InStr(trimmed_line, "End") <> 0 And inner_level = 0 Then
+                                            PrintLine(file_out, Space(InStr(line_read, "End") + 4) + strStmtToSearch)
+                                            PrintLine(file_out, Space(InStr(line_read, "End") + 4) + "End")
+                                            PrintLine(file_out, line_read)
                                             Do While Not EOF(file_in)
                                                 line_read = LineInput(file_in)
                                                 PrintLine(file_out, line_read)
@@ -261,6 +264,7 @@ Partial Public Class frmswitchsim
                         Exit For
                     End If
                 Next
+                next_ip = ""
                 If Not sucess_flag Then
                     used_ip(counter) = src_ip
                     path(z) = src_ip
@@ -417,8 +421,10 @@ Partial Public Class frmswitchsim
             ' The result is encoded as "flag#k", for example "True#3": the flag says whether the
             ' destination was reached and k is the index to continue backtracking from.
             k_str = Split(fetch_otheripdet1(src_ip, strSrcIFaceProt, uip_index, uip_index2, k), "#")
-            otheripdet1 = k_str(0)
-            k = k_str(1)
+            If UBound(k_str) >= 1 Then
+                otheripdet1 = k_str(0)
+                k = k_str(1)
+            End If
             If otheripdet1 Then
                 calculate_path()
                 Exit Sub
@@ -556,6 +562,7 @@ Partial Public Class frmswitchsim
 
                     preip_sucess_flag = True
                     fetch_otheripdet1 = preip_sucess_flag & "#" & k
+                    oReader.Close()
                     Exit Function
                 End If
                 pnd_cr_z = condtocheckfor_l1(src_device, strSrcIFaceProt, next_ip, nxt_ifacename)
