@@ -243,6 +243,7 @@ Partial Public Class frmswitchsim
             End If
             If (dr10.Item(1) = des_ip And next_hopipup = True And ospf_area_cond = True) Then
                 path_check = True
+                dr10.Close()
                 Return path_check
             End If
         End While
