@@ -35,7 +35,9 @@ Partial Public Class frmswitchsim
         If (data_rw_op.HasRows()) Then
             data_rw_op.Read()
             get_subnetmask = data_rw_op(0)
-
+        Else
+            data_rw_op.Close()
+            Return False
         End If
 
         converted_ipadd_mask = con_bits_toipadd_format(get_subnetmask)
@@ -45,9 +47,9 @@ Partial Public Class frmswitchsim
         For counter = 1 To 3 Step 1
             current_subnet_extract = current_subnet_extract & "." & (CLng(current_ipadd_splitarr(counter)) And current_ipadd_mask_splitarr(counter))
         Next
-        ' This passes unless both next fields are empty or both are "UA"; a row with just one of
-        ' them filled still goes on to the subnet comparison.
-        If ((data_rw_op(1) <> "" Or data_rw_op(2) <> "") And (data_rw_op(1) <> "UA" Or data_rw_op(2) <> "UA")) Then
+        ' This passes only when both next fields are filled and neither is "UA"; otherwise the
+        ' subnet comparison is skipped.
+        If ((data_rw_op(1) <> "" And data_rw_op(2) <> "") And (data_rw_op(1) <> "UA" And data_rw_op(2) <> "UA")) Then
             Dim get_nextinterfaceip As String = data_rw_op(1)
             Dim get_nextsubnetmask As String = data_rw_op(2)
             next_ipadd_mask_splitarr = Split(get_nextinterfaceip, ".")
