@@ -155,6 +155,7 @@ Partial Public Class frmswitchsim
                             End If
 
                             If x.Item(1) = des_ip And ip = True Then
+                                x.Close()
                                 Call calculate_path()
                                 Exit Sub
                             End If
@@ -333,6 +334,7 @@ Partial Public Class frmswitchsim
                                     End If
 
                                     If x.Item(1) = des_ip And ip = True Then
+                                        x.Close()
                                         Call calculate_path()
                                         Exit Sub
                                     End If
@@ -435,7 +437,7 @@ Partial Public Class frmswitchsim
 
                                     For j = 0 To UBound(path)
                                         If path(j) = dummy Then
-                                            ReDim Preserve path(0 To j - 1)
+                                            If j = 0 Then ReDim path(0) Else ReDim Preserve path(0 To j - 1)
                                             Exit For
                                         End If
                                     Next
@@ -446,7 +448,7 @@ Partial Public Class frmswitchsim
                                 ' subnet or down), so the hop is dropped from the end of the path.
                                 i = i - 1
                                 count_temp = UBound(path) - 1
-                                ReDim Preserve path(0 To count_temp)
+                                If count_temp < 0 Then ReDim path(0) Else ReDim Preserve path(0 To count_temp)
 
                             End If
                         End While
