@@ -103,7 +103,7 @@ Partial Public Class frmswitchsim
 
         Dim query_08 As New System.Data.OleDb.OleDbCommand("select interface_details_pmt.interface_ip,interface_details_pmt.next_dev from " & _
                                        "interface_details_pmt inner join dev_names on interface_details_pmt.dev_num=dev_names.dev_num where dev_names.dev_name=?", con)
-        query_08.Parameters.AddWithValue("@dev_name", If(tel_from_use_dev, ""))
+        query_08.Parameters.AddWithValue("@dev_name", If(tel_from_sys_dev, ""))
 
         detail_rdr = query_08.ExecuteReader
         ' Among the origin device's interfaces, the one whose next_dev is the target wins. Without
@@ -144,6 +144,8 @@ Partial Public Class frmswitchsim
             interface_num = detail_rdr.Item(1)
 
         End If
+
+        detail_rdr.Close()
 
         ' user_name is the device the login came from, not the target.
         Dim query_14 As New System.Data.OleDb.OleDbCommand("insert into userlogin_info (user_name,time_info,tty_from,ref) values (?,?,?,?)", con)
