@@ -60,6 +60,7 @@ Partial Public Class frmswitchsim
 				'default rule first statemnet in bgp group is community add is exported
 				import_check = True
 				ir3.Close
+				ir2.Close()
 				Exit Function
 			End If
 			
@@ -94,16 +95,19 @@ Partial Public Class frmswitchsim
 					' counts as accepted.
 					If ir5.HasRows Then
 						ir5.Read()
-						If ir5.Item(0) = "accept" Then
+						If ir5.Item(0).ToString() = "accept" Then
 							import_check = True
+							ir5.Close()
 							Exit Do
-						ElseIf ir5.Item(0) = "reject" Then
+						ElseIf ir5.Item(0).ToString() = "reject" Then
 							'9 if then is rejetcd set to not exported
 							import_check = False
 						End If
+						ir5.Close()
 						Exit Do
 					Else
 						import_check = True
+						ir5.Close()
 						Exit Do
 					End If
 				End If
@@ -382,6 +386,7 @@ Partial Public Class frmswitchsim
 					strfnp = strfp & strfn & "tbl"
 					save_tables(strfnp)
 				Catch
+					FileClose(if1, if2)
 					cmd_status = "File Not Found"
 				End Try
 				
