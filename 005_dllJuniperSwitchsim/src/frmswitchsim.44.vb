@@ -133,6 +133,7 @@ Partial Public Class frmswitchsim
                     cmdlabco = New OleDb.OleDbCommand("select * from LabDemoConsole_Answers where labind=? and devname=?", con)
                     cmdlabco.Parameters.AddWithValue("@labind", gintlabind)
                     cmdlabco.Parameters.AddWithValue("@devname", strtmpdevname)
+                    tmpamtcounter = 0
                     rstlabconsoleans = cmdlabco.ExecuteReader()
                     Do While rstlabconsoleans.Read()
                         ' Only rows whose column 4 is true count as completed steps.
@@ -142,7 +143,7 @@ Partial Public Class frmswitchsim
                             txtincsteps(i).BackColor = Color.LightGreen
                             ' The bar widens by 3 pixels for each completed step. Example:
                             ' starting at 5, three completed steps make it 14.
-                            txtincsteps(i).Width = txtincsteps(i).Width + 3
+                            txtincsteps(i).Width = 5 + tmpamtcounter * 3
                             ' Shows "done/total", for example "2/5". The total comes from the
                             ' counter's Tag.
                             txtlabsteps(i).Text = CStr(tmpamtcounter) & "/" & CStr(strtmpstepcnt)
@@ -364,14 +365,20 @@ Partial Public Class frmswitchsim
                 ' Copies the current permanent configuration line by line into the chosen file.
                 ' The tables are saved beside it afterwards.
                 FileOpen(tmpfilenum, gstrpath & "\jconfig_pmt.jcf", OpenMode.Input, , )
-                tmpfilenum2 = FreeFile()
-                FileOpen(tmpfilenum2, strger, OpenMode.Output, , )
-                Do While Not EOF(tmpfilenum)
-                    strtmpbuf = LineInput(tmpfilenum)
-                    PrintLine(tmpfilenum2, strtmpbuf)
-                Loop
-                FileClose(tmpfilenum)
-                FileClose(tmpfilenum2)
+                Try
+                    tmpfilenum2 = FreeFile()
+                    FileOpen(tmpfilenum2, strger, OpenMode.Output, , )
+                    Try
+                        Do While Not EOF(tmpfilenum)
+                            strtmpbuf = LineInput(tmpfilenum)
+                            PrintLine(tmpfilenum2, strtmpbuf)
+                        Loop
+                    Finally
+                        FileClose(tmpfilenum2)
+                    End Try
+                Finally
+                    FileClose(tmpfilenum)
+                End Try
                 ProgressBar1.Value = lngprogress
                 lngprogress = lngprogress + 10
                 Dim lngvar As Integer
@@ -428,26 +435,38 @@ Partial Public Class frmswitchsim
             lngprogress = lngprogress + 10
             tmpbkfilenum = FreeFile()
             FileOpen(tmpbkfilenum, strfile, OpenMode.Input, , )
-            tmpmainfilenum = FreeFile()
-            FileOpen(tmpmainfilenum, gstrpath & "\jconfig_pmt.jcf", OpenMode.Output, , )
-            tmpfilenum = FreeFile()
-            FileOpen(tmpfilenum, gstrpath & "\jconfig_tmp.jcf", OpenMode.Output, , )
-            tmpfilenum2 = FreeFile()
-            FileOpen(tmpfilenum2, gstrpath & "\jconfig_tmp1.jcf", OpenMode.Output, , )
-            ProgressBar1.Value = lngprogress
-            lngprogress = lngprogress + 10
-            ' One pass writes the same lines to the permanent file and to both working copies, so
-            ' all three start identical.
-            Do While Not EOF(tmpbkfilenum)
-                strtmpfname = LineInput(tmpbkfilenum)
-                PrintLine(tmpmainfilenum, strtmpfname)
-                PrintLine(tmpfilenum, strtmpfname)
-                PrintLine(tmpfilenum2, strtmpfname)
-            Loop
-            FileClose(tmpbkfilenum)
-            FileClose(tmpmainfilenum)
-            FileClose(tmpfilenum)
-            FileClose(tmpfilenum2)
+            Try
+                tmpmainfilenum = FreeFile()
+                FileOpen(tmpmainfilenum, gstrpath & "\jconfig_pmt.jcf", OpenMode.Output, , )
+                Try
+                    tmpfilenum = FreeFile()
+                    FileOpen(tmpfilenum, gstrpath & "\jconfig_tmp.jcf", OpenMode.Output, , )
+                    Try
+                        tmpfilenum2 = FreeFile()
+                        FileOpen(tmpfilenum2, gstrpath & "\jconfig_tmp1.jcf", OpenMode.Output, , )
+                        Try
+                            ProgressBar1.Value = lngprogress
+                            lngprogress = lngprogress + 10
+                            ' One pass writes the same lines to the permanent file and to both working copies, so
+                            ' all three start identical.
+                            Do While Not EOF(tmpbkfilenum)
+                                strtmpfname = LineInput(tmpbkfilenum)
+                                PrintLine(tmpmainfilenum, strtmpfname)
+                                PrintLine(tmpfilenum, strtmpfname)
+                                PrintLine(tmpfilenum2, strtmpfname)
+                            Loop
+                        Finally
+                            FileClose(tmpfilenum2)
+                        End Try
+                    Finally
+                        FileClose(tmpfilenum)
+                    End Try
+                Finally
+                    FileClose(tmpmainfilenum)
+                End Try
+            Finally
+                FileClose(tmpbkfilenum)
+            End Try
             ProgressBar1.Value = lngprogress
             lngprogress = lngprogress + 10
             net_des = ""
