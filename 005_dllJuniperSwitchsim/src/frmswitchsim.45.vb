@@ -94,15 +94,15 @@ Partial Public Class frmswitchsim
 					End If
 				End If
 
-				If InStr(cmd_typed, " to") <> 0 Then
+				If InStr(cmd_typed & " ", " to ") <> 0 Then
 					If Split(cmd_typed, " ", -1)(1) <> "security" Then
 						'security zones and deletee everything arguments otherwise. Prevent deleteing everything of zones instead of security zones easily if error.
-						cmd_typed_split = Split(cmd_typed, "to", -1)
-						Dim tmp_cmd_split() As String = Split(Trim(cmd_typed_split(0)), " ", -1)
-						Dim temp_arg As String = cmd_typed_split(1)
+						Dim to_split() As String = Split(cmd_typed & " ", " to ", -1)
+						Dim tmp_cmd_split() As String = Split(Trim(to_split(0)), " ", -1)
+						Dim temp_arg As String = to_split(1)
 						temp_arg = Trim(temp_arg)
 						Dim temp_arg_split() As String = Split(temp_arg, " ", -1)
-						If UBound(temp_arg_split, 1) >= 0 Then
+						If temp_arg <> "" Then
 							' Rebuilds the line from the words before "to", minus the last two,
 							' followed by the text after "to". "set a b c d to x" becomes "set a b
 							' x".
@@ -135,9 +135,9 @@ Partial Public Class frmswitchsim
 					ElseIf CStr(cmd_typed_split(0)) = "run" Then
 						'operational mode. Command specified after run.
 						mode = "om"
-						' Removes every case-insensitive "run" in the line, leaving the
+						' Removes the first word ("run") from the line, leaving the
 						' operational command to complete.
-						cmd_typed = Replace(cmd_typed, "run", "", 1, -1, CompareMethod.Text)
+						cmd_typed = Mid(cmd_typed, InStr(cmd_typed & " ", " ") + 1)
 						cmd_typed = LTrim(cmd_typed)
 						Call help_CmdComplete(cmd_typed, cmd)
 						mode = "cm"
@@ -159,7 +159,7 @@ Partial Public Class frmswitchsim
 					ElseIf CStr(cmd_typed_split(0)) = "run" Then
 						'operational mode. Command specified after run.
 						mode = "om"
-						cmd_typed = Replace(cmd_typed, "run", "", 1, -1, CompareMethod.Text)
+						cmd_typed = Mid(cmd_typed, InStr(cmd_typed & " ", " ") + 1)
 						cmd_typed = LTrim(cmd_typed)
 						Call help_CmdComplete(cmd_typed, cmd)
 						mode = "cm"
@@ -318,10 +318,10 @@ Partial Public Class frmswitchsim
 					End If
 					cmd_typed = v1(0) & " " & cmd_typed
 				End If
-				If InStr(cmd_typed, " to") <> 0 Then
+				If InStr(cmd_typed & " ", " to ") <> 0 Then
 					If Split(cmd_typed, " ", -1)(1) <> "security" Then
 						'security zones and deletee everything arguments otherwise. Prevent deleteing everything of zones instead of security zones easily if error.
-						v1 = Split(cmd_typed, "to", -1)
+						v1 = Split(cmd_typed & " ", " to ", -1)
 						Dim tmp_cmd_split() As String = Split(Trim(v1(0)), " ", -1)
 						Dim temp_arg As String = v1(1)
 						temp_arg = Trim(temp_arg)
