@@ -325,7 +325,9 @@ Partial Public Class frmswitchsim
             command_typed = Microsoft.VisualBasic.Right(lastline, Len(lastline) - Len("Delete everything under this level [yes/no]? "))
             ' The answer is taken as the last three characters. "... (no) yes" gives "yes", and
             ' "... (no) no" gives " no", which the Trim below turns into "no".
-            command_typed = Microsoft.VisualBasic.Right(lastline, Len(lastline) - Len("Delete everything under this level [yes/no]? (no) "))
+            If Len(lastline) >= Len("Delete everything under this level [yes/no]? (no) ") Then
+                command_typed = Microsoft.VisualBasic.Right(lastline, Len(lastline) - Len("Delete everything under this level [yes/no]? (no) "))
+            End If
             command_typed = Microsoft.VisualBasic.Right(command_typed, 3)
         End If
 
