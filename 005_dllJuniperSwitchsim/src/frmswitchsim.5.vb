@@ -137,6 +137,7 @@ Partial Public Class frmswitchsim
             End If
         Loop
         dataread.Close()
+        strresult = cmd_status
         Return strresult
     End Function
     Private Function procto_fillfirstlevelcommand(ByVal cmd_typed As String) As Boolean
@@ -438,6 +439,9 @@ Partial Public Class frmswitchsim
                             End If
                         ElseIf (InStr(strReadLine, "End") <> 0) Then
                             condisplay_tabbraces -= 1
+                            If (condisplay_tabbraces < 0) Then
+                                Exit While
+                            End If
                         End If
                     End While
                 End If
