@@ -20,7 +20,7 @@ Partial Public Class frmswitchsim
                 ' number_check runs first, so the numeric comparison only sees values that pass
                 ' it. Bounds are inclusive at both ends.
                 If number_check(identifier_value) = True Then
-                    If identifier_value >= 0 And identifier_value <= 65546 Then identfier_syntax_validate = True
+                    If identifier_value >= 0 And identifier_value <= 65535 Then identfier_syntax_validate = True
                 End If
             Case "<preference>"
                 If number_check(identifier_value) = True Then
@@ -68,7 +68,7 @@ Partial Public Class frmswitchsim
             Case "<vlanid-name-all>"
                 If vlanidnameall_checking(identifier, identifier_value) = True Then identfier_syntax_validate = True
             Case "<port_mode>"
-                If StrComp(identifier_value, "access", vbTextCompare) = 0 Or StrComp(identifier_value, "trunk", vbBinaryCompare) = 0 Then identfier_syntax_validate = True
+                If StrComp(identifier_value, "access", vbTextCompare) = 0 Or StrComp(identifier_value, "trunk", vbTextCompare) = 0 Then identfier_syntax_validate = True
             Case "<link_mode>"
                 If StrComp(identifier_value, "automatic", vbTextCompare) = 0 Or StrComp(identifier_value, "full-duplex", vbTextCompare) = 0 Or StrComp(identifier_value, "half-duplex", vbTextCompare) = 0 Then identfier_syntax_validate = True
             Case "<family_name>"
@@ -184,15 +184,15 @@ Partial Public Class frmswitchsim
             ' Only addresses that split into exactly four dot-separated parts take part; any other
             ' stored value is passed over and cannot become the minimum.
             If UBound(v1) = 3 And UBound(v2) = 3 Then
-                v11 = v1(0)
-                v22 = v2(0)
+                v11 = v1(0).PadLeft(3, "0"c)
+                v22 = v2(0).PadLeft(3, "0"c)
                 Dim c As Integer = 1
                 Do Until c > 3
-                    v11 = v11 & v1(c)
-                    v22 = v22 & v2(c)
+                    v11 = v11 & v1(c).PadLeft(3, "0"c)
+                    v22 = v22 & v2(c).PadLeft(3, "0"c)
                     c = c + 1
                 Loop
-                If v11 < v22 Then
+                If v22 < v11 Then
                     mini = rdr_test.Item("interface_ip")
                 End If
             End If
