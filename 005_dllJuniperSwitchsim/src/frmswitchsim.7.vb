@@ -67,6 +67,7 @@ Partial Public Class frmswitchsim
         Dim done As Boolean
         ofile = FreeFile()
         FileOpen(ofile, strFileName, OpenMode.Input)
+        Try
         i = 1
         ' True means no table is open yet, so the first header has nothing to finalize.
         done = True
@@ -172,7 +173,9 @@ Partial Public Class frmswitchsim
             End If
         End If
 
-        FileClose(ofile)
+        Finally
+            FileClose(ofile)
+        End Try
 
     End Sub
     Private Function routerid_checking_forhost(ByVal identifier As String, ByVal identifier_value As String) As Boolean
@@ -209,11 +212,11 @@ Partial Public Class frmswitchsim
             ' Entries that are not four dotted parts are skipped. If the seed itself is not, buddy
             ' never changes.
             If UBound(split1) = 3 And UBound(split2) = 3 Then
-                short1 = split1(0)
-                short2 = split2(0)
+                short1 = split1(0).PadLeft(3, "0"c)
+                short2 = split2(0).PadLeft(3, "0"c)
                 For i = 1 To 3
-                    short1 = short1 & split1(i)
-                    short2 = short2 & split2(i)
+                    short1 = short1 & split1(i).PadLeft(3, "0"c)
+                    short2 = short2 & split2(i).PadLeft(3, "0"c)
                 Next i
                 If short1 < short2 Then
                     buddy = dr6("interface_ip")
@@ -284,6 +287,7 @@ Partial Public Class frmswitchsim
             For i = 0 To UBound(splitstring)
                 ipaddress_format_checking_forhost = False
                 string1 = splitstring(i)
+                working = False
                 For j = 1 To Len(splitstring(i))
                     short1 = Asc(Microsoft.VisualBasic.Left(string1, 1))
                     If short1 >= 48 And short1 <= 57 Then
@@ -409,11 +413,11 @@ Partial Public Class frmswitchsim
         ' The limit depends on the model: at most 18.6 for these EX3200 models and at most 30 for
         ' the EX2200 models. Any other device_cat is always rejected.
         If device_cat = "EX3200-24T" Or device_cat = "EX3200-24P" Then
-            If identifier_value >= 0 And identifier_value <= 18.6 Then
+            If IsNumeric(identifier_value) AndAlso (identifier_value >= 0 And identifier_value <= 18.6) Then
                 maxpowerwatt_checking = True
             End If
         ElseIf device_cat = "EX2200-24T-4G" Or device_cat = "EX2200-24P-4G" Then
-            If identifier_value >= 0 And identifier_value <= 30 Then
+            If IsNumeric(identifier_value) AndAlso (identifier_value >= 0 And identifier_value <= 30) Then
                 maxpowerwatt_checking = True
             End If
         End If
@@ -543,7 +547,7 @@ Partial Public Class frmswitchsim
                 If device_cat = "EX2200-24T-4G" Or device_cat = "EX2200-24P-4G" Then
                     ' EX2200 models allow ids up to 1024. Id 1 and ids already in use are
                     ' rejected.
-                    If identifier_value >= 0 And identifier_value <= 1024 Then
+                    If identifier_value >= 1 And identifier_value <= 1024 Then
                         vlanid_checking = True
 
                         If identifier_value = 1 Then
@@ -558,9 +562,9 @@ Partial Public Class frmswitchsim
                     End If
                 ElseIf device_cat = "EX3200-24T" Or device_cat = "EX3200-24P" Or device_cat = "EX8200-48T" Or device_cat = "EX8200-48T-ES" Or device_cat = "EX8200-48F" _
                     Or device_cat = "EX8200-48F-ES" Or device_cat = "EX8200-48PL" Or device_cat = "EX8200-48TL" Then
-                    ' These models allow ids up to 4096. Models not listed here are always
+                    ' These models allow ids up to 4094. Models not listed here are always
                     ' rejected with no message.
-                    If identifier_value >= 0 And identifier_value <= 4096 Then
+                    If identifier_value >= 1 And identifier_value <= 4094 Then
                         vlanid_checking = True
                         If identifier_value = 1 Then
                             cmd_status = "VLAN " & identifier_value & "is the default vlan give a different number"
