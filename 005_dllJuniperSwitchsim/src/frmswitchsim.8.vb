@@ -30,6 +30,7 @@ Partial Public Class frmswitchsim
                             ' the last octet examined. Exit For stops at the first out-of-range
                             ' octet with the flag left False.
                             checkipaddress = False
+                            If number_check(Strarrayip(i)) = False Then Exit For
                             If Strarrayip(i) <> "" Then
                                 If Strarrayip(i) >= 0 And Strarrayip(i) <= 255 And identifier <> "<area-id>" Then
                                     checkipaddress = True
@@ -64,6 +65,7 @@ Partial Public Class frmswitchsim
                     checkipaddress = False
                     cmd_status = cmd_status + " or neighbor ip address is not configured"
                 End If
+                drcheck.Close()
             End If
         End If
         Return checkipaddress
@@ -191,13 +193,15 @@ Partial Public Class frmswitchsim
                         Exit For
                     Else
                         checkipaddress = False
-                        cmd_status = "This command is supported only for first 8 ports"
                     End If
                 Next
+                If checkipaddress = False Then
+                    cmd_status = "This command is supported only for first 8 ports"
+                End If
             ElseIf device_cat = "EX2200-24P-4G" And commands(0) = "poe" Then
                 ' For PoE on this model, a second field above 0 marks an uplink port, so ge-0/1/0
                 ' is rejected.
-                If checkintname(1) > 0 Then
+                If UBound(checkintname) >= 1 AndAlso checkintname(1) > 0 Then
                     checkipaddress = False
                     cmd_status = "This command is not supported for uplink ports"
                 End If
@@ -205,6 +209,7 @@ Partial Public Class frmswitchsim
         Else
             cmd_status = cmd_status + "or particular interface not found for this router/switch"
         End If
+        cntread.Close()
         Return checkipaddress
     End Function
     ''' <summary>
@@ -378,7 +383,6 @@ Partial Public Class frmswitchsim
             blnLeafStmt(i) = False
         Next
         cmd_typed = Replace(cmd_typed, "'", "''")
-        cmd_typed = Replace(cmd_typed, "[", "''")
         ' Operational-mode commands get an "omcmd" prefix so they are parsed in the same command
         ' tree.
         If mode = "om" Then
