@@ -57,7 +57,7 @@ Partial Public Class frmswitchsim
         ElseIf commands(0) = "vlans" And (commands(2) = "vlan-id" Or commands(2) = "description" Or commands(2) = "l3-interface" Or commands(2) = "mac-table-aging-time" Or commands(2) = "primary-vlan" Or commands(2) = "vlan-range") Then
             procto_insert_vlandet()
             Exit Sub
-        ElseIf commands(0) = "interfaces" Then
+        ElseIf commands(0) = "interfaces" And commands(2) <> "disable" Then
             update_vlan_detailstable()
             Exit Sub
         ElseIf commands(0) = "poe" Then
@@ -436,6 +436,7 @@ Partial Public Class frmswitchsim
             ' with this message and nothing is written.
             If commands(4) <> "" Then
                 cmd_status = "Configure local autonomous system (AS) number of the router"
+                dbreader.Close()
                 Exit Sub
             End If
         End If
@@ -540,7 +541,7 @@ Partial Public Class frmswitchsim
         ' Returns "" when no row for the group in commands(3) exists on this device.
         If dbreaderone.HasRows Then
             dbreaderone.Read()
-            functo_ret_typename = dbreaderone(0)
+            functo_ret_typename = If(IsDBNull(dbreaderone(0)), "", CStr(dbreaderone(0)))
         Else
             functo_ret_typename = ""
         End If
@@ -580,6 +581,7 @@ Partial Public Class frmswitchsim
         If dbreaderone.HasRows Then
             dbreaderone.Read()
             cmd_status = "This Address has already been assigned,please Choose another address"
+            dbreaderone.Close()
             Exit Sub
         End If
         dbreaderone.Close()
