@@ -754,7 +754,7 @@ Module modswitchsim
     Public Sub fetch_devicenames()
         Dim i As Integer
         Dim dr As OleDbDataReader
-        For i = 0 To UBound(user_System_devices_map) - 1
+        For i = 0 To UBound(user_System_devices_map, 1)
             user_System_devices_map(i, 0) = ""
             user_System_devices_map(i, 1) = ""
         Next i
@@ -920,6 +920,7 @@ Module modswitchsim
         if1 = FreeFile()
         ReDim tmpstrFields(0)
         FileOpen(if1, strFileName, OpenMode.Input)
+        Try
         While Not EOF(if1)
             strTabRec = LineInput(if1)
             ' Table parsing stops for good at "<description>", so every table section must come
@@ -995,7 +996,10 @@ Module modswitchsim
                 End If
             End If
         End While
-        FileClose(if1)
+        Finally
+            If dr IsNot Nothing Then dr.Close()
+            FileClose(if1)
+        End Try
         ' After the file is loaded, these temp tables are refilled from the pmt tables so edits
         ' start from the loaded state. The Device table is then rebuilt from devmodel_info.
         Call New OleDbCommand("delete * from interface_details_temp ", con).ExecuteNonQuery()
@@ -1008,6 +1012,16 @@ Module modswitchsim
         Call New OleDbCommand("insert into vlan_details_temp select * from vlan_details_pmt", con).ExecuteNonQuery()
         Call New OleDbCommand("delete * from vlan_interfacedet_temp", con).ExecuteNonQuery()
         Call New OleDbCommand("insert into vlan_interfacedet_temp select * from vlan_interfacedet_pmt", con).ExecuteNonQuery()
+        Call New OleDbCommand("delete * from stp_details_temp", con).ExecuteNonQuery()
+        Call New OleDbCommand("insert into stp_details_temp select * from stp_details_pmt", con).ExecuteNonQuery()
+        Call New OleDbCommand("delete * from stp_interfacedet_temp", con).ExecuteNonQuery()
+        Call New OleDbCommand("insert into stp_interfacedet_temp select * from stp_interfacedet_pmt", con).ExecuteNonQuery()
+        Call New OleDbCommand("delete * from vstp_details_temp", con).ExecuteNonQuery()
+        Call New OleDbCommand("insert into vstp_details_temp select * from vstp_details_pmt", con).ExecuteNonQuery()
+        Call New OleDbCommand("delete * from vstp_interfacedet_temp", con).ExecuteNonQuery()
+        Call New OleDbCommand("insert into vstp_interfacedet_temp select * from vstp_interfacedet_pmt", con).ExecuteNonQuery()
+        Call New OleDbCommand("delete * from interface_holdtime_temp", con).ExecuteNonQuery()
+        Call New OleDbCommand("insert into interface_holdtime_temp select * from interface_holdtime_pmt", con).ExecuteNonQuery()
         Call New OleDbCommand("delete * from Device", con).ExecuteNonQuery()
         fetchdevmodel_det()
     End Sub
