@@ -133,6 +133,7 @@ upd_swprtvln_cnfvn:
                         rdr.Read()
                         vlan_Num = rdr(0)
                     Else
+                        rdr.Close()
                         Dim cmdr1 As New OleDbCommand("select * from device where Device_Name = '" & deviceused & "'", Connection)
                         rdr = cmdr1.ExecuteReader()
                         If rdr.HasRows Then
@@ -148,6 +149,7 @@ upd_swprtvln_cnfvn:
                     If Not rdr.HasRows Then
                         rdr.Read()
                         response = "This Vlan number doesn't exist,so you cant assign this no. to a port"
+                        rdr.Close()
                         Exit Sub
                     End If
                     rdr.Close()
@@ -365,7 +367,7 @@ no_iprt:
         Dim rds As OleDbDataReader
         Dim cmdrd As OleDbCommand
         Dim dev_num As Integer
-        cmdrd = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_no]  FROM " & SwitchDeviceTable & " where [" & SwitchDeviceTable & "].[dev_name] = '" & deviceused & "' ", Connection)
+        cmdrd = New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_no]  FROM " & SwitchDeviceTable & " where [" & SwitchDeviceTable & "].[dev_name] = '" & dev_use & "' ", Connection)
         rds = cmdrd.ExecuteReader()
         If rds.HasRows Then
             rds.Read()
@@ -474,6 +476,7 @@ nip_rt_othcomnle:
         rd = cmdrd.ExecuteReader()
         If rd.HasRows Then
             rd.Read()
+            rd.Close()
             Dim loopback_intname As String = "loopback" & loopback_int_num
             Dim cmdadd = New OleDbCommand("INSERT INTO int_det (int_name,shutdown,line,prot,ref) VALUES ('" & loopback_intname & "','up','up','up', '" & int_ind & "')", Connection)
             cmdadd.ExecuteNonQuery()
