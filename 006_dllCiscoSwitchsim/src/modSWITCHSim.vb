@@ -136,6 +136,7 @@ Partial Module modswitchsim
             Connection.Open()
 
         Catch excpdb As Exception
+            MsgBox(excpdb.Message, vbCritical, "Database Connection Failure")
         End Try
     End Sub
     Public Sub procto_loadlab(ByVal lab_path As String, ByVal strtmplabname As String)
@@ -253,6 +254,8 @@ Partial Module modswitchsim
             If rs22.HasRows Then
                 rs22.Read()
                 intdev_type = rs22(0)
+            Else
+                intdev_type = 0
             End If
             rs22.Close()
             If intdev_type = 1 And (InStr(1, intname, "ethernet", CompareMethod.Text) <> 0 Or InStr(1, intname, "fastethernet", CompareMethod.Text) <> 0) Then
@@ -303,6 +306,8 @@ line_exit:
         Dim strconfigvariable As String = ""
         Dim intfilenum As Integer = FreeFile()
         FileOpen(intfilenum, fname, OpenMode.Input)
+        Dim rsintdet As OleDbDataReader = Nothing
+        Try
         While Not EOF(intfilenum)
             strline = LineInput(intfilenum)
             If strline = "STP-Switchmac" Then
@@ -310,7 +315,7 @@ line_exit:
             End If
         End While
         Dim cmdintdet As OleDbCommand = New OleDbCommand("select * from switch_macaddr", Connection)
-        Dim rsintdet As OleDbDataReader = cmdintdet.ExecuteReader
+        rsintdet = cmdintdet.ExecuteReader
         Dim strfldtypes(rsintdet.FieldCount - 1) As String
         Dim intfldcnter As Integer
         For intfldcnter = 0 To rsintdet.FieldCount - 1
@@ -337,8 +342,10 @@ line_exit:
                 intfieldstart = intfieldstart + 1
             End If
         End While
-        rsintdet.Close()
-        FileClose(intfilenum)
+        Finally
+            If rsintdet IsNot Nothing Then rsintdet.Close()
+            FileClose(intfilenum)
+        End Try
     End Sub
     Private Sub intdet_fromfile(ByVal fname As String)
         Dim strline As String
@@ -350,6 +357,7 @@ line_exit:
         If File.Exists(fname) Then
             Dim objfstream As FileStream = New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim objstreamreader As StreamReader = New StreamReader(objfstream)
+            Try
             While objstreamreader.Peek <> -1
                 strline = objstreamreader.ReadLine
                 strline = Trim(strline)
@@ -388,7 +396,9 @@ line_exit:
                     intfieldstart = intfieldstart + 1
                 End If
             End While
-            objstreamreader.Close()
+            Finally
+                objstreamreader.Close()
+            End Try
         End If
     End Sub
     Private Sub intdev_fromfile(ByVal fname As String)
