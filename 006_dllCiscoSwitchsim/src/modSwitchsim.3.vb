@@ -75,6 +75,7 @@ Partial Module modswitchsim
                 master_mask = rd(4)
             End If
             next_hop = rd(0)
+            rd.Close()
             dev_index = find_devind_fornexthopdev(next_hop)
             ' Only a next hop with dev_index 1 that is not "UA" or "NA" is paired directly. Every
             ' other next hop is followed through its own interfaces.
@@ -143,7 +144,7 @@ Partial Module modswitchsim
             Next
             ' When the sub address or mask is "UA" or "Unassigned", sub_net_add stays empty, the
             ' comparison fails and no row is written.
-            If sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
+            If sub_ip <> "" And sub_mask <> "" And sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
                 ip2 = Split(sub_ip, ".")
                 mask2 = Split(sub_mask, ".")
                 sub_net_add = (CLng(ip2(0)) And CLng(mask2(0)))
@@ -207,6 +208,7 @@ Partial Module modswitchsim
 
                 Dim cmd31 As System.Data.OleDb.OleDbCommand = New System.Data.OleDb.OleDbCommand("SELECT * FROM  eth_iplist  ", Connection)
                 rd1 = cmd31.ExecuteReader
+                match = False
                 While rd1.Read = True
                     ip0 = rd1(0)
                     ip = rd1(1)
@@ -224,7 +226,7 @@ Partial Module modswitchsim
                     For i = 1 To 3
                         sub_net_add1 = sub_net_add1 & "." & (CLng(ip1(i)) And CLng(mask1(i)))
                     Next
-                    If sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
+                    If sub_ip <> "" And sub_mask <> "" And sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
                         ip2 = Split(sub_ip, ".")
                         mask2 = Split(sub_mask, ".")
                         sub_net_add = (CLng(ip2(0)) And CLng(mask2(0)))
@@ -352,7 +354,7 @@ Partial Module modswitchsim
                                 For k = 1 To 3
                                     sub_net_add1 = sub_net_add1 & "." & (CLng(ip1(k)) And CLng(mask1(k)))
                                 Next
-                                If sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
+                                If sub_ip <> "" And sub_mask <> "" And sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
                                     ip2 = Split(sub_ip, ".")
                                     mask2 = Split(sub_mask, ".")
                                     sub_net_add = (CLng(ip2(0)) And CLng(mask2(0)))
@@ -392,6 +394,10 @@ Partial Module modswitchsim
                             t_names(UBound(t_names)) = rd(0)
                             ReDim Preserve t_names(UBound(t_names) + 1)
                         End While
+                        rd.Close()
+                        ' Entries already walked are in next_hop_list and are skipped, so the
+                        ' scan restarts from the newly appended next hops at the end.
+                        i = UBound(t_names)
                     End If
                 End If
 
@@ -426,7 +432,7 @@ Partial Module modswitchsim
 
         ' Values are stored in a column named after the device, with one row per configuration
         ' variable.
-        da = New System.Data.OleDb.OleDbDataAdapter("SELECT * from " + swvblestbl + " where Config_Variable = 'FastEthernet1_ip_address' or Config_Variable = 'FastEthernet1_dec_mask' ", Connection)
+        da = New System.Data.OleDb.OleDbDataAdapter("SELECT * from " + swvblestbl + " where Config_Variable = 'FastEthernet1_ip_address' ", Connection)
         da.Fill(dt)
 
         For Each row As DataRow In dt.Rows
