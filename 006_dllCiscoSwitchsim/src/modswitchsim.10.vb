@@ -65,16 +65,16 @@ Partial Module modswitchsim
                 cmd.Parameters.AddWithValue("?", strarraystring(1))
                 cmd.ExecuteNonQuery()
                 'update the router id of OSPF
-                cmd1 = New OleDbCommand("select int_name,ref from IPV6_OSPF_Info where int_name<>'UA'", Connection)
+                cmd1 = New OleDbCommand("select int_name,ref from IPV6_OSPF_Info where int_name<>'UA' and ref=?", Connection)
+                cmd1.Parameters.AddWithValue("?", intdevnum)
                 dr = cmd1.ExecuteReader
-                If dr.HasRows Then
-                    dr.Read()
+                While dr.Read()
                     Dim cmd2 As New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=?", Connection)
                     cmd2.Parameters.AddWithValue("?", strarraystring(1))
                     cmd2.Parameters.AddWithValue("?", dr.Item(0))
                     cmd2.Parameters.AddWithValue("?", dr.Item(1))
                     cmd2.ExecuteNonQuery()
-                End If
+                End While
                 dr.Close()
             ElseIf strarraystring(0) = "no" And strarraystring(1) = "shutdown" Then
                 ' Applies to every row of the device, not only the current interface.
@@ -216,7 +216,8 @@ Partial Module modswitchsim
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             Else
-                cmd1 = New OleDbCommand("update port_security set port=?,port_security=True where ref=" & intdevnum, Connection)
+                cmd1 = New OleDbCommand("update port_security set port=?,port_security=True where ref=" & intdevnum & " and port=?", Connection)
+                cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             End If
@@ -228,9 +229,10 @@ Partial Module modswitchsim
                 cmd1.Parameters.AddWithValue("?", strarraystring(3))
                 cmd1.ExecuteNonQuery()
             Else
-                cmd1 = New OleDbCommand("update port_security set port=?,violation_mode=? where ref=" & intdevnum, Connection)
+                cmd1 = New OleDbCommand("update port_security set port=?,violation_mode=? where ref=" & intdevnum & " and port=?", Connection)
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.Parameters.AddWithValue("?", strarraystring(3))
+                cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             End If
             Exit Sub
@@ -241,9 +243,10 @@ Partial Module modswitchsim
                 cmd1.Parameters.AddWithValue("?", strarraystring(3))
                 cmd1.ExecuteNonQuery()
             Else
-                cmd1 = New OleDbCommand("update port_security set port=?,mac_addr=? where ref=" & intdevnum, Connection)
+                cmd1 = New OleDbCommand("update port_security set port=?,mac_addr=? where ref=" & intdevnum & " and port=?", Connection)
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.Parameters.AddWithValue("?", strarraystring(3))
+                cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             End If
             Exit Sub
@@ -254,9 +257,10 @@ Partial Module modswitchsim
                 cmd1.Parameters.AddWithValue("?", strarraystring(3))
                 cmd1.ExecuteNonQuery()
             Else
-                cmd1 = New OleDbCommand("update port_security set port=?,max_macaddr=? where ref=" & intdevnum, Connection)
+                cmd1 = New OleDbCommand("update port_security set port=?,max_macaddr=? where ref=" & intdevnum & " and port=?", Connection)
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.Parameters.AddWithValue("?", strarraystring(3))
+                cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             End If
             Exit Sub
@@ -267,9 +271,10 @@ Partial Module modswitchsim
                 cmd1.Parameters.AddWithValue("?", strarraystring(4))
                 cmd1.ExecuteNonQuery()
             Else
-                cmd1 = New OleDbCommand("update port_security set port=?,sticky_macaddr=? where ref=" & intdevnum, Connection)
+                cmd1 = New OleDbCommand("update port_security set port=?,sticky_macaddr=? where ref=" & intdevnum & " and port=?", Connection)
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.Parameters.AddWithValue("?", strarraystring(4))
+                cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             End If
             Exit Sub
@@ -280,9 +285,10 @@ Partial Module modswitchsim
                 cmd1.Parameters.AddWithValue("?", strarraystring(4))
                 cmd1.ExecuteNonQuery()
             Else
-                cmd1 = New OleDbCommand("update port_security set port=?,aging_time =? where ref=" & intdevnum, Connection)
+                cmd1 = New OleDbCommand("update port_security set port=?,aging_time =? where ref=" & intdevnum & " and port=?", Connection)
                 cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.Parameters.AddWithValue("?", strarraystring(4))
+                cmd1.Parameters.AddWithValue("?", If(strport, ""))
                 cmd1.ExecuteNonQuery()
             End If
             Exit Sub
@@ -546,6 +552,7 @@ lbcontd:
                     stripv61 = "Not Set"
                     stripv62 = "Not Set"
                 End If
+                dr1.Close()
                 'Updated below line on 14/2/13
                 strlinecons = fetchlineconsolpass()
                 strlineaux = fetchauxpass()
@@ -553,19 +560,19 @@ lbcontd:
                 ' "nill" is the value the fetch functions return for no password. Such lines are
                 ' written without Password and login.
                 If strlinecons <> "nill" Then
-                    strlinecons1 = strlinecons1 & vbCrLf & "line cons 0" & vbCrLf & "Password " & strlinecons & vbCrLf & "login"
+                    strlinecons1 = vbCrLf & "line cons 0" & vbCrLf & "Password " & strlinecons & vbCrLf & "login"
                 Else
-                    strlinecons1 = strlinecons1 & vbCrLf & "line cons 0"
+                    strlinecons1 = vbCrLf & "line cons 0"
                 End If
                 If strlineaux <> "nill" Then
-                    strlineaux1 = strlineaux1 & vbCrLf & "line aux 0" & vbCrLf & "Password " & strlineaux & vbCrLf & "login"
+                    strlineaux1 = vbCrLf & "line aux 0" & vbCrLf & "Password " & strlineaux & vbCrLf & "login"
                 Else
-                    strlineaux1 = strlineaux1 & vbCrLf & "line aux 0"
+                    strlineaux1 = vbCrLf & "line aux 0"
                 End If
                 If strlinevty <> "nill" Then
-                    strlinevty1 = strlinevty1 & vbCrLf & "line vty 0 4 " & vbCrLf & "Password " & strlinevty & vbCrLf & "login"
+                    strlinevty1 = vbCrLf & "line vty 0 4 " & vbCrLf & "Password " & strlinevty & vbCrLf & "login"
                 Else
-                    strlinevty1 = strlinevty1 & vbCrLf & "line vty 0 4"
+                    strlinevty1 = vbCrLf & "line vty 0 4"
                 End If
                 strhstname = device
                 strintname = dr.Item(3)
@@ -573,10 +580,12 @@ lbcontd:
                 strintsubnet = dr.Item(5)
                 strintstatus = dr.Item(9)
 
-                strrunconf1 = strrunconf1 & vbCrLf & "hostname " & strhstname & vbCrLf & "interface " & strintname & vbCrLf & "ip address " & strintip & vbCrLf & "mask address " & strintsubnet & vbCrLf & "ipv6 address " & stripv61 & vbCrLf & "ipv6 mask address " & stripv62 & vbCrLf & "description " & strintstatus
+                strrunconf1 = vbCrLf & "hostname " & strhstname & vbCrLf & "interface " & strintname & vbCrLf & "ip address " & strintip & vbCrLf & "mask address " & strintsubnet & vbCrLf & "ipv6 address " & stripv61 & vbCrLf & "ipv6 mask address " & stripv62 & vbCrLf & "description " & strintstatus
                 strqry = strqry & vbCrLf & strrunconf1
 
             End While
+            dr.Close()
+            strqry = strqry & strlinecons1 & strlineaux1 & strlinevty1
             ' Only a column named after the device is written. A device without its own column
             ' keeps no startup configuration.
             da = New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = 'startup-config' ", Connection)
