@@ -24,7 +24,9 @@ Partial Module modswitchsim
         checkforsamevlan = True
         com0 = New OleDb.OleDbCommand("select * from vlan_info", Connection)
         record0 = com0.ExecuteReader()
-        If record0.HasRows = True Then
+        Dim vlan_hasrows As Boolean = record0.HasRows
+        record0.Close()
+        If vlan_hasrows = True Then
             ' Table names are concatenated in and only the device name is a parameter. Neighbours
             ' named 'UA' are skipped.
             com = New OleDb.OleDbCommand("SELECT next_hop_devname,next_hop_intname,next_hopip,dev_no FROM " & SwitchDeviceTable & " INNER JOIN " + swiptbl + " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & SwitchDeviceTable & "].[dev_name] = ? and next_hop_devname <>'UA' ", Connection)
@@ -54,7 +56,7 @@ Partial Module modswitchsim
                 str = CInt(record11(3))
                 vlan_num2 = nextdev_usedint1 & "_vlan"
                 Dim vlan_numtmp1 As String = nextdev_usedint1 & "_trunk_opmode"
-                If fetch_deviceid(nextdev_used) = 2 Then
+                If fetch_deviceid(nextdev_used1) = 2 Then
                     vlannum2 = srcvlan_numfor_switch(vlan_num2, nextdev_used1)
                 End If
             Loop
