@@ -100,7 +100,7 @@ jump3:
 
         If DataValue = "enable" Then
             If strswitch = "" Then
-                strswitch = "Switchport port-security"
+                strswitch = "switchport port-security"
             Else
                 strswitch = strswitch & vbCrLf & "switchport port-security"
             End If
@@ -506,7 +506,7 @@ jump1:
            "VTP V2 Mode" & Space(21) & ": Disabled" & vbNewLine & _
            "VTP Traps Generation" & Space(12) & ": Disabled" & vbNewLine & _
            "MD5 digest" & Space(22) & ": <removed>" & vbNewLine & _
-           "Configuration last modified by 0.0.0.0 at " & Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("hh:mm:ss") & vbNewLine
+           "Configuration last modified by 0.0.0.0 at " & Date.Now.ToString("dd-MM-yy") & " " & Date.Now.ToString("HH:mm:ss") & vbNewLine
 
     End Sub
 
