@@ -54,7 +54,7 @@ Partial Module modswitchsim
                         arrp(tdf) = vl_val
                         GoTo out1falf
                     End If
-                    arrp(j) = 1
+                    arrp(tdf) = 1
                     GoTo out1falf
 outfalf:
                 Next
@@ -330,7 +330,7 @@ out1falfy:
         ' With a transparent neighbour, the domain and password are taken from the device one hop
         ' further, across that neighbour.
         If StrComp(vtpmnn, "transparent") = 0 Then
-            Dim sqlcmdtrans As New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & swvblestbl & " INNER JOIN " & swiptbl & " ON [" & swvblestbl & "].[dev_no]=[" & swiptbl & "].[ref] where [" & swvblestbl & "].[dev_name] = ? and next_hop_devname <>'UA'", Connection)
+            Dim sqlcmdtrans As New OleDbCommand("SELECT int_name,next_hop_devname,next_hop_intname,next_hopip FROM " & SwitchDeviceTable & " INNER JOIN " & swiptbl & " ON [" & SwitchDeviceTable & "].[dev_no]=[" & swiptbl & "].[ref] where [" & SwitchDeviceTable & "].[dev_name] = ? and next_hop_devname <>'UA'", Connection)
             sqlcmdtrans.Parameters.AddWithValue("?", If(vldev, ""))
             dbreader = sqlcmdtrans.ExecuteReader
             Do While dbreader.Read()
@@ -341,8 +341,8 @@ out1falfy:
                 If (fetch_deviceid(trunksf) = 2) Then
                     fetch_vtpmode(vldev)
                     trunk_op_trans_dom = fetch_vtpdomainname(trunksf)
-                    trunk_op_trans_pass = fetch_vtppass(vldev)
-                    trunk_oper_trans = fetch_trunkmode(trunksf, vblnew)
+                    trunk_op_trans_pass = fetch_vtppass(trunksf)
+                    trunk_oper_trans = fetch_trunkmode(trunksf, trunk_op_trans_mode)
                 End If
             Loop
             dbreader.Close()
@@ -620,6 +620,7 @@ out2:
         Else
             Dim sqlcmd1 As New OleDbCommand("select * from device where Device_Name = ?", Connection)
             sqlcmd1.Parameters.AddWithValue("?", If(deviceused, ""))
+            reader.Close()
             reader = sqlcmd1.ExecuteReader
             If reader.HasRows Then
                 reader.Read()
