@@ -32,7 +32,8 @@ Partial Module modswitchsim
         ' flags and both files are left untouched. blnexists stays False when no row matches
         ' labind.
         If blnexists = True Then
-            queryresult = New OleDb.OleDbCommand("update Lab_DemoExercises set lab_reset=no", Connection)
+            queryresult = New OleDb.OleDbCommand("update Lab_DemoExercises set lab_reset=no where labind=?", Connection)
+            queryresult.Parameters.AddWithValue("?", gintlabind)
             queryresult.ExecuteNonQuery()
             Exit Sub
         End If
