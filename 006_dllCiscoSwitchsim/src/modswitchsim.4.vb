@@ -159,6 +159,7 @@ Partial Module modswitchsim
             Dim fstr As New FileStream(fname, FileMode.Open,
                                        FileAccess.Read)
             objread = New StreamReader(fstr)
+            Try
             Do While objread.Peek <> -1
                 tmpstring = objread.ReadLine
                 tmpstring = Trim(tmpstring)
@@ -207,7 +208,9 @@ Partial Module modswitchsim
                 End If
             Loop
             Call insertdatato_riptablefromfile(fname)
+            Finally
             objread.Close()
+            End Try
         End If
     End Sub
 
@@ -250,9 +253,11 @@ Partial Module modswitchsim
             tmpString = objread.ReadLine
             tmpString = Trim(tmpString)
             If tmpString = "<ospf information>" And Trim(tmpstr) <> "" Or tmpString = "<description>" Then
+                If Trim(tmpstr) <> "" Then
                 tmpstr = Left(tmpstr, Len(tmpstr) - 1)
                 cmd = New OleDb.OleDbCommand("insert into " & swiptbl & "(" & tmpdat & ") values(" & tmpstr & ")", Connection)
                 cmd.ExecuteNonQuery()
+                End If
                 tmpstr = ""
                 tmpindex = 0
                 Exit Do
@@ -264,11 +269,11 @@ Partial Module modswitchsim
                         cmd.ExecuteNonQuery()
                         tmpstr = ""
                         tmpindex = 0
-                        dev_index = Mid(tmpString, 2, 1) & ","
+                        dev_index = Mid(tmpString, 2, Len(tmpString) - 2) & ","
                         sid = dev_index
                         sid = Left(sid, Len(sid) - 1)
                     Else
-                        dev_index = Mid(tmpString, 2, 1) & ","
+                        dev_index = Mid(tmpString, 2, Len(tmpString) - 2) & ","
                         sid = dev_index
                         sid = Left(sid, Len(sid) - 1)
                     End If
@@ -422,15 +427,18 @@ Partial Module modswitchsim
                 cmd.Parameters.AddWithValue("@dev_name", fetdevname)
                 cmd.Parameters.AddWithValue("@int_name", fetinterface)
                 rs = cmd.ExecuteReader
-                If rs.HasRows Then
+                Dim found As Boolean = rs.HasRows
+                If found Then
                     rs.Read()
                     ID = rs.Item(0)
                 End If
                 rs.Close()
+                If found Then
                 cmd = New OleDb.OleDbCommand("insert into " & frmaptble & "(subint_num, ref) values(?,?)", Connection)
                 cmd.Parameters.AddWithValue("@subint_num", txtline)
                 cmd.Parameters.AddWithValue("@ref", ID)
                 cmd.ExecuteNonQuery()
+                End If
             End If
         Loop
         FileClose(fileno)
