@@ -23,6 +23,7 @@ Partial Module modswitchsim
             reader5.Read()
             devid = reader5.Item(0)
         Else
+            reader5.Close()
             cmd6.CommandText = "select * from device where Device_Name = ?"
             cmd6.Connection = Connection
             cmd6.Parameters.AddWithValue("@Device_Name", If(deviceused, ""))
@@ -135,7 +136,7 @@ Partial Module modswitchsim
                 Dim reader5 As OleDbDataReader = cmd5.ExecuteReader()
                 While reader5.Read()
                     ' int_num and subint_num are only set when a row matches.
-                    If (StrComp(reader5.Item(1), interface_type, CompareMethod.Text) = 0) And (tmpport(1) >= 1 And tmpport(1) <= 429497293) Then
+                    If (StrComp(reader5.Item(1), interface_type, CompareMethod.Text) = 0) AndAlso IsNumeric(tmpport(1)) AndAlso (tmpport(1) >= 1 And tmpport(1) <= 429497293) Then
                         validate_portandsubint = True
                         int_num = tmpport(0)
                         subint_num = tmpport(1)
@@ -260,7 +261,7 @@ Partial Module modswitchsim
             slotnum_portnum = Split(cmdval(0), "/")
             ' Only the slot joins the compared name; the port number reaches int_port and int_num
             ' but is never compared with the device's interfaces.
-            slotnum = CommandWords(1) + slotnum_portnum(0)
+            slotnum = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) + slotnum_portnum(0)
 
             If (CommandWords(0) = "show") Then
                 int_port = CommandWords(2) + slotnum_portnum(1)
@@ -291,6 +292,7 @@ Partial Module modswitchsim
                     Exit While
                 End If
             End While
+            reader5.Close()
 
         End If
         Return condfor_slotnumslashportnumdotsubintnum
@@ -415,6 +417,7 @@ Partial Module modswitchsim
             str101 = Left(str101, nextdelimit - 1)
             str101 = LTrim(str101)
             str101 = RTrim(str101)
+            msglen = Len(str101)
             If msglen <= 255 Then
                 condfor_bannercommand = True
                 routvalues(rval) = str101
