@@ -55,7 +55,7 @@ Partial Module modswitchsim
         mat = 0
         While reader.Read
             ' This counts rows on another device, or on this device under a different interface
-            ' name. Only a count of exactly one is treated as a repeat further down.
+            ' name. Any count of one or more is treated as a repeat further down.
             If reader(0) <> dev Or StrComp(reader(2), interface_type, CompareMethod.Text) <> 0 Then
                 mat = mat + 1
             End If
@@ -99,7 +99,7 @@ checkipassignment:
         reader2.Close()
 
         ' Any one of the three sources is enough to report the address as already assigned.
-        If mat = 1 Or myvar = True Or myvar2 = True Then
+        If mat >= 1 Or myvar = True Or myvar2 = True Then
             conbool = True
             Return conbool
         End If
@@ -474,13 +474,13 @@ checkipassignment:
         Dim s As String
         ' 97 is the character code of "a". Mod binds looser than *, so the whole product is
         ' reduced, keeping the offset below 6 before Chr converts it.
-        s = Chr(97 + Rnd() * 862150000 Mod 6)
+        s = Chr(97 + Int(Rnd() * 862150000 Mod 6))
         Return s
     End Function
     Public Function zerotoNine() As String
         Dim s As String
         ' 48 is the character code of "0". Mod keeps the offset below 10 before Chr converts it.
-        s = Chr(48 + Rnd() * 862150000 Mod 10)
+        s = Chr(48 + Int(Rnd() * 862150000 Mod 10))
         Return s
     End Function
     Public Function CreateMacAddr() As String
@@ -591,7 +591,7 @@ checkipassignment:
             update_confvariablefor_shutdown(strCmdTyped, len, routvbles)
         ElseIf StrComp(strCmdTyped, "no shutdown", CompareMethod.Text) = 0 Then
             update_confvariablefor_noshutdown(strCmdTyped, len, routvbles)
-        ElseIf StrComp(strCmdTyped, "login", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ip routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ipx routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp run", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp advertise-v2", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "vtp pruning", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "snmp-server enable traps vtp", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "switchport port-security", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "interface loopback", CompareMethod.Text) = 0 Then
+        ElseIf StrComp(strCmdTyped, "login", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ip routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "ipx routing", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp run", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "cdp advertise-v2", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "vtp pruning", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "snmp-server enable traps vtp", CompareMethod.Text) = 0 Or StrComp(strCmdTyped, "switchport port-security", CompareMethod.Text) = 0 Then
             update_confvariable_loginandothercommand(strCmdTyped, len, routvbles)
         ElseIf StrComp(strCmdTyped, "interface loopback", CompareMethod.Text) = 0 Then
             update_confvariablefor_loopbackinterface()
