@@ -76,6 +76,7 @@ Label0:
             For sc = routlen To 0 Step -1
                 Dim sq1 As New OleDbDataAdapter("SELECT * from " & swvblestbl & " where Config_Variable = ? ", Connection)
                 sq1.SelectCommand.Parameters.AddWithValue("@var", If(routvbles(sc), ""))
+                stbl.Clear()
                 sq1.Fill(stbl)
                 For Each r In stbl.Rows
                     For Each c In stbl.Columns
@@ -136,10 +137,10 @@ Label0:
             Dim scmd7 As New OleDbCommand("select * from device where Device_Name = ?", Connection)
             scmd7.Parameters.AddWithValue("@name", devname)
             rs1 = scmd7.ExecuteReader()
+            tblind = 0
             If (rs1.HasRows) Then
                 rs1.Read()
-                ' tblind is not reset per row, so when no device row is found the previous row's
-                ' value is used.
+                ' tblind is reset per row, so when no device row is found the row is skipped.
                 tblind = rs1(0)
             End If
             rs1.Close()
@@ -178,8 +179,7 @@ Label0:
         Dim cols As String
         Dim count1 As Integer
         Dim str1 As String
-        ' Only the first non-empty entry in TimeSlot2..TimeSlot3 is updated, because of the Exit
-        ' For below. The admode routine instead updates every non-empty entry.
+        ' Every non-empty entry in TimeSlot2..TimeSlot3 is updated, as in the admode routine.
         For count1 = TimeSlot2 To TimeSlot3
             If ifacetype_range(count1) <> "" And StrComp(strCmdtyped, "switchport mode trunk", CompareMethod.Text) = 0 Then 'check the command for opmode and perform
                 str1 = ifacetype_range(count1) & "_trunk_opmode"
@@ -198,7 +198,6 @@ Label0:
                     Next
 Label0:
                 Next
-                Exit For
             End If
         Next
     End Sub
@@ -269,6 +268,7 @@ Label0:
                 End If
             Else
                 CommandFound = False
+                q1.Close()
                 Exit Sub
             End If
             q1.Close()
@@ -313,6 +313,7 @@ Label0:
             If w1(13) = True Then
                 incompcmd = True
                 cmdindnum1 = w1(0)
+                w1.Close()
                 ' Incomplete commands are finished from tblsublabcmds1 with the "end_cmd" marker,
                 ' and nothing below runs.
                 checkcondfor_incompcommand(lastcmd1, cmdindnum1)  'Function to check the condition for incomplete command
