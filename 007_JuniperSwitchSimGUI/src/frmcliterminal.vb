@@ -255,6 +255,7 @@ Public Class frmcliterminal
                 ' tickets: 20160509074224
                 strrecdetails(intcnt) = olecomdread.GetFieldType(intcnt).ToString
             Next
+            olecomdread.Close()
             ' Drops the trailing comma, so "A,B,C," becomes "A,B,C".
             strlinevalues = Strings.Left(strlinevalues, Len(strlinevalues) - 1)
             intrecpt = 0
@@ -843,11 +844,11 @@ Public Class frmcliterminal
 
 
             ' 20160425162918
-            If InStr(strfirstpathhelp, " to") <> 0 Then
+            If InStr(strfirstpathhelp & " ", " to ") <> 0 Then
                 strafterpath2 = Split(strfirstpathhelp, " ")
                 If strafterpath2(1) <> "security" Then
 
-                    strafterhelpcmd = Split(strfirstpathhelp, "to")
+                    strafterhelpcmd = Split(strfirstpathhelp & " ", " to ")
                     strbeforeto = strafterhelpcmd(0)
                     strbeforeto = Trim(strbeforeto)
                     strbeforeto_arr = Split(strbeforeto, " ")
@@ -917,7 +918,9 @@ Public Class frmcliterminal
             If strhelpcomtext <> "Command Not Found" And strhelpcomtext <> "Ambigiuos Command" And strhelpcomtext <> "Identifier" And strcmdtomsghlp <> strhelpcomtext Then
                 strafterpath2 = Split(strpathhelp, " ")
                 strcmdtomsghlp = strafterpath2(UBound(strafterpath2))
-                strhelpcomtext = Strings.Right(strhelpcomtext, Len(strhelpcomtext) - Len(strcmdtomsghlp))
+                If Len(strcmdtomsghlp) <= Len(strhelpcomtext) Then
+                    strhelpcomtext = Strings.Right(strhelpcomtext, Len(strhelpcomtext) - Len(strcmdtomsghlp))
+                End If
                 txtconsole.SelectionStart = 0
                 txtconsole.SelectionLength = Len(txtconsole.Text)
                 txtconsole.SelectedText = txtconsole.Text & strhelpcomtext
@@ -1294,17 +1297,17 @@ Public Class frmcliterminal
                 End If
 
                 ' 20160425162918
-                If InStr(strprompthquesfirst, " to") <> 0 Then
+                If InStr(strprompthquesfirst & " ", " to ") <> 0 Then
                     strafterq = Split(strprompthquesfirst, " ")
                     If strafterq(1) <> "security" Then
-                        cmd_typed_split = Split(strprompthquesfirst, "to")
+                        cmd_typed_split = Split(strprompthquesfirst & " ", " to ")
                         strbeforeto = cmd_typed_split(0)
                         strbeforeto = Trim(strbeforeto)
                         strbeforeto_arr = Split(strbeforeto, " ")
                         strafterto = cmd_typed_split(1)
                         strafterto = Trim(strafterto)
                         stragafterto_arr = Split(strafterto, " ")
-                        If UBound(stragafterto_arr) >= 0 Then
+                        If strafterto <> "" Then
                             For i = UBound(strbeforeto_arr) - 2 To 0 Step -1
                                 strafterto = strbeforeto_arr(i) & " " & strafterto
                             Next
@@ -1344,7 +1347,7 @@ Public Class frmcliterminal
                         mode = "cm"
                     ElseIf cmd_typed_split(0) = "run" Then
                         mode = "om"
-                        strprompthquesfirst = Replace(strprompthquesfirst, "run", "", 1, -1, vbTextCompare)
+                        strprompthquesfirst = Replace(strprompthquesfirst, "run", "", 1, 1, vbTextCompare)
                         '  ticket: 20160308074656
                         strprompthquesfirst = LTrim(strprompthquesfirst)
 
@@ -1369,7 +1372,7 @@ Public Class frmcliterminal
                         mode = "cm"
                     ElseIf cmd_typed_split(0) = "run" Then
                         mode = "om"
-                        strprompthquesfirst = Replace(strprompthquesfirst, "run", "", 1, -1, vbTextCompare)
+                        strprompthquesfirst = Replace(strprompthquesfirst, "run", "", 1, 1, vbTextCompare)
                         '  ticket: 20160308074656
                         strprompthquesfirst = LTrim(strprompthquesfirst)
 
@@ -1604,6 +1607,17 @@ Public Class frmcliterminal
         txtconsole.Focus()
     End Sub
 
+    Private handcursor As Cursor
+
+    Private Function gethandcursor() As Cursor
+        If handcursor Is Nothing Then
+            Using ms As New System.IO.MemoryStream(My.Resources.Hand)
+                handcursor = New Cursor(ms)
+            End Using
+        End If
+        Return handcursor
+    End Function
+
     '   changing the cursor on the devices icon alone in network diagram - ticket: 20150901122545
     Private Sub picnetdgm_MouseMove(sender As Object, e As MouseEventArgs) Handles NetworkDiagramPicture.MouseMove
         Dim mousex, mousey As Single
@@ -1624,8 +1638,7 @@ Public Class frmcliterminal
 
                 If mousex >= locX And mousex <= locX + sizeX Then
                     If mousey >= locY And mousey <= locY + sizeY Then
-                        Dim ms As New System.IO.MemoryStream(My.Resources.Hand)
-                        NetworkDiagramPicture.Cursor = New Cursor(ms)
+                        NetworkDiagramPicture.Cursor = gethandcursor()
                         Exit While
                     End If
                 End If
@@ -1655,8 +1668,7 @@ Public Class frmcliterminal
 
             If clickx >= locX And clickx <= locX + sizeX Then
                 If clicky >= locY And clicky <= locY + sizeY Then
-                    Dim ms As New System.IO.MemoryStream(My.Resources.Hand)
-                    NetworkDiagramPicture.Cursor = New Cursor(ms)
+                    NetworkDiagramPicture.Cursor = gethandcursor()
                     Exit While
                 End If
             End If
@@ -1884,7 +1896,7 @@ Public Class frmcliterminal
 
             ' Eg: top set security - passing second argument alone to the top function
             If UBound(strtopcmdarr) > 1 Then
-                If strtopcmdarr(1) = "edit" Or strtopcmdarr(2) = "set" Then
+                If strtopcmdarr(1) = "edit" Or strtopcmdarr(1) = "set" Then
                     cmd_typed = strtopcmdarr(1)
                     For intsplarr = 2 To UBound(strtopcmdarr)
                         cmd_typed = cmd_typed & " " & strtopcmdarr(intsplarr)
