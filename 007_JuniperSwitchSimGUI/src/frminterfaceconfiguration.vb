@@ -239,7 +239,7 @@ Public Class frminterfaceconfiguration
                     ' found.
                     If (InStr(data1, "address") = 1) Then
 
-                        If strinterfacetype = "fxp0" Or strinterfacetype = "me0" Then
+                        If (strinterfacetype = "fxp0" Or strinterfacetype = "me0") And str_finalintname = strinterfacetype Then
                             strarrword1 = Split(data1, "=")
                             tmpstr_address = strarrword1(1)
                             tmpstr_address = Trim(tmpstr_address)
