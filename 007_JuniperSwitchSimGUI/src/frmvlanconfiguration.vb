@@ -275,15 +275,15 @@ Public Class frmvlanconfiguration
     Private Function vlanid_checking(ByVal identifier_value As String) As Boolean
         vlanid_checking = False
         If number_check(identifier_value) Then
-            ' Device models not listed here always fail. The text is compared as a number, so 0 to
+            ' Device models not listed here always fail. The text is compared as a number, so 1 to
             ' 1024 inclusive passes for these models.
             If device_cat = "EX2200-24T-4G" Or device_cat = "EX2200-24P-4G" Then
-                If identifier_value >= 0 And identifier_value <= 1024 Then
+                If identifier_value >= 1 And identifier_value <= 1024 Then
                     vlanid_checking = True
                 End If
             ElseIf device_cat = "EX3200-24T" Or device_cat = "EX3200-24P" Or device_cat = "EX8200-48T" Or device_cat = "EX8200-48T-ES" Or device_cat = "EX8200-48F" Or device_cat = "EX8200-48F-ES" Or device_cat = "EX8200-48PL" Or device_cat = "EX8200-48TL" Then
-                ' 0 to 4096 inclusive for these models.
-                If identifier_value >= 0 And identifier_value <= 4096 Then
+                ' 1 to 4094 inclusive for these models.
+                If identifier_value >= 1 And identifier_value <= 4094 Then
                     vlanid_checking = True
                 End If
             End If
@@ -368,14 +368,16 @@ Public Class frmvlanconfiguration
     End Sub
 
     ''' <summary>
-    ''' All four lists are reloaded from the database whenever this list gets focus.
+    ''' All four lists are reloaded from the database when this list gets focus and they are empty.
     ''' </summary>
     Private Sub cbovlanmember_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbovlanmember.GotFocus
-        cbovlanmember.Items.Clear()
-        cbovlanmember1.Items.Clear()
-        cbovlanunit1.Items.Clear()
-        cbovlanunit.Items.Clear()
-        fetch_vlanmemberdetails()
+        If cbovlanmember.Items.Count = 0 Then
+            cbovlanmember.Items.Clear()
+            cbovlanmember1.Items.Clear()
+            cbovlanunit1.Items.Clear()
+            cbovlanunit.Items.Clear()
+            fetch_vlanmemberdetails()
+        End If
     End Sub
 
     ''' <summary>
@@ -389,11 +391,13 @@ Public Class frmvlanconfiguration
     ''' Same reload as cbovlanmember.
     ''' </summary>
     Private Sub cbovlanmember1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbovlanmember1.GotFocus
-        cbovlanmember.Items.Clear()
-        cbovlanmember1.Items.Clear()
-        cbovlanunit1.Items.Clear()
-        cbovlanunit.Items.Clear()
-        fetch_vlanmemberdetails()
+        If cbovlanmember.Items.Count = 0 Then
+            cbovlanmember.Items.Clear()
+            cbovlanmember1.Items.Clear()
+            cbovlanunit1.Items.Clear()
+            cbovlanunit.Items.Clear()
+            fetch_vlanmemberdetails()
+        End If
     End Sub
 
     Private Sub cbovlanmember1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cbovlanmember1.KeyPress
@@ -404,11 +408,13 @@ Public Class frmvlanconfiguration
     ''' Same reload as cbovlanmember.
     ''' </summary>
     Private Sub cbovlanunit_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbovlanunit.GotFocus
-        cbovlanmember.Items.Clear()
-        cbovlanmember1.Items.Clear()
-        cbovlanunit1.Items.Clear()
-        cbovlanunit.Items.Clear()
-        fetch_vlanmemberdetails()
+        If cbovlanmember.Items.Count = 0 Then
+            cbovlanmember.Items.Clear()
+            cbovlanmember1.Items.Clear()
+            cbovlanunit1.Items.Clear()
+            cbovlanunit.Items.Clear()
+            fetch_vlanmemberdetails()
+        End If
     End Sub
 
     ''' <summary>
@@ -422,11 +428,13 @@ Public Class frmvlanconfiguration
     ''' Same reload as cbovlanmember.
     ''' </summary>
     Private Sub cbovlanunit1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbovlanunit1.GotFocus
-        cbovlanmember.Items.Clear()
-        cbovlanmember1.Items.Clear()
-        cbovlanunit1.Items.Clear()
-        cbovlanunit.Items.Clear()
-        fetch_vlanmemberdetails()
+        If cbovlanmember.Items.Count = 0 Then
+            cbovlanmember.Items.Clear()
+            cbovlanmember1.Items.Clear()
+            cbovlanunit1.Items.Clear()
+            cbovlanunit.Items.Clear()
+            fetch_vlanmemberdetails()
+        End If
     End Sub
 
     Private Sub cbovlanunit1_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cbovlanunit1.KeyPress
@@ -480,7 +488,7 @@ Public Class frmvlanconfiguration
                         cmd.ExecuteNonQuery()
                         cmd = New OleDbCommand("delete * from vstp_interfacedet_temp where dev_num=" & dev_num, Connection)
                         cmd.ExecuteNonQuery()
-                        dgvlandet.Rows.Remove(dgvlandet.CurrentRow) 'this line will delete the row from datagrid
+                        dgvlandet.Rows.RemoveAt(rowno) 'this line will delete the row from datagrid
 
                         procto_commit()
                         prompt = ">"
