@@ -23,7 +23,7 @@ Partial Module modsim
 
         If rdrgrp.HasRows Then
             rdrgrp.Read()
-            grptyp = rdrgrp.Item(0)
+            grptyp = If(IsDBNull(rdrgrp.Item(0)), "", CStr(rdrgrp.Item(0)))
         Else
             grptyp = ""
         End If
@@ -66,6 +66,7 @@ Partial Module modsim
                 rdr_devnum.Read()
                 ' On a clash only cmd_status is set and no table is changed.
                 cmd_status = "This Address has already been assigned,please Choose another address"
+                rdr_devnum.Close()
             Else
                 rdr_devnum.Close()
                 config_modified = True
@@ -159,8 +160,8 @@ Partial Module modsim
             ' Four groups are taken as the network part and padded to eight with an index-based
             ' interface id. For example, "2001:db8:1:1" with index 1 becomes
             ' "2001:db8:1:1:0000:FEFF:FE00:0001".
-            ip_add = ip_add & ":0000:FEFF:FE00:000" & indeex
-            ipv6intid = "0000:FEFF:FE00:000" & indeex
+            ip_add = ip_add & ":0000:FEFF:FE00:" & indeex.ToString("0000")
+            ipv6intid = "0000:FEFF:FE00:" & indeex.ToString("0000")
             rdr_devnum.Close()
             eui64format = True
 
@@ -173,6 +174,7 @@ Partial Module modsim
             If rdr_devnum.HasRows Then
                 rdr_devnum.Read()
                 cmd_status = "This Address has already been assigned,please Choose another address"
+                rdr_devnum.Close()
                 Exit Sub
             Else
                 rdr_devnum.Close()
@@ -359,7 +361,7 @@ Partial Module modsim
         Dim termexists As Boolean = False
         Dim filtname_tocheck As String = ""
 
-        cmd_devnum = New OleDbCommand("select * from ACL_temp where ref=" & intdevnum, Connection)
+        cmd_devnum = CreateParamCommand("select * from ACL_temp where ref=? and filter_name=?", intdevnum, filtname)
         rdr_devnum = cmd_devnum.ExecuteReader()
         If rdr_devnum.HasRows Then
             Do While rdr_devnum.Read()
@@ -371,9 +373,7 @@ Partial Module modsim
                         Exit Do
                     End If
                 Else
-                    ' The scan stops at the first row whose filter name differs, so a term counts
-                    ' as existing only if its row comes before any other filter's row in the
-                    ' reader's order. Otherwise a duplicate term row is inserted.
+                    ' Only rows of this filter are selected, so this branch is not normally reached.
                     Exit Do
                 End If
             Loop
@@ -408,6 +408,7 @@ Partial Module modsim
         Dim thenact As String = ""
         Dim concatstr As String = ""
         Dim termstring As String = ""
+        Dim prevfil As String = ""
         fail_num = function_toretdevicenumber(system_device)
         cmd_devnum = New OleDbCommand("select * from ACL_temp where ref=" & fail_num, Connection)
         rdr_devnum = cmd_devnum.ExecuteReader
@@ -422,17 +423,22 @@ Partial Module modsim
             daddr = IIf(IsDBNull(rdr_devnum.Item(6)) = True, "", rdr_devnum.Item(6))
             dmask = IIf(IsDBNull(rdr_devnum.Item(7)) = True, "", rdr_devnum.Item(7))
             thenact = IIf(IsDBNull(rdr_devnum.Item(8)) = True, "", rdr_devnum.Item(8))
-            ' The header is rebuilt on every row, but termstring accumulates. The final statement
-            ' therefore has one header followed by every term for the device.
-            acl_stmt = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & filname & " {"
+            ' The firewall header is written once. A filter block is closed and a new one opened
+            ' whenever the filter name differs from the previous row.
+            If acl_stmt = "" Then
+                acl_stmt = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & filname & " {"
+            ElseIf Not filname = prevfil Then
+                acl_stmt = acl_stmt & vbCrLf & Space(15) & "}" & vbCrLf & Space(15) & "filter " & filname & " {"
+            End If
+            prevfil = filname
             concatstr = functoret_termdetails(tername, protype, aplnval, saddr, smask, daddr, dmask, thenact)
-            termstring = termstring & vbCrLf & concatstr
+            termstring = vbCrLf & concatstr
             acl_stmt = acl_stmt & termstring
         Loop
         rdr_devnum.Close()
 
-        ' With no ACL rows only the closing braces are written.
-        acl_stmt = acl_stmt & vbCrLf & Space(15) & "}" & vbCrLf & Space(10) & "}" & vbCrLf & Space(5) & "}"
+        ' With no ACL rows the statement stays empty.
+        If Not acl_stmt = "" Then acl_stmt = acl_stmt & vbCrLf & Space(15) & "}" & vbCrLf & Space(10) & "}" & vbCrLf & Space(5) & "}"
         ' OpenMode.Output replaces config_stmt.txt. This writer and the source NAT writer each
         ' overwrite whatever the other wrote last.
         FileOpen(fileacl, App_path() & "\config_stmt.txt", OpenMode.Output)
