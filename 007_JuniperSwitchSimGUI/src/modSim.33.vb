@@ -119,7 +119,7 @@ Partial Module modsim
             test_reader = test_cmd.ExecuteReader
 
             Do While test_reader.Read
-                test_cmd = New OleDbCommand("UPDATE area_temp SET " & "con_to_backbone = false where dev_num = " & test_reader.Item(0), Connection)
+                test_cmd = New OleDbCommand("UPDATE area_temp SET " & "con_to_backbone = false where area_num = " & test_reader.Item(0) & " and dev_num = " & dev_num, Connection)
                 rowsaffected = test_cmd.ExecuteNonQuery
             Loop
             test_reader.Close()
@@ -200,6 +200,7 @@ Partial Module modsim
             test_reader.Close()
             Exit Sub
         End If
+        test_reader.Close()
         test_cmd = New OleDbCommand("select max(ospf_index) from ospf_neighbors_temp", Connection)
         test_reader = test_cmd.ExecuteReader
         If test_reader.HasRows = True Then
@@ -287,6 +288,7 @@ Partial Module modsim
             If test_reader.Item(0) = "T" Or test_reader.Item(0) = "S" Then
                 linkfound = False
                 CreateVirtualLink = "Stub areas cannot act as transit areas"
+                test_reader.Close()
                 Exit Function
             End If
         Loop
@@ -346,6 +348,7 @@ Partial Module modsim
                         test_cmd = New OleDbCommand("UPDATE area_temp SET " & "con_to_backbone = true where area_num = " & test_reader.Item(0), Connection)
                         rowsaffected = test_cmd.ExecuteNonQuery
                     Loop
+                    test_reader.Close()
                     ' Removes the matched pair by shifting later entries down one slot, then
                     ' shrinks the array unless it has a single element.
                     For ccount1 = ccount To UBound(gstrVLinkPair) - 1
@@ -353,6 +356,8 @@ Partial Module modsim
                     Next
                     If UBound(gstrVLinkPair) > 0 Then
                         ReDim Preserve gstrVLinkPair(UBound(gstrVLinkPair) - 1)
+                    Else
+                        gstrVLinkPair(0) = ""
                     End If
                     Exit For
                 End If
@@ -397,7 +402,7 @@ Partial Module modsim
                 Dim disp_str As String
                 Dim disp_str1 As String
 
-                disp_str = test_reader("command_desc")
+                disp_str = IIf(IsDBNull(test_reader("command_desc")), "", test_reader("command_desc"))
                 ' Descriptions of 93 or more characters are split after character 80, and the rest
                 ' is indented 13 spaces. A 100-character description becomes 80 characters, a line
                 ' break, 13 spaces and 20 characters. A length from 81 to 92 stays on one line.
@@ -460,6 +465,8 @@ Partial Module modsim
                     outputstring &= Space(40 - Len(test_reader("command"))) & IIf(IsDBNull(test_reader("command_desc")), "", test_reader("command_desc"))
                 Loop
                 test_reader.Close()
+            Else
+                test_reader.Close()
             End If
         End If
 
@@ -496,7 +503,7 @@ Partial Module modsim
             cmd_typed_banner = "omcmd " & cmd_typed_banner
         End If
         cmd_typed_banner = Replace(cmd_typed_banner, "'", "''")
-        cmd_typed_banner = Replace(cmd_typed_banner, "[", "''")
+        cmd_typed_banner = Replace(cmd_typed_banner, "[", "[[]")
         cmd_typed_split = Split(cmd_typed_banner, " ")
 
         cmd_make_cmdsplit = Split(cmd_typed_banner, " ")
