@@ -228,6 +228,7 @@ Partial Module modsim
             'if other address are available with the next hop destination and if it is the destination ip and if the interface is up.
             If (rdr.Item(1) = DestinationIp) And (ipup) And (cond) Then
                 fetch_otheripdet = True
+                rdr.Close()
                 Exit Function
             End If
         End While
