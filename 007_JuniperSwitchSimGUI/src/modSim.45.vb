@@ -52,7 +52,7 @@ Partial Module modsim
         rd = cmd.ExecuteReader()
         tmp = 0
         Do While rd.Read
-            If ((rd(0) = system_device) And ((rd(1) <> "") Or (rd(1) <> "UA"))) Then
+            If ((rd(0) = system_device) And ((rd(1) <> "") And (rd(1) <> "UA"))) Then
 
                 tmp = tmp + 1
             End If
@@ -71,7 +71,7 @@ Partial Module modsim
         rd = cmd.ExecuteReader()
         tmp = 0
         Do While rd.Read
-            If ((rd(0) = system_device) And ((rd(1) <> "") Or (rd(1) <> "UA"))) Then
+            If ((rd(0) = system_device) And ((rd(1) <> "") And (rd(1) <> "UA"))) Then
                 src_ipaddress(tmp) = CStr(rd(1))
                 tmp = tmp + 1
             End If
@@ -159,6 +159,7 @@ Partial Module modsim
                                     interface_status = interfaceup_check(next_dev_des_ip1)
                                 End If
                                 If (rd(1) = DestinationIp And interface_status = True) Then
+                                    rd.Close()
                                     calculate_path()
                                     ' Continue For resumes the outer loop over source IPs, so the
                                     ' rest of this source's search is skipped once the destination
@@ -333,6 +334,7 @@ Partial Module modsim
                                             interface_status = interfaceup_check(next_dev_des_ip1)
                                         End If
                                         If (rd(1) = DestinationIp) And interface_status = True Then
+                                            rd.Close()
                                             calculate_path()
                                             Continue For
                                         End If
@@ -433,7 +435,11 @@ Partial Module modsim
                                             For m = 0 To UBound(path)
 
                                                 If path(m) = next_des_ip Then
-                                                    ReDim Preserve path(m - 1)
+                                                    If m = 0 Then
+                                                        ReDim path(0)
+                                                    Else
+                                                        ReDim Preserve path(m - 1)
+                                                    End If
                                                     Exit For
                                                 End If
                                             Next
@@ -448,7 +454,11 @@ Partial Module modsim
                                     If (next_src_ip <> "UA" And next_src_ip <> "" And next_src_ip <> "NA") Then
                                         k = k - 1
                                         l = UBound(path) - 1
-                                        ReDim Preserve path(l)
+                                        If l < 0 Then
+                                            ReDim path(0)
+                                        Else
+                                            ReDim Preserve path(l)
+                                        End If
                                     End If
                                 End If
 
@@ -548,7 +558,7 @@ Partial Module modsim
         ' Only the time of day is stored, with no date.
         tty_date = Now.ToString("HH:mm:ss")
         cmd = New System.Data.OleDb.OleDbCommand("select interface_details_pmt.interface_ip,interface_details_pmt.next_dev from interface_details_pmt inner join dev_names on interface_details_pmt.dev_num=dev_names.dev_num where dev_names.dev_name=?", Connection)
-        cmd.Parameters.AddWithValue("?", If(tel_from_use_dev, ""))
+        cmd.Parameters.AddWithValue("?", If(tel_from_sys_dev, ""))
         rd = cmd.ExecuteReader()
         ' Pick the originating device's interface whose next_dev is the new device. If none
         ' matches, tty_fr ends as the last row's IP, and it stays "" when there are no rows.
@@ -570,6 +580,7 @@ Partial Module modsim
             telnet_dev_num = CInt(rd(0))
             found_dev_name = CStr(rd(1))
         End If
+        rd.Close()
         ' OleDb parameters are positional, so the AddWithValue calls must follow the order of the
         ' ? marks.
         cmd = New System.Data.OleDb.OleDbCommand("insert into userlogin_info (user_name,time_info,tty_from,ref) values (?,?,?,?)", Connection)
