@@ -20,6 +20,7 @@ Partial Module modsim
         Dim strdestzonename As String
         Dim strrulesetdest As String = ""
         Dim strdestinterface As String
+        Dim strdoneset As String = vbTab
         ' FreeFile returns a file number that is not in use, and it must be taken before FileOpen.
         fn = FreeFile()
         intrefdevnum = function_toretdevicenumber(system_device)
@@ -43,6 +44,8 @@ Partial Module modsim
         odr = cmd.ExecuteReader()
         Do While odr.Read
             strrulesetname = odr.Item(0)
+            If InStr(strdoneset, vbTab & strrulesetname & vbTab) <> 0 Then Continue Do
+            strdoneset = strdoneset & strrulesetname & vbTab
             strdestzonename = odr.Item(1)
             strdestinterface = odr.Item(2)
             strdestinterfacename = ""
@@ -61,7 +64,7 @@ Partial Module modsim
                 End If
             End If
 
-            strrulesetdest = Space(10) & "rule-set " & odr.Item(0) & "{" & vbNewLine & Space(15) _
+            strrulesetdest = strrulesetdest & vbNewLine & Space(10) & "rule-set " & odr.Item(0) & "{" & vbNewLine & Space(15) _
             & strdestinterfacename & vbNewLine & function_toretruledetails_fordestnat(strrulesetname, intrefdevnum) & vbNewLine & Space(10) & "}"
 
         Loop
@@ -190,20 +193,22 @@ Partial Module modsim
         check_rulename_existsforstaticnat(intdevnum)
         If commands(7) = "match" Then
             If commands(8) = "destination-address" Then 'If the command is "set security nat static rule-set 'ruleset_name' rule 'rule_name' match destination-address "
-                ' The filter is device and rule name only, so a rule name used under two rule-sets
-                ' of the same device has both rows updated.
-                cmd = New OleDbCommand("update staticnat_temp set dest_addr=? where ref=" & intdevnum & " and rule_name=?", Connection)
+                ' The filter is device, rule-set name and rule name, so only the row of this
+                ' rule-set is updated.
+                cmd = New OleDbCommand("update staticnat_temp set dest_addr=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", Connection)
                 cmd.Parameters.AddWithValue("@dest_addr", If(commands(9), ""))
                 cmd.Parameters.AddWithValue("@rule_name", If(commands(6), ""))
+                cmd.Parameters.AddWithValue("@ruleset_name", If(commands(4), ""))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(7) = "then" Then
             ' commands(8) is not examined. Only the word "prefix" at position 9 decides the
             ' update, and the prefix name is taken from position 10.
             If commands(9) = "prefix" Then 'If the command is "set security nat static rule-set 'ruleset_name' rule 'rule_name' then static-nat prefix prefix_name "
-                cmd = New OleDbCommand("update staticnat_temp set staticnat_prefix=? where ref=" & intdevnum & " and rule_name=?", Connection)
+                cmd = New OleDbCommand("update staticnat_temp set staticnat_prefix=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", Connection)
                 cmd.Parameters.AddWithValue("@staticnat_prefix", If(commands(10), ""))
                 cmd.Parameters.AddWithValue("@rule_name", If(commands(6), ""))
+                cmd.Parameters.AddWithValue("@ruleset_name", If(commands(4), ""))
                 cmd.ExecuteNonQuery()
             End If
         End If
@@ -239,7 +244,7 @@ Partial Module modsim
                     Exit Do
                 End If
             Else
-                Exit Do
+                Continue Do
             End If
         Loop
         odr.Close()
@@ -262,6 +267,7 @@ Partial Module modsim
         Dim strrulename As String
         Dim strrulesource As String
         Dim strsourcename As String
+        Dim strdoneset As String = vbTab
         Dim cmd As OleDbCommand
         Dim odr As OleDbDataReader
         Dim fn As Integer  'file number variable
@@ -272,6 +278,8 @@ Partial Module modsim
         odr = cmd.ExecuteReader()
         Do While odr.Read
             strrulesetname = odr.Item(0)
+            If InStr(strdoneset, vbTab & strrulesetname & vbTab) <> 0 Then Continue Do
+            strdoneset = strdoneset & strrulesetname & vbTab
             strrulename = odr.Item(1)
             strrulesource = ""
             strsourcename = odr.Item(6)
