@@ -48,7 +48,7 @@ Partial Module modsim
 			condto_check_traceroutecommand()
 		ElseIf commands(0) = "vlans" And (commands(2) = "vlan-id" Or commands(2) = "description" Or commands(2) = "l3-interface" Or commands(2) = "mac-table-aging-time" Or commands(2) = "primary-vlan" Or commands(2) = "vlan-range") Then 
 			procto_insert_vlandet()
-		ElseIf commands(0) = "interfaces" And commands(5) <> "mpls" And commands(6) <> "filter" And commands(6) <> "dhcp" Then 
+		ElseIf commands(0) = "interfaces" And commands(5) <> "mpls" And commands(6) <> "filter" And commands(6) <> "dhcp" And commands(2) <> "disable" Then 
 			update_vlan_detailstable()
 		ElseIf commands(0) = "poe" Then 
 			update_poetable()
@@ -70,14 +70,14 @@ Partial Module modsim
 			save_ripdettofile()
 		ElseIf commands(5) = "from" And commands(6) <> "" And commands(6) <> "zone" And commands(6) <> "interface" Then 
 			add_from_match_cond(commands(2), commands(4), commands(6) & " " & commands(7))
-		ElseIf commands(5) = "to" And commands(6) <> "" And commands(6) <> "zone" Then 
+		ElseIf commands(5) = "to" And commands(6) <> "" And commands(6) <> "zone" And commands(1) <> "nat" Then 
 			add_to_match_cond(commands(2), commands(4), commands(6) & " " & commands(7))
 		ElseIf commands(5) = "then" And commands(6) <> "" Then 
 			add_then_action(commands(2), commands(4), commands(6))
 			store_policystatement_tofile()
 		ElseIf commands(4) = "neighbor" Then 
 			add_group_name(commands(3), commands(5))
-		ElseIf commands(2) = "area" And commands(4) = "interface" Then 
+		ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) <> "neighbor" Then 
 			' CInt throws if the area token is not numeric.
 			insert_area_number(CInt(commands(3)))
 			insert_ospf_interfaces(CInt(commands(3)), commands(5))
@@ -86,6 +86,7 @@ Partial Module modsim
 			insert_area_number(CInt(commands(3)))
 			insert_ospf_interfaces(CInt(commands(3)), commands(5))
 			insert_ospf_neighbors(CInt(commands(3)), commands(5), commands(7))
+			proctostore_ospfdettofile()
 		ElseIf commands(2) = "area" And commands(4) = "stub" Then 
 			insert_area_number(CInt(commands(3)))
 			If commands(5) = "no-summaries" Then
@@ -240,14 +241,21 @@ Partial Module modsim
 	Private Function checksubnet(ByVal strdhcpsunet As String, ByVal strrangeadd As String) As Boolean
 		Dim strsubnetadd() As String
 		Dim strip() As String
+		Dim prefixlen As Integer
+		Dim mask As Long
 		checksubnet = True
 		strsubnetadd = Split(strdhcpsunet, "/")
 		strdhcpsunet = strsubnetadd(0)
+		prefixlen = 24
+		If UBound(strsubnetadd) >= 1 Then prefixlen = CInt(strsubnetadd(1))
+		mask = CLng(2 ^ 32) - CLng(2 ^ (32 - prefixlen))
 		strip = Split(strrangeadd, ".")
 		' An address with fewer than three dots throws here.
-		strrangeadd = strip(0) & "." & strip(1) & "." & strip(2) & ".0"
-		If strrangeadd <> strdhcpsunet Then
+		If (iptolong(strip) And mask) <> iptolong(Split(strdhcpsunet, ".")) Then
 			checksubnet = False
 		End If
+	End Function
+	Private Function iptolong(ByVal stroctets() As String) As Long
+		iptolong = ((CLng(stroctets(0)) * 256 + CLng(stroctets(1))) * 256 + CLng(stroctets(2))) * 256 + CLng(stroctets(3))
 	End Function
 End Module
