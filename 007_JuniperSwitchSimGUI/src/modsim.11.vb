@@ -25,9 +25,11 @@ Partial Module modsim
         oledbcmd = New OleDbCommand("select interface_ip from interface_details_temp where dev_num=" & temp & " and interface_ip<>'UA'", Connection)
         rd_rec = oledbcmd.ExecuteReader
         If rd_rec.HasRows Then
+            rd_rec.Close()
             cmd_status = "Address has already been assigned to this device"
             Exit Sub
         End If
+        rd_rec.Close()
         ' Only the first pool whose next hop is this interface on this device is read. Rows with
         ' 'UA' at either range end are excluded by the query.
         oledbcmd = New OleDbCommand("select * from DHCP_Details_temp where ipaddrange_low<>'UA' and ipaddrange_high<>'UA' and next_hop_intname=? and next_hop_dev=?", Connection)
@@ -45,6 +47,7 @@ Partial Module modsim
             maskip = rd_rec(17)
             commandstr = rd_rec(1)
             dhcptypename = rd_rec(2)
+            rd_rec.Close()
             ' InStr matches "ge" or "fe" anywhere in the name, so "ge-0/0/0" passes and so does
             ' any other name containing either pair.
             If InStr(intname, "ge") = 0 And InStr(intname, "fe") = 0 Then
@@ -76,6 +79,7 @@ Partial Module modsim
                 Exit Sub
             End If
         Else
+            rd_rec.Close()
             cmd_status = "There is no address in the pool,first configure dhcp pool or there is no proper connection between client and server to assign the address"
             Exit Sub
         End If
@@ -92,6 +96,10 @@ Partial Module modsim
                 Exit For
             End If
         Next
+        If tmpcnt > CInt(hstrangestr) Then
+            cmd_status = "There is no free address in the pool"
+            Exit Sub
+        End If
 
         tmp_ip = "00A0.c914."
         temp_mac = tmp_ip + CreateMacAddr()
@@ -150,6 +158,7 @@ Partial Module modsim
         add_sqlparam(oleclient, stripadd)
         rd_rec1 = oleclient.ExecuteReader
         If rd_rec1.HasRows Then
+            rd_rec1.Close()
             Return True
         End If
         rd_rec1.Close()
@@ -161,6 +170,7 @@ Partial Module modsim
             dhcppoolstartrange = rd_rec1(4)
             modemacaddr = rd_rec1(13)
         End If
+        rd_rec1.Close()
         If dhcppoolstartrange = stripadd Then
             Return True
         ElseIf intfip = stripadd Then
@@ -460,6 +470,7 @@ Partial Module modsim
         Else
             If commands(4) <> "" Then
                 cmd_status = "Configure local autonomous system (AS) number of the router"
+                rd_rec.Close()
                 Exit Sub
             End If
         End If
