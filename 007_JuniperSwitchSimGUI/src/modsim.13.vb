@@ -60,8 +60,10 @@ Partial Module modsim
                 End If
             End If
             ' Column 0 is the rule-set name, and rulename (also column 0) selects this set's rules
-            ' in function_toretruledetails.
-            rule_set_term = Space(10) & "rule-set " & rdr(0) & "{" & vbCrLf & Space(15) & port_noTsl_str & vbCrLf & function_toretruledetails(rulename, devnumret) & vbCrLf & Space(10) & "}"
+            ' in function_toretruledetails. A set has one row per rule, so it is written once.
+            If InStr(rule_set_term, "rule-set " & rdr(0) & "{") = 0 Then
+                rule_set_term = rule_set_term & If(rule_set_term <> "", vbCrLf, "") & Space(10) & "rule-set " & rdr(0) & "{" & vbCrLf & Space(15) & port_noTsl_str & vbCrLf & function_toretruledetails(rulename, devnumret) & vbCrLf & Space(10) & "}"
+            End If
         Loop
         rdr.Close()
         ' The pool section is emitted only when at least one pool row exists for the device.
@@ -329,14 +331,15 @@ Partial Module modsim
         rdr = cmd.ExecuteReader
         rdr.Read()
         intcnt = rdr(0)
+        rdr.Close()
         If intcnt <> 0 Then
             intcnt = intcnt + 1
         Else
             intcnt = intcnt + 1
         End If
-        ' The last group is "000" followed by the count plus one. With 2 assigned addresses this
+        ' The last group is the count plus one as four digits. With 2 assigned addresses this
         ' gives FE80:0000:0000:0000:0000:FEFF:FE00:0003, and with none it gives ...:FE00:0001.
-        linkaddr = "FE80:0000:0000:0000:0000:FEFF:FE00:000" & intcnt
+        linkaddr = "FE80:0000:0000:0000:0000:FEFF:FE00:" & intcnt.ToString("0000")
         ' The address is set only on the row matching both this interface and this device. IPv6 is
         ' enabled in the same update.
         cmd = New OleDbCommand("update IPV6_Info_temp set ipv6_enable=1 , link_localaddr=? where int_name=? and ref=" & devno, Connection)
