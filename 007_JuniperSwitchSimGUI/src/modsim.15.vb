@@ -167,81 +167,91 @@ Partial Module modsim
 
     ''' <summary>
     ''' Expects commands(5) to be the interface name, commands(6) the setting and commands(7) its
-    ''' value. Every statement also writes commands(5) into int_name on every row matching the VLAN
-    ''' and device, not only on one interface row.
+    ''' value. Only the interface's own row of the VLAN and device changes; an interface with no row
+    ''' yet first gets one, copied from the VLAN's rows.
     ''' </summary>
     Private Sub update_vstpinterfacetable()
         Dim cmd As OleDbCommand
+        Dim vlancol As String = "vlan_name", vlanval As Object = commands(3)
+        If number_check(commands(3)) = True Then vlancol = "vlan_id" : vlanval = CDbl(commands(3))
+        cmd = create_paramcommand("select int_name from vstp_interfacedet_temp where " & vlancol & "=? and dev_name=? and int_name=?", vlanval, system_device, commands(5))
+        Dim rowreader As OleDbDataReader = cmd.ExecuteReader()
+        Dim blnrow As Boolean = rowreader.HasRows
+        rowreader.Close()
+        If blnrow = False Then
+            cmd = create_paramcommand("insert into vstp_interfacedet_temp(dev_num,dev_name,vlan_id,vlan_name,int_name) select distinct dev_num,dev_name,vlan_id,vlan_name,? from vstp_interfacedet_temp where " & vlancol & "=? and dev_name=?", commands(5), vlanval, system_device)
+            cmd.ExecuteNonQuery()
+        End If
 
         If commands(6) = "bpdu-timeout-action" Then
             ' Only "block" and "log" are stored. Any other timeout action leaves the table
             ' unchanged.
             If commands(7) = "block" Then
                 If number_check(commands(3)) = True Then
-                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_id=? and dev_name=?", commands(5), commands(7), CDbl(commands(3)), system_device)
+                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_id=? and dev_name=? and int_name=?", commands(5), commands(7), CDbl(commands(3)), system_device, commands(5))
                     cmd.ExecuteNonQuery()
                 Else
-                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_name=? and dev_name=?", commands(5), commands(7), commands(3), system_device)
+                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, block=? where vlan_name=? and dev_name=? and int_name=?", commands(5), commands(7), commands(3), system_device, commands(5))
                     cmd.ExecuteNonQuery()
                 End If
             ElseIf commands(7) = "log" Then
                 If number_check(commands(3)) = True Then
-                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_id=? and dev_name=?", commands(5), commands(7), CDbl(commands(3)), system_device)
+                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_id=? and dev_name=? and int_name=?", commands(5), commands(7), CDbl(commands(3)), system_device, commands(5))
                     cmd.ExecuteNonQuery()
                 Else
-                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_name=? and dev_name=?", commands(5), commands(7), commands(3), system_device)
+                    cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, log=? where vlan_name=? and dev_name=? and int_name=?", commands(5), commands(7), commands(3), system_device, commands(5))
                     cmd.ExecuteNonQuery()
                 End If
             End If
 
         ElseIf commands(6) = "cost" Then
             If number_check(commands(3)) = True Then
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_id=? and dev_name=?", commands(5), CDbl(commands(7)), CDbl(commands(3)), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_id=? and dev_name=? and int_name=?", commands(5), CDbl(commands(7)), CDbl(commands(3)), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             Else
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_name=? and dev_name=?", commands(5), CDbl(commands(7)), commands(3), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, cost=? where vlan_name=? and dev_name=? and int_name=?", commands(5), CDbl(commands(7)), commands(3), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "disable" Then
             If number_check(commands(3)) = True Then
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_id=? and dev_name=?", commands(5), CDbl(commands(3)), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_id=? and dev_name=? and int_name=?", commands(5), CDbl(commands(3)), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             Else
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_name=? and dev_name=?", commands(5), commands(3), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, int_status= 1 where vlan_name=? and dev_name=? and int_name=?", commands(5), commands(3), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "edge" Then
             If number_check(commands(3)) = True Then
                 ' As with no-root-port, the stored value is the keyword in commands(6), not
                 ' commands(7).
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_id=? and dev_name=?", commands(5), commands(6), CDbl(commands(3)), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_id=? and dev_name=? and int_name=?", commands(5), commands(6), CDbl(commands(3)), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             Else
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_name=? and dev_name=?", commands(5), commands(6), commands(3), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, edge=? where vlan_name=? and dev_name=? and int_name=?", commands(5), commands(6), commands(3), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "mode" Then
             If number_check(commands(3)) = True Then
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_id=? and dev_name=?", commands(5), commands(7), CDbl(commands(3)), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_id=? and dev_name=? and int_name=?", commands(5), commands(7), CDbl(commands(3)), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             Else
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_name=? and dev_name=?", commands(5), commands(7), commands(3), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, mode=? where vlan_name=? and dev_name=? and int_name=?", commands(5), commands(7), commands(3), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "no-root-port" Then
             If number_check(commands(3)) = True Then
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_id=? and dev_name=?", commands(5), commands(6), CDbl(commands(3)), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_id=? and dev_name=? and int_name=?", commands(5), commands(6), CDbl(commands(3)), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             Else
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_name=? and dev_name=?", commands(5), commands(6), commands(3), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, norootport=? where vlan_name=? and dev_name=? and int_name=?", commands(5), commands(6), commands(3), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(6) = "priority" Then
             If number_check(commands(3)) = True Then
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_id=? and dev_name=?", commands(5), CDbl(commands(7)), CDbl(commands(3)), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_id=? and dev_name=? and int_name=?", commands(5), CDbl(commands(7)), CDbl(commands(3)), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             Else
-                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_name=? and dev_name=?", commands(5), CDbl(commands(7)), commands(3), system_device)
+                cmd = create_paramcommand("update vstp_interfacedet_temp set int_name=?, port_priority=? where vlan_name=? and dev_name=? and int_name=?", commands(5), CDbl(commands(7)), commands(3), system_device, commands(5))
                 cmd.ExecuteNonQuery()
             End If
         End If
@@ -313,6 +323,7 @@ Partial Module modsim
         cmd = create_paramcommand("insert into vstp_interfacedet_temp(dev_num,dev_name," & "vlan_id,vlan_name) " & "values(" & intdevnum & ",?,?,?)", _
                                   system_device, dr.Item(0), dr.Item(1).ToString)
         cmd.ExecuteNonQuery()
+        dr.Close()
 
     End Sub
     ''' <summary>
