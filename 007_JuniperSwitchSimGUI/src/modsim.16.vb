@@ -76,6 +76,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, route_vb_string, cmd_typed_split(1)) = False Then
                         statementpathcheck = False
+                        reader.Close()
                         Return statementpathcheck
                     End If
                 Else
@@ -124,6 +125,7 @@ Partial Module modsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, route_vb_string, cmd_typed_split(1)) = False Then
                                 statementpathcheck = False
+                                reader.Close()
                                 Return statementpathcheck
                             End If
                         Else
@@ -158,6 +160,8 @@ Partial Module modsim
                             ' passed.
                             If config_rename_check(routvbles, route_vb_string, "") = False Then
                                 statementpathcheck = False
+                                reader2.Close()
+                                reader.Close()
                                 Return statementpathcheck
                             End If
                         Else
@@ -257,6 +261,7 @@ Partial Module modsim
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, route_vb_string, cmd_typed_split(2)) = False Then
                     statementpathcheck = False
+                    reader.Close()
                     Return
                 End If
             Else
@@ -319,6 +324,7 @@ Partial Module modsim
                 checkfor_endcommandin_thirdlevel(LeafStmt, Hiearchy)
 
             End If
+            reader.Close()
         End If
 
     End Sub
@@ -365,6 +371,7 @@ Partial Module modsim
         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
             If config_rename_check(routvbles, route_vb_string, cmd_typed_split(2)) = False Then
                 statementpathcheck = False
+                reader.Close()
                 Return
             End If
         Else
@@ -418,6 +425,7 @@ Partial Module modsim
             checkfor_endcommandin_thirdlevel(LeafStmt, blnChkHier)
 
         End If
+        reader.Close()
 
     End Sub
 
@@ -489,6 +497,7 @@ Partial Module modsim
         ElseIf nxtcmdher = False And cmd_typed_split(0) <> "set" Then
             cmd_status = ""
         End If
+        reader.Close()
 
     End Sub
 
@@ -554,6 +563,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, route_vb_string, cmd_typed_split(2)) = False Then
                         statementpathcheck = False
+                        reader.Close()
                         Return
                     End If
 
@@ -591,6 +601,8 @@ Partial Module modsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, route_vb_string, "") = False Then
                                 statementpathcheck = False
+                                reader3.Close()
+                                reader.Close()
                                 Return
                             End If
                         Else
@@ -632,6 +644,7 @@ Partial Module modsim
                     cmdindex(2) = reader.Item("cmd_index")
                     LeafStmt = reader.Item("leaf_stmt")
                     check_commandinthirdlevel(LeafStmt)
+                    Exit While
                 End If
 
 
