@@ -62,6 +62,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, pathcon, cmd_typed_split(3)) = False Then
                         statementpathcheck = False
+                        dr3.Close()
                         Exit Sub
                     Else
                     End If
@@ -100,6 +101,7 @@ Partial Module modsim
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, pathcon, cmd_typed_split(3)) = False Then
                                 statementpathcheck = False
+                                dr3.Close()
                                 Exit Sub
                             Else
                             End If
@@ -115,6 +117,7 @@ Partial Module modsim
                     Dim nxtcmdher = dr3.Item("nextcmd_same_hierarchy")
                     checkfor_endcommandin_fourthlevel(leafstmt, nxtcmdher)
                 End If
+                dr3.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
@@ -158,6 +161,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, pathanglecon, cmd_typed_split(3)) = False Then
                         statementpathcheck = False
+                        dr33.Close()
                         Exit Sub
                     Else
                     End If
@@ -165,8 +169,7 @@ Partial Module modsim
                     config_modify(routvbles, pathanglecon, cmd_typed_split(3))
                 End If
 
-                ' For each of the first three outcomes, the first matching placeholder ends the
-                ' search.
+                ' The first matching placeholder ends the search.
                 If dr33.Item("nextlevel") = True And UBound(cmd_typed_split, 1) <= 3 Then
                     cmd_status = "Incomplete Command"
                     cmdindex(3) = dr33.Item("cmd_index")
@@ -188,10 +191,12 @@ Partial Module modsim
                     cmdindex(3) = dr33.Item("cmd_index")
                     Dim leafstmt = dr33.Item("leaf_stmt")
                     check_commandinfourthlevel(leafstmt)
+                    GoTo pp
                 End If
             End If
         Loop
 pp:
+        dr33.Close()
     End Sub
     ''' <summary>
     ''' An end_cmd row under the third-level command marks it as complete without a fourth word.
@@ -208,6 +213,7 @@ pp:
         Dim pathcon As String
         ' Only the presence of an end_cmd row matters, not its contents.
         If dr4.HasRows Then
+            dr4.Close()
             cmd_status = ""
             For i = 0 To UBound(routvbles, 1)
                 routvbles(i) = ""
@@ -230,6 +236,7 @@ pp:
             End If
             Exit Sub
         Else
+            dr4.Close()
             ' With no end_cmd row, edit into a leaf is refused. A command that does not continue
             ' in the same hierarchy is accepted for verbs other than set. In every other case the
             ' caller's "Incomplete Command" stays.
@@ -295,6 +302,7 @@ pp:
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, pathstmt, cmd_typed_split(4)) = False Then
                         statementpathcheck = False
+                        dr4.Close()
                         Exit Sub
                     Else
                     End If
@@ -327,6 +335,7 @@ pp:
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                             If config_rename_check(routvbles, pathstmt, cmd_typed_split(4)) = False Then
                                 statementpathcheck = False
+                                dr4.Close()
                                 Exit Sub
                             Else
                             End If
@@ -345,6 +354,7 @@ pp:
                     checkfor_endcommandin_fifthlevel(leafstmt, nxtcmdher)
 
                 End If
+                dr4.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
@@ -385,6 +395,7 @@ pp:
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, pathangcon, cmd_typed_split(4)) = False Then
                         statementpathcheck = False
+                        dr44.Close()
                         Exit Sub
                     Else
                     End If
