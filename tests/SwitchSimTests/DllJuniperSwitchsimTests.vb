@@ -92,6 +92,8 @@ Public Class DllJuniperSwitchsimTests
             Assert.Contains("Default", Run(f, "show vlans"))
             Assert.Contains("Hardware address: 00:19:e2:50:3f:a0", Run(f, "show interfaces ge-0/0/0"))
             Assert.Contains("hostname = SW1", Run(f, "show configuration"))
+            TestSupport.Sql("junos_switchsim", "insert into BGP_negdetails_pmt(group_name,type_name,peer_as,peer_address,dev_num) values('g1','external',4200000001,'10.1.1.2',1)")
+            Assert.Matches("10\.1\.1\.2 +4200000001NA", Run(f, "show bgp summary"))
         Finally
             CloseConsole(f)
         End Try
