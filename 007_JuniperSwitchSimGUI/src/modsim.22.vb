@@ -134,7 +134,7 @@ Partial Module modsim
                                 ' zero. A Begin off the path raises cmdsLevel and its End
                                 ' lowers it, so blocks nested under a non-matching Begin are
                                 ' never tested.
-                                If InStr(search_string, temp_search_string) <> 0 And cmdsLevel = 0 Then
+                                If InStr(search_string & " ", temp_search_string & " ") <> 0 And cmdsLevel = 0 Then
 
                                     current_string = temp_search_string
 
@@ -254,9 +254,11 @@ DO_ANOTHER:
         For k2 = 0 To UBound(router_vbles)
 
             If router_vbles(k2) <> "" Then
+                current_string = ""
+                cmdsLevel = 0
 
                 ' Each pass reads jconfig_tmp.jcf and writes jconfig_tmp1.jcf from scratch
-                ' under fresh file numbers.
+                ' under fresh file numbers; the result is copied back so the next pass sees it.
                 sys_index = FreeFile()
                 FileOpen(sys_index, App_path() & "\jconfig_tmp.jcf", OpenMode.Input)
 
@@ -450,6 +452,7 @@ DO_ANOTHER:
 
                 FileClose(sys_index)
                 FileClose(config_index)
+                FileCopy(App_path() & "\jconfig_tmp1.jcf", App_path() & "\jconfig_tmp.jcf")
 
             End If           '   IF router_vbles(k2) <> "" Then
         Next
@@ -633,7 +636,6 @@ DO_ANOTHER:
                             tab_ind = tab_ind + 1
                         Else
                             cmd_status = cmd_status & vbCrLf & Space((temp_index - 1) * 4) & cmds_show(k2)
-                            temp_index = temp_index + 1
                         End If
                     Next
 
@@ -643,13 +645,14 @@ DO_ANOTHER:
                     If k2 = UBound(cmds_show) Then
                         If InStr(cmds_show(k2 - 1), ";") = 0 Then
                             cmd_status = cmd_status & " {" & vbCrLf & Space(temp_index * 4) & cmds_show(UBound(cmds_show))
+                            temp_index = temp_index + 1
                             tab_ind = tab_ind + 1
                         Else
                             cmd_status = cmd_status & vbCrLf & Space((temp_index - 1) * 4) & cmds_show(UBound(cmds_show))
                         End If
                     End If
 
-                    temp_index = temp_index - 1
+                    temp_index = temp_index - 2
                     ' Closes all but the outermost block with indented braces, stepping back
                     ' four spaces each time; the outermost "}" is added unindented below.
                     For k2 = 1 To tab_ind - 1
@@ -730,7 +733,7 @@ DO_ANOTHER:
                             Next
                         End If
 
-                        If InStr(search_string, temp_search_string) <> 0 And objekts_indx = 0 Then
+                        If InStr(search_string & " ", temp_search_string & " ") <> 0 And objekts_indx = 0 Then
 
                             curr_string = temp_search_string
 
