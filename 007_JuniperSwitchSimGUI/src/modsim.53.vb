@@ -132,16 +132,17 @@ Partial Module modsim
 
             config_str = config_str & Chr(13) & Chr(10) & Space(15) & "group " & config_rs5.Item(0) & "{" & Chr(13) & Chr(10) & Space(20) & "type " & config_rs5.Item(1)
 
-            ' This query has no group filter, so every group block lists every peer of this
-            ' device.
-            config_cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_temp where dev_num=" & device_num, Connection)
+            ' Only the peers of this group and type are listed.
+            asnum = 0
+            config_cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_temp where dev_num=" & device_num & " and group_name=? and type_name=?", Connection)
+            config_cmd.Parameters.AddWithValue("@group_name", config_rs5.Item(0).ToString())
+            config_cmd.Parameters.AddWithValue("@type_name", config_rs5.Item(1).ToString())
             config_rs6 = config_cmd.ExecuteReader
 
             Do While config_rs6.Read
-                ' asnum starts at 0 and is never reset, so it always holds the AS of the previous
-                ' peer row, even across groups. For peers with AS 100, 100 and 200 this gives
-                ' "peer-as 100" plus "neighbor a", then a bare "neighbor b", then "neighbor c {
-                ' peer-as 200 }".
+                ' asnum is reset for each group, so it holds the AS of the previous peer row of
+                ' this group. For peers with AS 100, 100 and 200 this gives "peer-as 100" plus
+                ' "neighbor a", then a bare "neighbor b", then "neighbor c { peer-as 200 }".
                 If asnum = 0 Then
                     config_str = config_str & Chr(13) & Chr(10) & Space(20) & "peer-as " & config_rs6.Item(1) & Chr(13) & Chr(10) & Space(20) & "neighbor " & config_rs6.Item(0)
 
