@@ -205,6 +205,8 @@ Partial Module modsim
                         ' The far device is not next to the root. Its links back into root
                         ' neighbours decide whether rootname(j) lies on its path to the root.
                         If found = False Then
+                            ReDim pathcost(0)
+                            ReDim macadd(0)
                             devid = functofnddevid(drdev.Item(1))
                             que = New OleDbCommand("select interface_name,next_dev,next_interface_name from interface_details_pmt where dev_num=" & devid & " and next_dev<>'UA' order by next_dev", Connection)
                             drdev1 = que.ExecuteReader()
@@ -224,6 +226,7 @@ Partial Module modsim
                                             ReDim Preserve pathcost(UBound(pathcost) + 1)
                                             macadd(UBound(macadd)) = functofndmacadd(drdev1.Item(1))
                                             ReDim Preserve macadd(UBound(macadd) + 1)
+                                            drdev12.Close()
                                             Exit For
                                         Else
                                             drdev12.Close()
@@ -283,10 +286,14 @@ Partial Module modsim
                                     drdev1.Close()
                                 End If
                             Else 'root switch priority is compared with the minimum of the next hop's priority values
-                                ' The device is found by priority alone across all VLANs, and the
-                                ' first row wins.
-                                devnameport = functofinddevnameforvstp(rootpriority)
-                                If devnameport = rootname(j) Then
+                                ' Among the neighbours at that priority the lowest MAC wins.
+                                minmacadd = ""
+                                For k = 0 To UBound(pathcost) - 1
+                                    If pathcost(k) = rootpriority And (minmacadd = "" Or macadd(k) < minmacadd) Then
+                                        minmacadd = macadd(k)
+                                    End If
+                                Next
+                                If minmacadd = functofndmacadd(rootname(j)) Then
                                     que = New OleDbCommand("select interface_name,next_interface_name from interface_details_pmt where next_dev=? and dev_num=" & devid, Connection)
                                     que.Parameters.AddWithValue("?", rootname(j))
                                     drdev1 = que.ExecuteReader
@@ -435,7 +442,7 @@ Partial Module modsim
         Dim devname(0) As String
         Dim macadd(0) As String
         ' The first row at the VLAN's minimum priority is kept, and ties are examined next.
-        que1 = "select dev_num,dev_name,bridge_priority from vstp_details_temp where bridge_priority=(select min(bridge_priority) from vstp_details_pmt where vlan_id=" & vlnum & ")"
+        que1 = "select dev_num,dev_name,bridge_priority from vstp_details_temp where vlan_id=" & vlnum & " and bridge_priority=(select min(bridge_priority) from vstp_details_pmt where vlan_id=" & vlnum & ")"
         que = New OleDbCommand(que1, Connection)
         drdev = que.ExecuteReader
         If drdev.HasRows = True Then
