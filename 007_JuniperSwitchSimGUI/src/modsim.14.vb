@@ -152,7 +152,7 @@ Partial Module modsim
         End If
         ' This runs on every path after cmd_status is final, so pingtraceresponse always starts
         ' with the status chosen above.
-        pingtraceresponse = cmd_status & ControlChars.NewLine & "64 bytes from " & DestinationIp & " :  icmp_seq=0 ttl=253 time=1.028 ms"
+        pingtraceresponse = cmd_status & If(cmd_status.StartsWith("PING "), ControlChars.NewLine & "64 bytes from " & DestinationIp & " :  icmp_seq=0 ttl=253 time=1.028 ms", "")
 
     End Sub
     Private Sub enable_controls()
