@@ -397,10 +397,9 @@ Public Class frminterfaceipconfiguration
                         Else
                         End If
                     ElseIf InStr(strnewline, "address") = 1 Then
-                        ' Address lines are not tied to the current interface block. For fxp0 or
-                        ' me0, every address line in the device block is applied, so the last one
-                        ' wins.
-                        If strinterfacetype = "fxp0" Or strinterfacetype = "me0" Then
+                        ' For fxp0 or me0, only address lines inside that interface's block are
+                        ' applied.
+                        If (strinterfacetype = "fxp0" Or strinterfacetype = "me0") And strtempinterfacename = strinterfacetype Then
                             proctofetch_address1(strnewline)
                         End If
                     End If
