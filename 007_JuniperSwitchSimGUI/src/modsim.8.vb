@@ -686,12 +686,12 @@ Partial Module modsim
             End If
         Else
             ' For creation, the upper limit depends on device_cat: 1024 for the first pair and
-            ' 4096 for the longer list. VLAN 1 and existing ids are refused with a message, and
+            ' 4094 for the longer list. VLAN 1 and existing ids are refused with a message, and
             ' any other category fails without one.
             If number_check(identifier_value) = True Then
 
                 If device_cat = "EX2200-24T-4G" Or device_cat = "EX2200-24P-4G" Then
-                    If identifier_value >= 0 And identifier_value <= 1024 Then
+                    If identifier_value >= 1 And identifier_value <= 1024 Then
                         brtn = True
                         If identifier_value = 1 Then
                             cmd_status = "VLAN " & identifier_value & "is the default vlan give a different number"
@@ -704,7 +704,7 @@ Partial Module modsim
 
 
                 ElseIf device_cat = "EX3200-24T" Or device_cat = "EX3200-24P" Or device_cat = "EX8200-48T" Or device_cat = "EX8200-48T-ES" Or device_cat = "EX8200-48F" Or device_cat = "EX8200-48F-ES" Or device_cat = "EX8200-48PL" Or device_cat = "EX8200-48TL" Then
-                    If identifier_value >= 0 And identifier_value <= 4096 Then
+                    If identifier_value >= 1 And identifier_value <= 4094 Then
                         brtn = True
                         If identifier_value = 1 Then
                             cmd_status = "VLAN " & identifier_value & "is the default vlan give a different number"
