@@ -297,7 +297,7 @@ Partial Module modsim
         Dim strfirewall As String = ""
         Dim strfiltername, strfrom, strsrcadd, strsrcport, strdestadd, strdestport, strprot, alwdnys As String
         Dim strtermdet As String
-        Dim strallterms As String = ""
+        Dim strprevfilter As String = ""
         Dim strptot As String = ""
         'to get the dev_num of the selected device
         intdevnum = function_toretdevicenumber(system_device)
@@ -316,13 +316,16 @@ Partial Module modsim
             strprot = IIf(IsDBNull(dr.Item(6)), "", dr.Item(6))
             alwdnys = IIf(IsDBNull(dr.Item(7)), "", dr.Item(7))
             strptot = IIf(IsDBNull(dr.Item(8)), "", dr.Item(8))
-            ' Each row rebuilds the header from its own filter name and then appends every term
-            ' gathered so far, so the result carries the last row's filter name over the terms of
-            ' all rows.
-            strfirewall = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & strfiltername & " {"
+            ' The firewall header is written once. A filter block is closed and a new one opened
+            ' whenever the filter name differs from the previous row.
+            If strfirewall = "" Then
+                strfirewall = Space(5) & "firewall {" & vbCrLf & Space(10) & "family inet {" & vbCrLf & Space(15) & "filter " & strfiltername & " {"
+            ElseIf strfiltername <> strprevfilter Then
+                strfirewall = strfirewall & vbCrLf & Space(15) & "}" & vbCrLf & Space(15) & "filter " & strfiltername & " {"
+            End If
+            strprevfilter = strfiltername
             strtermdet = functoret_termdetails(strfrom, strsrcadd, strsrcport, strdestadd, strdestport, strprot, alwdnys, strptot)
-            strallterms = strallterms & vbCrLf & strtermdet
-            strfirewall = strfirewall & strallterms
+            strfirewall = strfirewall & vbCrLf & strtermdet
         End While
         ' The three closing braces are added once, after the loop. With no ACL rows nothing is
         ' returned.
