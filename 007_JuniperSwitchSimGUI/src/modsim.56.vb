@@ -93,9 +93,8 @@ Partial Module modsim
                     Exit Do
                 End If
             Else
-                ' The scan stops at the first row of another rule set, so only rows read before it
-                ' are searched.
-                Exit Do
+                ' Rows of other rule sets are skipped.
+                Continue Do
             End If
         Loop
         rdr.Close()
@@ -114,28 +113,28 @@ Partial Module modsim
         check_rulename_exists(intdevnum)
         If commands(7) = "match" Then
             If commands(8) = "source-address" Then
-                ' Updates match on ref and rule_name only, so every row of this device with that
-                ' rule name is changed, whatever its rule set.
-                cmd = create_natcommand("update sourcenat_temp set source_add=? where ref=" & intdevnum & " and rule_name=?", commands(9), commands(6))
+                ' Updates match on ref, rule_name and ruleset_name, so only this rule set's row
+                ' is changed.
+                cmd = create_natcommand("update sourcenat_temp set source_add=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", commands(9), commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             ElseIf commands(8) = "destination-address" Then
-                cmd = create_natcommand("update sourcenat_temp set dest_add=? where ref=" & intdevnum & " and rule_name=?", commands(9), commands(6))
+                cmd = create_natcommand("update sourcenat_temp set dest_add=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", commands(9), commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(7) = "then" Then
             If commands(9) = "interface" Then
                 [then] = "interface"
-                cmd = create_natcommand("update sourcenat_temp set then_action= ? where ref=" & intdevnum & " and rule_name=?", [then], commands(6))
+                cmd = create_natcommand("update sourcenat_temp set then_action= ? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", [then], commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             ElseIf commands(9) = "off" Then
                 [then] = "off"
-                cmd = create_natcommand("update sourcenat_temp set then_action= ? where ref=" & intdevnum & " and rule_name=?", [then], commands(6))
+                cmd = create_natcommand("update sourcenat_temp set then_action= ? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", [then], commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             ElseIf commands(9) = "pool" Then
                 ' For "rule-set rs1 rule r1 then source-nat pool p1", commands(6) is "r1" and
                 ' commands(10) is "p1". The pool name itself is stored as then_action, and
                 ' commands(8) is never checked.
-                cmd = create_natcommand("update sourcenat_temp set then_action=? where ref=" & intdevnum & " and rule_name=?", commands(10), commands(6))
+                cmd = create_natcommand("update sourcenat_temp set then_action=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", commands(10), commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             End If
         End If
@@ -253,22 +252,22 @@ Partial Module modsim
         rdr.Close()
     End Sub
     ''' <summary>
-    ''' As in the source-NAT version, the rule row is ensured first and the updates match on ref and
-    ''' rule_name only. Of the "then" actions, only "pool" is stored.
+    ''' As in the source-NAT version, the rule row is ensured first and the updates match on ref,
+    ''' rule_name and ruleset_name. Of the "then" actions, only "pool" is stored.
     ''' </summary>
     Private Sub update_destnatfor_rule(intdevnum As Integer)
         check_rulename_existsfordestinationnat(intdevnum)
         If commands(7) = "match" Then
             If commands(8) = "destination-port" Then
-                Dim cmd As OleDbCommand = create_natcommand("update destnat_temp set dest_port=? where ref=" & intdevnum & " and rule_name=?", commands(9), commands(6))
+                Dim cmd As OleDbCommand = create_natcommand("update destnat_temp set dest_port=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", commands(9), commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             ElseIf commands(8) = "destination-address" Then
-                Dim cmd As OleDbCommand = create_natcommand("update destnat_temp set dest_addr=? where ref=" & intdevnum & " and rule_name=?", commands(9), commands(6))
+                Dim cmd As OleDbCommand = create_natcommand("update destnat_temp set dest_addr=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", commands(9), commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             End If
         ElseIf commands(7) = "then" Then
             If commands(9) = "pool" Then
-                Dim cmd As OleDbCommand = create_natcommand("update destnat_temp set dest_poolname=? where ref=" & intdevnum & " and rule_name=?", commands(10), commands(6))
+                Dim cmd As OleDbCommand = create_natcommand("update destnat_temp set dest_poolname=? where ref=" & intdevnum & " and rule_name=? and ruleset_name=?", commands(10), commands(6), commands(4))
                 cmd.ExecuteNonQuery()
             End If
         End If
@@ -296,7 +295,7 @@ Partial Module modsim
                     Exit Do
                 End If
             Else
-                Exit Do
+                Continue Do
             End If
         Loop
         rdr.Close()
