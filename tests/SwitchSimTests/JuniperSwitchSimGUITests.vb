@@ -213,10 +213,26 @@ Public Class JuniperSwitchSimGUITests
         vlan.txtvlanname.Text = "v10"
         vlan.txtvlanid.Text = "5000"
         Assert.Equal({"Enter valid vlan-id"}, Click(vlan.butadd))
+        vlan.txtvlanid.Text = "0"
+        Assert.Equal({"Enter valid vlan-id"}, Click(vlan.butadd))
         CloseWindow(vlan)
         Dim poe = CType(OpenTask(main, "PoE Configuration"), frmpoeconfiguration)
         poe.txtmaxpower.Text = "20"
         Assert.StartsWith("Invalid Maximum-Power", Click(poe.butok).Single())
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub TheMe0RowShowsTheAddressOfMe0AndNotOfALaterInterface()
+        Dim main = OpenSimulator()
+        main.cbocomumember.SelectedItem = "SW3"
+        Dim cfg = Path.Combine(TestSupport.AppDir, "jconfig_pmt.jcf")
+        Dim lines = File.ReadAllLines(cfg).ToList()
+        lines.InsertRange(lines.IndexOf("Begin SW3") + 1, {"     Begin interfaces", "          Begin me0", "               address = 10.0.0.1/24", "          End", "          Begin ge-0/0/1", "               address = 192.168.1.1/24", "          End", "     End"})
+        File.WriteAllLines(cfg, lines)
+        Dim conf = CType(OpenTask(main, "Interface Configuration"), frminterfaceconfiguration)
+        Dim me0 = conf.dginterface.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "me0")
+        Assert.Equal("10.0.0.1/24", me0.Cells(3).Value)
         CloseWindow(main)
     End Sub
 
