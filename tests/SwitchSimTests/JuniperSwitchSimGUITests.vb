@@ -215,6 +215,17 @@ Public Class JuniperSwitchSimGUITests
         Assert.Equal({"Enter valid vlan-id"}, Click(vlan.butadd))
         vlan.txtvlanid.Text = "0"
         Assert.Equal({"Enter valid vlan-id"}, Click(vlan.butadd))
+        For Each id In {"10", "20"}
+            vlan.txtvlanname.Text = "v" & id
+            vlan.txtvlanid.Text = id
+            Click(vlan.butadd)
+        Next
+        Dim last = vlan.dgvlandet.Rows.Count - 1
+        vlan.dgvlandet.CurrentCell = vlan.dgvlandet.Rows(last - 1).Cells(0)
+        vlan.dgvlandet.ClearSelection()
+        vlan.dgvlandet.Rows(last).Selected = True
+        Click(vlan.butdelete)
+        Assert.Equal("v10", vlan.dgvlandet.Rows(vlan.dgvlandet.Rows.Count - 1).Cells(1).Value)
         CloseWindow(vlan)
         Dim poe = CType(OpenTask(main, "PoE Configuration"), frmpoeconfiguration)
         poe.txtmaxpower.Text = "20"
