@@ -191,6 +191,7 @@ Partial Module modsim
         ' A count query always returns one row, so the result of Read is not checked.
         dbreader.Read()
         num_users = dbreader.Item(0)
+        dbreader.Close()
         ' The time comes from the local clock in the current culture's format. The load averages
         ' are fixed text.
         ret_str = System.DateTime.Now & " up, " & num_users & " users, load averages: 0.07, 0.02, 0.01 " & vbCrLf & "USER      TTY FROM          LOGIN@         IDLE    WHAT"
@@ -230,6 +231,7 @@ Partial Module modsim
         dbreader = dbcommand.ExecuteReader
         While dbreader.Read
             temp_var = dbreader.Item(0)
+            temp_var3 = ""
             speedofinterface = fndspeedofinterfacetype(temp_var)
             If Not speedofinterface = "unassigned" Then
                 speedofinterface = speedofinterface & "bps"
@@ -263,10 +265,8 @@ Partial Module modsim
             ElseIf temp_var = "Ethernet0" Then
                 temp_var3 = "ETHERNET"
             End If
-            ' temp_var1, temp_var2 and temp_var3 are not reset per row. A row whose prefix matches
-            ' no branch repeats the previous row's type text, which is empty for the first row.
-            ' Likewise, a status that is neither True nor False repeats the previous row's status
-            ' text.
+            ' temp_var1 and temp_var2 are not reset per row, so a status that is neither True nor
+            ' False repeats the previous row's status text.
             If dbreader.Item(1) = True Then
                 temp_var1 = "Enabled"
                 temp_var2 = "up"
@@ -337,9 +337,8 @@ Partial Module modsim
         FileClose(FileNum) ' Close file.
         ' This drops the first 23 characters of the matched line, and Trim then removes the spaces
         ' left around the value. For example, 23 prefix characters followed by " 100m" yield
-        ' "100m". Right raises an error on a negative length, so the line must hold at least 23
-        ' characters.
-        speedof = Right(speedof, Len(speedof) - 23)
+        ' "100m". A shorter line, or none, gives an empty speed.
+        If Len(speedof) >= 23 Then speedof = Right(speedof, Len(speedof) - 23) Else speedof = ""
         speedof = Trim(speedof)
 
         fndspeedofinterfacetype = speedof
