@@ -314,7 +314,7 @@ Partial Module modsim
         rs.Close()
         index = index + 1
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         ' Policies are separated by the literal text "SPACE". Appending one more separator leaves
         ' an empty last element, which the loop skips. For example "p1SPACEp2" splits to p1, p2
         ' and an empty string, giving two rows. An empty policy still inserts one row with an
@@ -370,7 +370,7 @@ Partial Module modsim
         rs.Close()
         index = index + 1
         strPolicy = Replace(strPolicy, "[", "")
-        strPolicy = Replace(strPolicy, "[", "")
+        strPolicy = Replace(strPolicy, "]", "")
         strPolicy = strPolicy & "SPACE"
         wdPolicy = Split(strPolicy, "SPACE")
         wdPolicycnt = UBound(wdPolicy) - 1
@@ -433,7 +433,7 @@ Partial Module modsim
         rs.Read()
         dev_num = rs("dev_num")
         rs.Close()
-        icmd = New OleDb.OleDbCommand("DELETE * from from_matchconditions_temp where policy_name = ? and term_name = ? and protocol = ? and dev_num = " & dev_num, Connection)
+        icmd = New OleDb.OleDbCommand("DELETE * from from_matchconditions_temp where policy_name = ? and term_name = ? and " & If(commands(6) = "prefix-list", "prefix_list", "protocol") & " = ? and dev_num = " & dev_num, Connection)
         icmd.Parameters.AddWithValue("?", If(strPolicy, ""))
         icmd.Parameters.AddWithValue("?", If(strTerm, ""))
         icmd.Parameters.AddWithValue("?", wdMatchCond(1))
