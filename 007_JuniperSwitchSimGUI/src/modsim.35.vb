@@ -405,6 +405,7 @@ Partial Module modsim
                     cmdindex(6) = dr.Item("cmd_index")
                     leaf_stmt = dr.Item("leaf_stmt")
                     check_help_commandinseventhlevel(cmd_typed, leaf_stmt)
+                    Exit While
                 End If
             End If
         End While
