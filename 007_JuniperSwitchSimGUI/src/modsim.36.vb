@@ -156,8 +156,8 @@ Partial Module modsim
             sql_cmd = rd("command")
             identifier = cmd_typed_split(7)
 
-            ' Each placeholder row is tested against the typed word. The first three branches
-            ' leave the loop on the first accepted row.
+            ' Each placeholder row is tested against the typed word. Every branch leaves the
+            ' loop on the first accepted row.
             If identfier_syntax_validate(sql_cmd, identifier) = True Then
                 ' For an identifier the typed text is stored, not the placeholder name.
                 commands(6) = cmd_typed_split(7)
@@ -184,6 +184,7 @@ Partial Module modsim
                     cmdindex(7) = rd("cmd_index")
                     leaf_stmt = rd("leaf_stmt")
                     check_help_commandineighthlevel(cmd_typed, leaf_stmt)
+                    Exit Do
 
                 End If
             End If
@@ -331,6 +332,7 @@ Partial Module modsim
                     cmdindex(8) = rd("cmd_index")
                     leaf_stmt = rd("leaf_stmt")
                     check_help_commandinninethlevel(cmd_typed, leaf_stmt)
+                    Exit Do
 
                 End If
             End If
