@@ -42,6 +42,7 @@ Partial Module modsim
                     cmdindex(9) = record1("cmd_index")
                     Dim leaf_stmt As Boolean = record1("leaf_stmt")
                     check_help_commandintenthlevel(cmd_typed, leaf_stmt)
+                    Exit Do
                 End If
             End If
         Loop
@@ -267,10 +268,10 @@ Partial Module modsim
             cmd_typed_banner = "omcmd " & cmd_typed_banner
         End If
         ' Doubling single quotes keeps the typed text from ending the single-quoted SQL literals
-        ' built from it. A "[" would open a character list in a LIKE pattern, so it is replaced
-        ' before any pattern is built.
+        ' built from it. A "[" would open a character list in a LIKE pattern, so it is written
+        ' "[[]", which matches it literally, before any pattern is built.
         cmd_typed_banner = Replace(cmd_typed_banner, "'", "''")
-        cmd_typed_banner = Replace(cmd_typed_banner, "[", "''")
+        cmd_typed_banner = Replace(cmd_typed_banner, "[", "[[]")
         cmd_typed_split = Split(cmd_typed_banner, " ")
         cmd_stmt_userinput_arry = Split(cmd_typed_banner, " ")
         ' In "cm" mode, text without a space goes to first-level help, and Hlp_CmdMid is set
