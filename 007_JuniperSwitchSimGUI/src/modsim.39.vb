@@ -127,8 +127,8 @@ Partial Module modsim
                 rdr.Close()
 
             ElseIf (i > 1) Then
-                ' Several matches are listed only when this is the last word. An ambiguous word
-                ' followed by more words produces no help.
+                ' Several matches are listed only when this is the last word. With more words
+                ' after it, a keyword typed in full is taken and followed down.
                 If (UBound(cmd_typed_split) = 5) Then
                     cmd = New OleDbCommand(query_string, Connection)
                     cmd.Parameters.AddWithValue("@item", item)
@@ -146,6 +146,20 @@ Partial Module modsim
                     End While
                     rdr.Close()
                 ElseIf (UBound(cmd_typed_split) > 5) Then
+                    cmd = New OleDbCommand(query_string, Connection)
+                    cmd.Parameters.AddWithValue("@item", item)
+                    rdr = cmd.ExecuteReader
+                    While rdr.Read
+                        If rdr("command") = cmd_typed_split(5) Then
+                            commands(4) = rdr("command")
+                            cmdindex(5) = rdr("cmd_index")
+                            If rdr("nextlevel") = True Then
+                                check_help_commandinsixthlevel_withoutspace(rdr("leaf_stmt"))
+                            End If
+                            Exit While
+                        End If
+                    End While
+                    rdr.Close()
                 End If
             End If
         End If
@@ -271,6 +285,20 @@ Partial Module modsim
                     End While
                     rdr.Close()
                 ElseIf (UBound(cmd_typed_split) > 6) Then
+                    cmd = New OleDbCommand(query_string, Connection)
+                    cmd.Parameters.AddWithValue("@item", item)
+                    rdr = cmd.ExecuteReader
+                    While rdr.Read
+                        If rdr("command") = cmd_typed_split(6) Then
+                            commands(5) = rdr("command")
+                            cmdindex(6) = rdr("cmd_index")
+                            If rdr("nextlevel") = True Then
+                                check_help_commandinseventhlevel_withoutspace(rdr("leaf_stmt"))
+                            End If
+                            Exit While
+                        End If
+                    End While
+                    rdr.Close()
                 End If
             End If
         End If
@@ -373,8 +401,8 @@ Partial Module modsim
                 End If
                 rdr.Close()
             ElseIf (total_count > 1) Then
-                ' Multiple matches produce help only when word 7 is the last word; otherwise
-                ' cmd_help is left unchanged.
+                ' Multiple matches are listed only when word 7 is the last word; otherwise a
+                ' keyword typed in full is taken and followed down.
                 If (UBound(cmd_typed_split) = 7) Then
                     cmd = New OleDbCommand(query_string, Connection)
                     cmd.Parameters.AddWithValue("@item", item)
@@ -392,6 +420,20 @@ Partial Module modsim
                     End While
                     rdr.Close()
                 ElseIf (UBound(cmd_typed_split) > 7) Then
+                    cmd = New OleDbCommand(query_string, Connection)
+                    cmd.Parameters.AddWithValue("@item", item)
+                    rdr = cmd.ExecuteReader
+                    While rdr.Read
+                        If rdr("command") = cmd_typed_split(7) Then
+                            commands(6) = rdr("command")
+                            cmdindex(7) = rdr("cmd_index")
+                            If rdr("nextlevel") = True Then
+                                check_help_commandineighthlevel_withoutspace(rdr("leaf_stmt"))
+                            End If
+                            Exit While
+                        End If
+                    End While
+                    rdr.Close()
                 End If
             End If
         End If
