@@ -138,8 +138,7 @@ Partial Module modsim
 		' taken from cmdindex(1) to cmdindex(7).
 		cmd1 = New System.Data.OleDb.OleDbCommand("SELECT * From commands8 WHERE commands8.command like '" & cmd & "' and ref in(SELECT commands7.cmd_index From commands7 WHERE commands7.cmd_index like '" & CStr(cmdindex(7)) & "' and ref in(SELECT commands6.cmd_index From commands6 WHERE commands6.cmd_index like '" & CStr(cmdindex(6)) & "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" & CStr(cmdindex(5)) & "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" & CStr(cmdindex(4)) & "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" & CStr(cmdindex(3)) & "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & CStr(cmdindex(2)) & "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & CStr(cmdindex(1)) & "'))))))) ", Connection)
 		rdr = cmd1.ExecuteReader
-		' No Exit While here, so every accepted placeholder row sets commands(7) and adds its own
-		' help line.
+		' Only the first accepted placeholder row sets commands(7) and adds its help line.
 		While rdr.Read
 			If identfier_syntax_validate(rdr.Item("command"), cmd_typed_split(8)) Then
 				commands(7) = cmd_typed_split(8)
@@ -159,6 +158,7 @@ Partial Module modsim
 				End If
 				If rdr.Item("nextlevel") = False And UBound(cmd_typed_split) > 8 Then
 				End If
+				Exit While
 			End If
 		End While
 		rdr.Close()
