@@ -142,6 +142,7 @@ Partial Module modsim
                     End While
                     reader.Close()
                 ElseIf UBound(cmd_typed_split) > 2 Then
+                    reader.Close()
 
                 End If
 
