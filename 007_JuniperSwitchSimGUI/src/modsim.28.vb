@@ -449,6 +449,8 @@ Partial Module modsim
                         ' lookups of the port facing tempdev(j) depend on this value.
                         nextswitchid = functofnddevid(rstdatarecself.Item(1))
                         cmddatarec1 = New OleDbCommand("select interface_name,next_dev,next_interface_name from interface_details_pmt where dev_num=" & nextswitchid & " and next_dev<>'" & "UA" & "' order by next_dev", Connection)
+                        ReDim lastprioritiesofswitch(0)
+                        ReDim macaddrrootswitch(0)
                         rstdatarecself1 = cmddatarec1.ExecuteReader()
 
                         While rstdatarecself1.Read()
@@ -483,15 +485,15 @@ Partial Module modsim
                             End If
                         Next
                         ' A priority of 0 or 32768 is treated as the default. The tie is then
-                        ' broken by the lowest MAC address, using plain string comparison. For
+                        ' broken by the lowest MAC address of the neighbours at that priority,
+                        ' using plain string comparison. For
                         ' example, "00:1a:..." sorts before "00:1b:...". This only holds when all
                         ' addresses use the same format.
                         If rootswitchpriority = 0 Or rootswitchpriority = 32768 Then
 
-                            rootswitchpriority = 32768
-                            temphighermacaddr = macaddrrootswitch(0)
+                            temphighermacaddr = ""
                             For i = 0 To (UBound(macaddrrootswitch) - 1)
-                                If macaddrrootswitch(i) < temphighermacaddr Then
+                                If lastprioritiesofswitch(i) = rootswitchpriority And (temphighermacaddr = "" Or macaddrrootswitch(i) < temphighermacaddr) Then
                                     temphighermacaddr = macaddrrootswitch(i)
                                 End If
                             Next
@@ -550,6 +552,7 @@ Partial Module modsim
 
                 End If
             End While
+            rstdatarecself.Close()
         Next
 
     End Sub
