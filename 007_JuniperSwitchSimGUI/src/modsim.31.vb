@@ -313,6 +313,7 @@ Partial Module modsim
         While rsql.Read()
             rcvs = rsql(0)
             snds = rsql(1)
+            tempipadd = ""
             cmdsql = New OleDbCommand("SELECT interface_protocol,dev_num FROM interface_details_pmt where interface_protocol = 'o' and interface_ip = ? ", Connection)
             cmdsql.Parameters.AddWithValue("@interface_ip", If(snds, ""))
             rsql1 = cmdsql.ExecuteReader()
@@ -331,8 +332,8 @@ Partial Module modsim
                 cmdsql = New OleDbCommand("SELECT interface_ip FROM interface_details_pmt where dev_num = " & rsql1(1) & " and interface_ip <> 'UA' ", Connection)
                 rsqlnew = cmdsql.ExecuteReader()
                 ' The neighbour's ID is the largest of its interface addresses. The four octets
-                ' are joined without dots and compared as text, and addresses that do not split
-                ' into four parts are ignored.
+                ' are padded to three digits, joined without dots and compared as text, and
+                ' addresses that do not split into four parts are ignored.
                 While rsqlnew.Read()
                     'Grep the highest ip address from the interface ip list
                     Dim temp2() As String = Split(tempipadd, ".")
@@ -341,11 +342,11 @@ Partial Module modsim
                     Dim tempmaxipnw As String
                     Dim i As Integer
                     If UBound(temp2) = 3 And UBound(temp3) = 3 Then
-                        tempmaxip = temp2(0)
-                        tempmaxipnw = temp3(0)
+                        tempmaxip = temp2(0).PadLeft(3, "0"c)
+                        tempmaxipnw = temp3(0).PadLeft(3, "0"c)
                         For i = 1 To 3
-                            tempmaxip = tempmaxip & temp2(i)
-                            tempmaxipnw = tempmaxipnw & temp3(i)
+                            tempmaxip = tempmaxip & temp2(i).PadLeft(3, "0"c)
+                            tempmaxipnw = tempmaxipnw & temp3(i).PadLeft(3, "0"c)
                         Next
                         If tempmaxip < tempmaxipnw Then
                             tempipadd = rsqlnew("interface_ip")
