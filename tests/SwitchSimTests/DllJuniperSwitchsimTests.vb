@@ -94,6 +94,8 @@ Public Class DllJuniperSwitchsimTests
             Assert.Contains("hostname = SW1", Run(f, "show configuration"))
             TestSupport.Sql("junos_switchsim", "insert into BGP_negdetails_pmt(group_name,type_name,peer_as,peer_address,dev_num) values('g1','external',4200000001,'10.1.1.2',1)")
             Assert.Matches("10\.1\.1\.2 +4200000001NA", Run(f, "show bgp summary"))
+            TestSupport.Sql("junos_switchsim", "insert into interface_details_pmt(interface_name,int_status,dev_num) values('me0',1,1)")
+            Assert.Matches("Physical interface: me0, Enabled, Physical link is up\r?\nLink-level type: PPP, MTU: 4474, Clocking: Internal,  mode", Run(f, "show interfaces brief"))
         Finally
             CloseConsole(f)
         End Try
@@ -179,6 +181,18 @@ Public Class DllJuniperSwitchsimTests
             Assert.Contains("syntax error", Run(f, " foo"))
             Keys(f, "{UP}")
             Assert.EndsWith("user@SW1>show foo", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HelpOnACompleteSixWordSetOffersCarriageReturn()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            Keys(f, "set protocols ospf area 0.0.0.0 stub no-summaries ?")
+            Assert.Matches("Possible completions:\r?\ncarriage return\r?\n\[edit\]", f.txtconsole.Text)
         Finally
             CloseConsole(f)
         End Try
