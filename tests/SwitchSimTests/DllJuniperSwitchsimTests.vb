@@ -102,6 +102,24 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub TheFarSwitchRootsThroughTheNeighbourWithTheBestPriority()
+        Dim f = OpenConsole()
+        Try
+            ' SW4 links to SW2 (priority 4096) and SW3 (priority 0); SW1 (0, lower MAC) is root.
+            For Each q In {"insert into dev_names values(4,'SW4')", "insert into switch_macaddr values('SW4','00:19:e2:50:3f:d0')",
+                           "insert into interface_details_pmt(interface_name,next_dev,next_interface_name,dev_num) values('ge-0/0/0','SW2','ge-0/0/2',4),('ge-0/0/1','SW3','ge-0/0/2',4)",
+                           "update interface_details_pmt set next_dev='SW4',next_interface_name='ge-0/0/' || (dev_num-2) where interface_name='ge-0/0/2' and dev_num in (2,3)",
+                           "insert into stp_details_pmt(dev_num,dev_name,bridge_priority) values(1,'SW1',0),(2,'SW2',4096),(3,'SW3',0),(4,'SW4',32768)"}
+                TestSupport.Sql("junos_switchsim", q)
+            Next
+            Run(f, "show spanning-tree interface")
+            Assert.Equal("ge-0/0/1", TestSupport.Sql("junos_switchsim", "select group_concat(ports) from tempstp where devname='SW4' and rootport"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PingTelnetAndQuitBack()
         Dim f = OpenConsole()
         Try
