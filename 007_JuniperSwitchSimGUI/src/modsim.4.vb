@@ -448,6 +448,7 @@ Partial Module modsim
             End If
         End While
         dbread.Close()
+        anglebrac_checkfor_tenthlevel = cmd_status
 
     End Function
 
