@@ -68,6 +68,7 @@ Partial Module modsim
                         Dim intCount As Integer
                         For intCount = 0 To UBound(iptokens0Array)
                             ipaddress = False
+                            If number_check(iptokens0Array(intCount)) = False Then Exit For
                             If iptokens0Array(intCount) <> "" Then
                                 If iptokens0Array(intCount) >= 0 And iptokens0Array(intCount) <= 255 And identifier <> "<area-id>" Then
                                     ipaddress = True
@@ -107,6 +108,7 @@ Partial Module modsim
                     'or neighbor ip address is not configured for this interface
                     cmd_status = cmd_status & " or neighbor ip address is not configured"
                 End If
+                dr.Close()
             End If
         End If
         Return ipaddress
@@ -273,16 +275,16 @@ Partial Module modsim
                 For j = 0 To 7
                     If Not identifier_value = "ge-0/0/" & j Then
                         int_availability = False
-                        cmd_status = "This command is supported only for first 8 ports"
                     Else
                         int_availability = True
                         Exit For
                     End If
                 Next
+                If Not int_availability Then cmd_status = "This command is supported only for first 8 ports"
             ElseIf device_cat = "EX2200-24P-4G" And commands(0) = "poe" Then
                 ' On the EX2200-24P-4G the PIC number is the middle part; a nonzero PIC, e.g.
                 ' "ge-0/1/0", marks an uplink port.
-                If int_val(1) > 0 Then
+                If UBound(int_val) >= 1 AndAlso int_val(1) > 0 Then
                     int_availability = False
                     cmd_status = "This command is not supported for uplink ports"
                 End If
@@ -290,6 +292,7 @@ Partial Module modsim
         Else
             cmd_status = cmd_status & "or particular interface not found for this router/switch"
         End If
+        dr.Close()
         Return int_availability
     End Function
     ''' <summary>
