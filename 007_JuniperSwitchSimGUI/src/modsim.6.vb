@@ -57,7 +57,7 @@ Partial Module modsim
                 ' conditions with And would convert non-numeric text too, and that conversion
                 ' throws instead of returning False.
                 If number_check(identifier_value) = True Then
-                    If identifier_value >= 0 And identifier_value <= 65546 Then identfier_syntax_validate = True
+                    If identifier_value >= 0 And identifier_value <= 65535 Then identfier_syntax_validate = True
                 End If
 
             Case "<preference>"
@@ -152,7 +152,7 @@ Partial Module modsim
                 If vlanidnameall_checking(identifier, identifier_value) = True Then identfier_syntax_validate = True
 
             Case "<port_mode>"
-                If StrComp(identifier_value, "access", CompareMethod.Text) = 0 Or StrComp(identifier_value, "trunk", CompareMethod.Binary) = 0 Then identfier_syntax_validate = True
+                If StrComp(identifier_value, "access", CompareMethod.Text) = 0 Or StrComp(identifier_value, "trunk", CompareMethod.Text) = 0 Then identfier_syntax_validate = True
 
             Case "<link_mode>"
                 If StrComp(identifier_value, "automatic", CompareMethod.Text) = 0 Or StrComp(identifier_value, "full-duplex", CompareMethod.Text) = 0 Or StrComp(identifier_value, "half-duplex", CompareMethod.Text) = 0 Then identfier_syntax_validate = True
