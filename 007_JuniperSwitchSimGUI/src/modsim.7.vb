@@ -563,13 +563,13 @@ Partial Module modsim
             Dim stepipadd1() As String = Split(ipaddress, ".")
             Dim stepipadd2() As String = Split(dr("interface_ip"), ".")
             If (UBound(stepipadd1) = 3 And UBound(stepipadd2) = 3) Then
-                stemvalue1 = stepipadd1(0)
-                stemvalue2 = stepipadd2(0)
+                stemvalue1 = stepipadd1(0).PadLeft(3, "0"c)
+                stemvalue2 = stepipadd2(0).PadLeft(3, "0"c)
                 For y As Integer = 1 To 3
-                    stemvalue1 = stemvalue1 + stepipadd1(y)
-                    stemvalue2 = stemvalue2 + stepipadd2(y)
+                    stemvalue1 = stemvalue1 + stepipadd1(y).PadLeft(3, "0"c)
+                    stemvalue2 = stemvalue2 + stepipadd2(y).PadLeft(3, "0"c)
                 Next y
-                If stemvalue1 < stemvalue2 Then
+                If stemvalue2 < stemvalue1 Then
                     ipaddress = dr("interface_ip")
                 End If
             End If
