@@ -148,11 +148,11 @@ Partial Module modsim
             Dim tmp_str() As String = Split(tmp_ip, ".")
             Dim tmp_dbip() As String = Split(rs("interface_ip"), ".")
             If UBound(tmp_str) = 3 And UBound(tmp_dbip) = 3 Then
-                Dim strtmp As String = tmp_str(0)
-                Dim strdb_ip As String = tmp_dbip(0)
+                Dim strtmp As String = tmp_str(0).PadLeft(3, "0"c)
+                Dim strdb_ip As String = tmp_dbip(0).PadLeft(3, "0"c)
                 For i = 1 To 3
-                    strtmp += tmp_str(i)
-                    strdb_ip += tmp_dbip(i)
+                    strtmp += tmp_str(i).PadLeft(3, "0"c)
+                    strdb_ip += tmp_dbip(i).PadLeft(3, "0"c)
                 Next
 
 
@@ -234,6 +234,7 @@ Partial Module modsim
                 ' brtn is reset for each octet. A non-digit character or a value outside 0 to 255
                 ' exits the loop with it False.
                 brtn = False
+                valid_char = False
                 t_val = strtmp(i)
                 str_len = Len(strtmp(i))
                 For ichar = 1 To str_len
@@ -538,14 +539,14 @@ Partial Module modsim
     Private Function maxpowerwatt_checking(ByVal identifier As String, ByVal identifier_value As String) As Boolean
         Dim brtn As Boolean = False
         ' The limit depends on device_cat, and a category not listed rejects every value. Unlike
-        ' the other range checks, number_check is not called first, so the value must already be
-        ' numeric text.
+        ' the other range checks, number_check is not called first, so a decimal value passes;
+        ' IsNumeric refuses text that is not a number.
         If device_cat = "EX3200-24T" Or device_cat = "EX3200-24P" Then
-            If identifier_value >= 0 And identifier_value <= 18.6 Then
+            If IsNumeric(identifier_value) AndAlso (identifier_value >= 0 And identifier_value <= 18.6) Then
                 brtn = True
             End If
         ElseIf device_cat = "EX2200-24T-4G" Or device_cat = "EX2200-24P-4G" Then
-            If identifier_value >= 0 And identifier_value <= 30 Then
+            If IsNumeric(identifier_value) AndAlso (identifier_value >= 0 And identifier_value <= 30) Then
                 brtn = True
             End If
         End If
