@@ -36,6 +36,7 @@ Partial Module modsim
 		i = FreeFile
 		'open the file for input
 		FileOpen(i, strFileName, OpenMode.Input)
+		Try
 		Do While Not EOF(i)
 			strnew = LineInput(i)
             If strnew = "<description>" Then
@@ -107,7 +108,9 @@ Partial Module modsim
 			End If
 
 		Loop 
-		FileClose(i)
+		Finally
+			FileClose(i)
+		End Try
 
         rs = New OleDbCommand("delete * from interface_details_temp ", Connection)
         rs.ExecuteNonQuery()
