@@ -118,6 +118,7 @@ Partial Module modsim
                 ElseIf rdr.Item("nextlevel") = True And cmd_typed_words = 3 Then
                     cmdindex(3) = rdr.Item(0)
                     result = check_nextcommandin_fifthlevel()
+                    rdr.Close()
                     Return result
                 End If
 
