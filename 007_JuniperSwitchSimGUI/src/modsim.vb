@@ -135,7 +135,7 @@ Partial Module modsim
     ''' <summary>
     ''' Walks the typed line level by level against tables commands1 to commands4. The result is a
     ''' completed word, "Identifier", "Ambigiuos Command", "Command Not Found" or empty. The second-
-    ''' and third-level full checks report failure in cmd_status instead of the return value.
+    ''' and third-level full checks report a word not found in cmd_status only.
     ''' </summary>
     Function command_complete(ByVal cmd_typed_banner As String, ByVal cmd_typed As String) As String
         Dim match_found As Boolean
@@ -163,7 +163,6 @@ Partial Module modsim
         ' Apostrophes are doubled so a typed quote stays inside the SQL string literals that the
         ' level checks build from these words.
         cmd_typed_banner = Replace(cmd_typed_banner, "'", "''")
-        cmd_typed_banner = Replace(cmd_typed_banner, "[", "''")
         modsim.cmd_typed_split = Split(cmd_typed_banner, " ")
 
         cmd_edit = modsim.cmd_typed_split(0)
@@ -331,8 +330,8 @@ Partial Module modsim
         End If
     End Function
     ''' <summary>
-    ''' Checks a complete second word and descends. A word that fails here sets cmd_status and
-    ''' leaves the return value unset.
+    ''' Checks a complete second word and descends. A word that is not found sets cmd_status and
+    ''' leaves the return value unset; an ambiguous one is also returned.
     ''' </summary>
     Private Function check_commandin_secondlevel() As String
         Dim cmd_typed_sec As String
@@ -374,6 +373,7 @@ Partial Module modsim
                 dtreadertwo.Close()
             Else
                 cmd_status = "Ambigiuos Command"
+                check_commandin_secondlevel = "Ambigiuos Command"
             End If
         ElseIf match_count = 1 Then
             cmd_status = ""
@@ -502,6 +502,7 @@ Partial Module modsim
             check_commandin_thirdlevel = anglebrac_checkfor_thirdlevel()
         ElseIf match_count >= 2 Then
             cmd_status = "Ambigiuos Command"
+            check_commandin_thirdlevel = "Ambigiuos Command"
         ElseIf match_count = 1 Then
             cmd_status = "Command Not Found"
             commandsthree = New OleDb.OleDbCommand(check_commands_third, Connection)
