@@ -92,6 +92,7 @@ Partial Module modswitchsim
                 End If
                 rd.Close()
             End If
+            rdstp.Close()
 
         Next
 
@@ -155,7 +156,9 @@ Partial Module modswitchsim
                     display_rootportdet = display_rootportdet & tempport & Space(2) & "Altn" & Space(4) & "BLK" & Space(3) & "19" & Space(4) & CStr(sportpriority) & Space(10 - lensportpriority) & "P2p" & vbCrLf
 
                 End If
+                rd1.Close()
             End If
+            rdstp.Close()
 
         Loop
         rd.Close()
@@ -413,8 +416,10 @@ Partial Module modswitchsim
                         priotydev(UBound(priotydev)) = functofndmacadd(rd(1))
                         ReDim Preserve priotydev(UBound(priotydev) + 1)
 
+                        rd1.Close()
                         Exit For
                     End If
+                    rd1.Close()
 
                 End If
 
@@ -499,8 +504,8 @@ Partial Module modswitchsim
                 rd1.Close()
 
             End If
-            rd.Close()
         End If
+        rd.Close()
 
     End Sub
 
@@ -680,6 +685,7 @@ Partial Module modswitchsim
         Else
 
 
+            rd.Close()
             scmd = New OleDbCommand("select * from device where Device_Name = ?", Connection)
             scmd.Parameters.AddWithValue("?", If(deviceused, ""))
             rd = scmd.ExecuteReader()
@@ -687,7 +693,6 @@ Partial Module modswitchsim
                 rd.Read()
                 dev_index = rd(0)
             End If
-            rd.Close()
 
 
         End If
