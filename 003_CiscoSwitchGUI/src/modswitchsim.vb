@@ -691,7 +691,7 @@ Partial Module modswitchsim
                 id = id & "." & (idsplit(i) And msksplit(i))
             Next
 
-            If sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
+            If sub_ip <> "" And sub_mask <> "" And sub_ip <> "UA" And sub_ip <> "Unassigned" And (sub_mask <> "UA" And sub_mask <> "Unassigned") Then
                 sdsplit = Split(sub_ip, ".")
                 subnetsplit = Split(sub_mask, ".")
                 sd = sdsplit(0) And subnetsplit(0)
