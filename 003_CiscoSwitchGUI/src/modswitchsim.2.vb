@@ -64,8 +64,8 @@ test1:          r.Close()
                     For x = 1 To 3
                         str11 = str11 & "." & (CLng(str1(x)) And CLng(str2(x)))
                     Next
-                    If sub_ip <> "UA" And sub_ip <> "Unassigned" Then
-                        If sub_mask <> "UA" And sub_mask <> "Unassigned" Then
+                    If sub_ip <> "" And sub_ip <> "UA" And sub_ip <> "Unassigned" Then
+                        If sub_mask <> "" And sub_mask <> "UA" And sub_mask <> "Unassigned" Then
                             Dim str10 As String() = Split(sub_ip, ".")
                             Dim str20 As String() = Split(sub_mask, ".")
                             Dim str110 As String
@@ -182,8 +182,8 @@ test1:                      r.Close()
                                 For x = 1 To 3
                                     str11 = str11 & "." & (CLng(str1(x)) And CLng(str2(x)))
                                 Next
-                                If sub_ip <> "UA" And sub_ip <> "Unassigned" Then
-                                    If sub_mask <> "UA" And sub_mask <> "Unassigned" Then
+                                If sub_ip <> "" And sub_ip <> "UA" And sub_ip <> "Unassigned" Then
+                                    If sub_mask <> "" And sub_mask <> "UA" And sub_mask <> "Unassigned" Then
                                         Dim str10 As String() = Split(sub_ip, ".")
                                         Dim str20 As String() = Split(sub_mask, ".")
                                         Dim str110 As String
