@@ -662,7 +662,7 @@ Partial Module modswitchsim
             End If
             rd.Close()
             ' When column 6 of the exercise row is true, the only action is to clear lab_reset on
-            ' every exercise row. No configuration file is written in that branch.
+            ' this lab's row. No configuration file is written in that branch.
             If rptbool = False Then
                 cmd = New OleDbCommand("select count(*) from Lab_DemoGUIAnswers where labind=" & gintlabind, Connection)
                 rd = cmd.ExecuteReader()
@@ -697,7 +697,8 @@ Partial Module modswitchsim
                 save_labattempted_configurationfile()
             Else
 
-                Cmd = New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no", Connection)
+                Cmd = New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no where labind=?", Connection)
+                Cmd.Parameters.AddWithValue("?", gintlabind)
                 Cmd.ExecuteNonQuery()
 
             End If
