@@ -150,10 +150,12 @@ Partial Module modswitchsim
             record = Trim(record)
             ' Checking the End of rip table
             If record = "<ospf information>" And Trim(disstr) <> "" Or record = "<description>" Then
+                If Trim(disstr) <> "" Then
                 disstr = Left(disstr, Len(disstr) - 1)
                 cmdprm = New OleDbCommand("insert into " & swiptbl & "(" & insertstr & ") values(" & disstr & ")", Connection)
                 addvalueparams(cmdprm, ripvals)
                 cmdprm.ExecuteNonQuery()
+                End If
                 disstr = ""
                 ripvals.Clear()
                 num = 0
