@@ -335,9 +335,9 @@ Partial Module modswitchsim
             rdobj = cmd.ExecuteReader()
             If rdobj.HasRows = True Then
                 rdobj.Read()
-                ' If no device row matches, dev keeps the value from the previous row, or 0 for
-                ' the first row.
                 dev = rdobj(0)
+            Else
+                dev = 0
             End If
             rdobj.Close()
             ' Only device type 1 with an interface name containing "ethernet", case-insensitively,
@@ -587,6 +587,7 @@ Partial Module modswitchsim
         If IO.File.Exists(fname) = True Then
             Dim f As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim strm As New StreamReader(f)
+            Try
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
                 strbuf = Trim(strbuf)
@@ -631,7 +632,9 @@ Partial Module modswitchsim
                     fieldnum = fieldnum + 1
                 End If
             End While
+            Finally
             strm.Close()
+            End Try
         End If
     End Sub
     Private Sub macadd_fromfile(ByVal fname As String)
