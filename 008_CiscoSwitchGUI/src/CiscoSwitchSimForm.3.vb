@@ -478,6 +478,8 @@ Partial Public Class CiscoSwitchSimForm
             If rschkswrouter.HasRows = True Then
                 rschkswrouter.Read()
                 devno = rschkswrouter(0)
+            Else
+                devno = 0
             End If
             rschkswrouter.Close()
             If devno = 1 And (InStr(1, sintname, "ethernet", vbTextCompare) <> 0 Or InStr(1, sintname, "fastethernet", vbTextCompare) <> 0) Then
@@ -504,6 +506,7 @@ Partial Public Class CiscoSwitchSimForm
         'code to open the configuration file
         intnamefile = FreeFile()
         FileOpen(intnamefile, fname, OpenMode.Input)
+        Try
         'loop to read the input file until the stp switch mac section is reached
         Do While Not EOF(intnamefile) 'loop to check the end of the file
             strline = LineInput(intnamefile) 'read a line from the input file
@@ -546,7 +549,9 @@ Partial Public Class CiscoSwitchSimForm
         Loop
         'close the table
         rs.Close()
+        Finally
         FileClose(intnamefile) 'close the file reference
+        End Try
 
     End Sub
 
