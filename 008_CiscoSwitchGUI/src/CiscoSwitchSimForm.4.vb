@@ -578,6 +578,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -646,7 +647,9 @@ Partial Public Class CiscoSwitchSimForm
             End While
 
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
