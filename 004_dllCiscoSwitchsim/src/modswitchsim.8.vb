@@ -83,7 +83,7 @@ Partial Module modswitchsim
 
 
         Dim oleb1_remove As OleDb.OleDbCommand = New OleDb.OleDbCommand("SELECT [" & DeviceTable & "].[dev_no]  FROM " & DeviceTable & " where [" & DeviceTable & "].[dev_name] = ? ", Connection)
-        oleb1_remove.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
+        oleb1_remove.Parameters.AddWithValue("@dev_name", If(dev_use, ""))
         Dim dr2 As OleDb.OleDbDataReader = oleb1_remove.ExecuteReader()
         Dim dev_no As Integer
         ' If no device row matches, dev_no stays 0 and the delete below uses refdev = 0.
@@ -191,6 +191,7 @@ Partial Module modswitchsim
         ' like loopback. Only the first matching row is read.
         If dr1.HasRows Then
             dr1.Read()
+            dr1.Close()
             Dim intnum As String
             intnum = "loopback" & loopback_int_num
             Dim oleCmd1 As New OleDbCommand("INSERT INTO int_det (int_name,shutdown,line,prot,ref) VALUES ('" & intnum & "','up','up','up', '" & intdevindex & "')", Connection)
