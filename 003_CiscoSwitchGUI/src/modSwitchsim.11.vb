@@ -78,7 +78,7 @@ Partial Module modswitchsim
         'remove entried from Static route table 
         Dim dev_used_ind As Integer
         Dim cmd As New OleDbCommand("SELECT [" & SwitchDeviceTable & "].[dev_no]  FROM " & SwitchDeviceTable & " where [" & SwitchDeviceTable & "].[dev_name] = ? ", Connection)
-        cmd.Parameters.AddWithValue("@dev_name", If(deviceused, ""))
+        cmd.Parameters.AddWithValue("@dev_name", If(dev_use, ""))
         Dim rd As OleDbDataReader = cmd.ExecuteReader
         If rd.HasRows Then
             rd.Read()
@@ -219,11 +219,11 @@ Partial Module modswitchsim
         ' whose name starts with "loopback"; otherwise nothing is inserted.
         If rd.HasRows Then
             rd.Read()
+            rd.Close()
 
             ' With loopback_int_num = 2 the new interface is named "loopback2".
             Dim int_name As String = "loopback" & loopback_int_num
 
-            ' The reader opened above stays open until after both inserts.
             cmd = New OleDbCommand("INSERT INTO int_det (int_name,shutdown,line,prot,ref) VALUES ('" & int_name & "','up','up','up', '" & int_ind & "')", Connection)
             cmd.ExecuteNonQuery()
             cmd = New OleDbCommand("INSERT INTO " & swiptbl & " (int_name,int_status,ref) VALUES ('" & int_name & "',true, '" & int_ind & "')", Connection)
