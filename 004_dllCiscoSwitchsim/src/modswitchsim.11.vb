@@ -83,13 +83,12 @@ Partial Module modswitchsim
                 qstrdevcom = "select int_name,ref from IPV6_OSPF_Info where int_name<>'UA' and ref=" + CStr(refdevname)
                 comdevinfo3 = New OleDbCommand(qstrdevcom, Connection)
                 drdevinfo = comdevinfo3.ExecuteReader()
-                If drdevinfo.HasRows Then
-                    drdevinfo.Read()
+                While drdevinfo.Read()
                     Dim comifupdate2 As OleDbCommand = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & drdevinfo.Item(1), Connection)
                     addparam_text(comifupdate2, readstr(1))
                     addparam_text(comifupdate2, drdevinfo.Item(0))
                     comifupdate2.ExecuteNonQuery()
-                End If
+                End While
                 drdevinfo.Close()
 
             ElseIf readstr(0) = "no" And readstr(1) = "shutdown" Then
