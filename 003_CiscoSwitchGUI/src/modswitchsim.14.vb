@@ -54,14 +54,12 @@ Partial Module modswitchsim
                 com.ExecuteNonQuery()
                 com = New OleDbCommand("select int_name,ref from IPV6_OSPF_Info where int_name<>'UA' and ref=" & ref, Connection)
                 read = com.ExecuteReader
-                If read.HasRows Then
-                    read.Read()
+                While read.Read()
                     com = New OleDbCommand("update IPV6_OSPF_Info set router_id=? where int_name=? and ref=" & read.Item(1), Connection)
                     com.Parameters.AddWithValue("?", split_string(1))
                     com.Parameters.AddWithValue("?", read.Item(0))
-                    read.Close()
                     com.ExecuteNonQuery()
-                End If
+                End While
                 read.Close()
             ElseIf split_string(0) = "no" And split_string(1) = "shutdown" Then
                 ' no shutdown sets shut_down=1 on every IPV6_eigrp_info row of the device.
