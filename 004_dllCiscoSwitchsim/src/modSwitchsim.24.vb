@@ -257,7 +257,7 @@ dis2:
 dis3:
         If retstr = "enable" Then
             If fetch_switchportdet = "" Then
-                fetch_switchportdet = "Switchport port-security"
+                fetch_switchportdet = "switchport port-security"
             Else
                 fetch_switchportdet = fetch_switchportdet & vbNewLine & "switchport port-security"
             End If
