@@ -235,7 +235,7 @@ Private CurrentCommandValue As String
         If slash_position <> 0 Then
 
             Dim int_ele_slash As String() = Split(int_cmd_dot(0), "/")
-            Dim slotnum As String = CommandWords(1) & int_ele_slash(0)
+            Dim slotnum As String = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) & int_ele_slash(0)
             If CommandWords(0) = "show" Then
                 int_port = CommandWords(2) & int_ele_slash(1)
             Else
@@ -278,9 +278,9 @@ Private CurrentCommandValue As String
         End If
         If slash_position <> 0 Then
             Dim int_ele_slash As Object = Split(int_cmd_dot(0), "/")
-            ' As in condfor_slotnumslashportnumdotsubintnum, the name is the command's second word
+            ' As in condfor_slotnumslashportnumdotsubintnum, the name is the interface type word
             ' plus the slot, but without the FastEthernet0/0 alias.
-            Dim slotnum As String = CommandWords(1) & int_ele_slash(0)
+            Dim slotnum As String = If(CommandWords(0) = "show", CommandWords(2), CommandWords(1)) & int_ele_slash(0)
             If CommandWords(0) = "show" Then
                 int_port = CommandWords(2) & int_ele_slash(1)
             Else
