@@ -406,14 +406,14 @@ Partial Module modswitchsim
             Dim olecmd1 As New OleDbCommand("select * from device where Device_Name = ?", Connection)
             olecmd1.Parameters.AddWithValue("@Device_Name", If(temp_dev_name, ""))
             Dim oleread1 As OleDbDataReader = olecmd1.ExecuteReader()
+            int_dev_ind = 0
             If oleread1.HasRows Then
                 oleread1.Read()
                 int_dev_ind = oleread1(0)
             End If
             oleread1.Close()
             ' Every interface name containing "fastethernet" also contains "ethernet", so the
-            ' first InStr test alone decides this branch. int_dev_ind is not reset per row, so an
-            ' interface whose device name has no row in device reuses the previous row's value.
+            ' first InStr test alone decides this branch.
             If int_dev_ind = 1 And (InStr(1, temp_int_name, "ethernet", vbTextCompare) <> 0 Or InStr(1, temp_int_name, "fastethernet", vbTextCompare) <> 0) Then
                 u_ip = oleread(1)
                 u_mask = oleread(2)
