@@ -328,6 +328,15 @@ Public Class CiscoSwitchGUITests
     End Sub
 
     <Fact>
+    Public Sub ExitFromAResetLabClearsOnlyItsOwnResetFlag()
+        Dim f = OpenGui(True)
+        Scalar("insert into Lab_DemoGUIExercises (labind, labname, labfile, labdesc, lab_reset) values (2, 'Other', '\labs\other.exp', 'Other', 1)")
+        Scalar("update Lab_DemoGUIExercises set lab_reset=1")
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() f.butexit.PerformClick())
+        Assert.Equal("0,1", Scalar("select group_concat(lab_reset) from (select lab_reset from Lab_DemoGUIExercises order by labind)"))
+    End Sub
+
+    <Fact>
     Public Sub ASavedLabConfigurationLoadsBack()
         Dim f = OpenGui(True)
         Scalar("update switchvariables set SW1='Saved' where Config_Variable='hostname'")

@@ -157,6 +157,17 @@ Public Class DllCiscoSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub LeavingAResetLabClearsOnlyItsOwnResetFlag()
+        Sql("insert into Lab_DemoExercises (labind, labname, labfile, labdesc, lab_reset) values (2, 'Other', '\labs\other.exp', 'Other', 1)")
+        Sql("update Lab_DemoExercises set lab_reset=1")
+        Dim swsim As New dllCiscoSwitchsim.clsciscoswitchsim
+        swsim.getdatabase_path = TestSupport.AppDir
+        swsim.loadthelab("\labs\ios_hostname.exp", "Setting Host Name")
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() swsim.loadthelab("\labs\ios_hostname.exp", "Setting Host Name"))
+        Assert.Equal("0,1", Sql("select group_concat(lab_reset) from (select lab_reset from Lab_DemoExercises order by labind)"))
+    End Sub
+
+    <Fact>
     Public Sub InterfaceConfigurationIsStoredAndShown()
         Typed("enable")
         Typed("configure terminal")
