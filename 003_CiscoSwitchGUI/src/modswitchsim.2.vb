@@ -42,6 +42,7 @@ Partial Module modswitchsim
                 master_mask = dr(2)
                 cmd = New OleDbCommand("SELECT * FROM  eth_iplist  ", Connection)
                 r = cmd.ExecuteReader
+                ether_check = False
 
                 Do While r.Read() = True
                     nxt_macid = r(0)
