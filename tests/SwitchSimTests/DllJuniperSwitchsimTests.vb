@@ -176,6 +176,8 @@ Public Class DllJuniperSwitchsimTests
             Assert.Contains("load complete", Run(f, "load override jtest"))
             Assert.Contains("Delete everything under this level?", Run(f, "delete"))
             Run(f, "no")
+            Run(f, "delete")
+            Assert.EndsWith("user@SW1#", Run(f, ""))
             Assert.Contains("Default", Run(f, "run show vlans"))
             Run(f, "edit protocols")
             Assert.Contains("[edit]", Run(f, "exit"))
