@@ -25,9 +25,9 @@ Partial Module modsim
             ' runs.
             str = "SELECT * From commands10 WHERE commands10.command like ? and ref in(SELECT commands9.cmd_index From commands9 WHERE commands9.cmd_index like '" & cmdindex(9) & "' and ref in(SELECT commands8.cmd_index From commands8 WHERE commands8.cmd_index like '" & cmdindex(8) & "' and ref in(SELECT commands7.cmd_index From commands7 WHERE commands7.cmd_index like '" & cmdindex(7) & "' and ref in(SELECT commands6.cmd_index From commands6 WHERE commands6.cmd_index like '" & cmdindex(6) & "' and ref in(SELECT commands5.cmd_index From commands5 WHERE commands5.cmd_index like '" & cmdindex(5) & "'  and ref in(SELECT commands4.cmd_index From commands4 WHERE commands4.cmd_index like '" & cmdindex(4) & "' and ref in(SELECT commands3.cmd_index From commands3 WHERE commands3.cmd_index  like '" & cmdindex(3) & "' and ref in(SELECT commands2.cmd_index  From commands2 WHERE commands2.cmd_index like '" & cmdindex(2) & "' and ref in(select commands1.cmd_index from commands1 where commands1.cmd_index like '" & cmdindex(1) & "'))))))))) "
             cmd = New OleDbCommand(str, Connection)
-            ' The typed word goes in without a wildcard, so only rows whose command matches it
-            ' under LIKE rules are counted.
-            cmd.Parameters.AddWithValue("?", cmd_typed_split(10))
+            ' The typed word goes in with a trailing wildcard, so every command it prefixes is
+            ' counted.
+            cmd.Parameters.AddWithValue("?", th_level)
             dataread = cmd.ExecuteReader()
 
             ' The reader is forward-only, so this first pass only counts matches. Each branch
@@ -52,7 +52,7 @@ Partial Module modsim
                 If UBound(cmd_typed_split) = 10 Then
 
                     cmd = New OleDbCommand(str, Connection)
-                    cmd.Parameters.AddWithValue("?", cmd_typed_split(10))
+                    cmd.Parameters.AddWithValue("?", th_level)
                     dataread = cmd.ExecuteReader()
                     Do While (dataread.Read())
                         ' In edit mode, leaf statements are left out of the help list.
@@ -82,7 +82,7 @@ Partial Module modsim
 
             ElseIf count = 1 Then
                 cmd = New OleDbCommand(str, Connection)
-                cmd.Parameters.AddWithValue("?", cmd_typed_split(10))
+                cmd.Parameters.AddWithValue("?", th_level)
                 dataread = cmd.ExecuteReader()
                 dataread.Read()
                 If UBound(cmd_typed_split) = 10 Then
@@ -432,9 +432,9 @@ Partial Module modsim
         Do While Not EOF(jconfig_tmp)
             cfg_lne = LineInput(jconfig_tmp)
 
-            ' Hierarchy matching starts after the first empty line; lines before it are copied
+            ' Hierarchy matching starts after the device's Begin line; lines before it are copied
             ' unchanged.
-            If cfg_lne = "" Then
+            If cfg_lne = "Begin " & system_device Then
                 PrintLine(jconfig_tmp1, cfg_lne)
                 Do While Not EOF(jconfig_tmp)
                     cfg_lne = LineInput(jconfig_tmp)
@@ -525,6 +525,8 @@ Partial Module modsim
                         PrintLine(jconfig_tmp1, cfg_lne)
                     End If
                 Loop
+            Else
+                PrintLine(jconfig_tmp1, cfg_lne)
             End If
         Loop
         FileClose(jconfig_tmp)
