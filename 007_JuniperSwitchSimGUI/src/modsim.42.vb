@@ -125,7 +125,7 @@ Partial Module modsim
                                     Do While Not EOF(intFile1)
                                         strLine = LineInput(intFile1) ' Read line into variable.
 
-                                        currtag = Trim(currtag)
+                                        currtag = Trim(strLine)
                                         If currtag = strStmtToSearch Then
                                             PrintLine(intFile2, strLine)
                                             Do While Not EOF(intFile1)
@@ -141,6 +141,9 @@ Partial Module modsim
                                             Lvl_config = Lvl_config - 1
 
                                         ElseIf InStr(currtag, "End") <> 0 And Lvl_config = 0 Then
+                                            PrintLine(intFile2, Space(InStr(strLine, "End") + 4) & strStmtToSearch)
+                                            PrintLine(intFile2, Space(InStr(strLine, "End") + 4) & "End")
+                                            PrintLine(intFile2, strLine)
                                             Do While Not EOF(intFile1)
                                                 strLine = LineInput(intFile1)
                                                 PrintLine(intFile2, strLine)
