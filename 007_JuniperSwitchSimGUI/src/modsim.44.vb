@@ -17,6 +17,9 @@ Partial Module modsim
         If rdr.HasRows Then
             rdr.Read()
             startip = rdr(0)
+        Else
+            rdr.Close()
+            Return False
         End If
         startip = con_bits_toipadd_format(startip)
         '=====Earlier network address calculation
@@ -28,7 +31,7 @@ Partial Module modsim
             temp1 = temp1 + "." + CStr(CLng(ip_Splitarray(index)) And CLng(startip_splitarray(index)))
         Next
         '-------------
-        If ((rdr(1) <> "" Or rdr(2) <> "") And (rdr(1) <> "UA" Or rdr(2) <> "UA")) Then
+        If ((rdr(1) <> "" And rdr(2) <> "") And (rdr(1) <> "UA" And rdr(2) <> "UA")) Then
             nextip = rdr(1)
             nextipmask = rdr(2)
             nextip_Splitarray = Split(nextip, ".")
