@@ -529,6 +529,7 @@ Partial Module modsim
                 If rdr_testsub.HasRows = False Then
                     import_check = True
                     rdr_testsub.Close()
+                    rdr_test.Close()
                     Exit Function
                 Else
                     While rdr_testsub.Read()
@@ -551,14 +552,15 @@ Partial Module modsim
                             rdr_testsubsub = cmd_test.ExecuteReader()
                             If rdr_testsubsub.HasRows = True Then
                                 rdr_testsubsub.Read()
-                                If rdr_testsubsub(0) = "accept" Then
+                                If rdr_testsubsub(0).ToString() = "accept" Then
                                     import_check = True
-                                ElseIf rdr_testsubsub(0) = "reject" Then
+                                ElseIf rdr_testsubsub(0).ToString() = "reject" Then
                                     import_check = False
                                 End If
                             Else
                                 import_check = True
                             End If
+                            rdr_testsubsub.Close()
                             Exit While
                         End If
                     End While
