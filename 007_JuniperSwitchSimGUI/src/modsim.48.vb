@@ -211,14 +211,14 @@ Partial Module modsim
         Dim endpart As String
         Dim splitfile() As String
         Dim cnt As Integer
+        Dim f1 As Integer
+        Dim f2 As Integer
         Try
 
-            Dim f1 As Integer
             f1 = FreeFile()
             Dim line As String
             FileOpen(f1, App_path() & "\" & "jconfig_tmp.jcf", OpenMode.Input)
 
-            Dim f2 As Integer
             f2 = FreeFile()
             FileOpen(f2, App_path() & "\config\" & swname & ".jcf", OpenMode.Output)
             config_modified = True
@@ -242,6 +242,7 @@ Partial Module modsim
             endpart = strfilepath & endpart & "tbl"
             Call save_tables(endpart)
         Catch
+            FileClose(f1, f2)
             cmd_status = "File Not Found"
             Exit Sub
         End Try
