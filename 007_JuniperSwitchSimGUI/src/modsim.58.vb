@@ -109,6 +109,7 @@ Partial Module modsim
 
 		Loop 
 		Finally
+			If rd IsNot Nothing Then rd.Close()
 			FileClose(i)
 		End Try
 
@@ -141,6 +142,26 @@ Partial Module modsim
         rs = New OleDbCommand("delete * from interface_holdtime_temp ", Connection)
         rs.ExecuteNonQuery()
         rs = New OleDbCommand("insert into interface_holdtime_temp select * from interface_holdtime_pmt", Connection)
+        rs.ExecuteNonQuery()
+
+        rs = New OleDbCommand("delete * from stp_details_temp", Connection)
+        rs.ExecuteNonQuery()
+        rs = New OleDbCommand("insert into stp_details_temp select * from stp_details_pmt", Connection)
+        rs.ExecuteNonQuery()
+
+        rs = New OleDbCommand("delete * from stp_interfacedet_temp", Connection)
+        rs.ExecuteNonQuery()
+        rs = New OleDbCommand("insert into stp_interfacedet_temp select * from stp_interfacedet_pmt", Connection)
+        rs.ExecuteNonQuery()
+
+        rs = New OleDbCommand("delete * from vstp_details_temp", Connection)
+        rs.ExecuteNonQuery()
+        rs = New OleDbCommand("insert into vstp_details_temp select * from vstp_details_pmt", Connection)
+        rs.ExecuteNonQuery()
+
+        rs = New OleDbCommand("delete * from vstp_interfacedet_temp", Connection)
+        rs.ExecuteNonQuery()
+        rs = New OleDbCommand("insert into vstp_interfacedet_temp select * from vstp_interfacedet_pmt", Connection)
         rs.ExecuteNonQuery()
 
         rs = New OleDbCommand("delete * from Device", Connection)
