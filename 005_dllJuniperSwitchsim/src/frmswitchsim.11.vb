@@ -351,8 +351,12 @@ Partial Public Class frmswitchsim
     ''' interface with no row yet first gets one, copied from the VLAN's rows.
     ''' </summary>
     Private Sub update_vstpinterfacetable()
-        Dim vlancol As String = "vlan_name", vlanval As Object = commands(3)
-        If number_check(commands(3)) = True Then vlancol = "vlan_id" : vlanval = CDbl(commands(3))
+        Dim vlancol As String = "vlan_name"
+        Dim vlanval As Object = commands(3)
+        If number_check(commands(3)) = True Then
+            vlancol = "vlan_id"
+            vlanval = CDbl(commands(3))
+        End If
         Dim rowcmd As New OleDbCommand("select int_name from vstp_interfacedet_temp where " & vlancol & "=? and dev_name=? and int_name=?", con)
         rowcmd.Parameters.AddWithValue("?", vlanval)
         rowcmd.Parameters.AddWithValue("?", If(system_device, ""))

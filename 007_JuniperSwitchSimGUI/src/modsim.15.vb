@@ -172,8 +172,12 @@ Partial Module modsim
     ''' </summary>
     Private Sub update_vstpinterfacetable()
         Dim cmd As OleDbCommand
-        Dim vlancol As String = "vlan_name", vlanval As Object = commands(3)
-        If number_check(commands(3)) = True Then vlancol = "vlan_id" : vlanval = CDbl(commands(3))
+        Dim vlancol As String = "vlan_name"
+        Dim vlanval As Object = commands(3)
+        If number_check(commands(3)) = True Then
+            vlancol = "vlan_id"
+            vlanval = CDbl(commands(3))
+        End If
         cmd = create_paramcommand("select int_name from vstp_interfacedet_temp where " & vlancol & "=? and dev_name=? and int_name=?", vlanval, system_device, commands(5))
         Dim rowreader As OleDbDataReader = cmd.ExecuteReader()
         Dim blnrow As Boolean = rowreader.HasRows
