@@ -202,12 +202,16 @@ Public Class JuniperSwitchSimForm
     End Sub
 
     ''' <summary>
-    ''' Saves the lab attempt, clears the lab state, removes the marker that tells the main program
-    ''' this simulator is running, and closes the connection.
+    ''' Closes the open task window, saves the lab attempt, clears the lab state, removes the marker
+    ''' that tells the main program this simulator is running, and closes the connection.
     ''' </summary>
     Private Sub JuniperSwitchSimForm_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         Dim filepath1 As String
 
+        ' The open task window closes first, while the connection is open; Mono leaves it open.
+        For Each frmtask As Form In OwnedForms
+            frmtask.Close()
+        Next
         save_labcompleted()
 
         gintlabcomplete = 0

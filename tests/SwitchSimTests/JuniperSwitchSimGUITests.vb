@@ -84,7 +84,9 @@ Public Class JuniperSwitchSimGUITests
         Assert.True(main.Visible)
         Assert.Equal({"SW1", "SW2", "SW3"}, main.cbocomumember.Items.Cast(Of String)().ToArray())
         Assert.Equal("SW1", system_device)
+        Dim viewer = OpenTask(main, "CLI Viewer")
         CloseWindow(main)
+        Assert.True(viewer.IsDisposed)
         Assert.False(File.Exists(Path.Combine(TestSupport.AppDir, "labs", "juniper_switchsimgui.txt")))
         Assert.Equal(ConnectionState.Closed, Connection.State)
     End Sub
