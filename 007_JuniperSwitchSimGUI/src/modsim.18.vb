@@ -78,6 +78,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If Not config_rename_check(routvbles, stmtpath, cmd_typed_split(5)) Then
                         statementpathcheck = False
+                        reader_Interface.Close()
                         Exit Sub
                     End If
 
@@ -93,6 +94,7 @@ Partial Module modsim
                     ' The parameter is reused to pass this row's leaf flag on to the sixth-level
                     ' check.
                     leaf_stmt = reader_Interface.Item("leaf_stmt")
+                    reader_Interface.Close()
 
                     check_commandinsixthlevel(leaf_stmt)
                 ElseIf reader_Interface.Item("nextlevel") = False And UBound(cmd_typed_split) >= 6 Then
@@ -136,9 +138,11 @@ Partial Module modsim
                     cmd_status = "Incomplete Command"
                     leaf_stmt = reader_Interface.Item("leaf_stmt")
                     Dim nxtcmdher As Boolean = reader_Interface.Item("nextcmd_same_hierarchy")
+                    reader_Interface.Close()
 
                     checkfor_endcommandin_sixthlevel(leaf_stmt, nxtcmdher)
                 End If
+                reader_Interface.Close()
 
 
             End If
@@ -193,6 +197,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If Not config_rename_check(routvbles, stmtpath, cmd_typed_split(5)) Then
                         statementpathcheck = False
+                        reader_Interface.Close()
                         Exit Sub
                     End If
 
@@ -289,6 +294,7 @@ Partial Module modsim
                 cmd_status = ""
             End If
         End If
+        dataReader.Close()
 
     End Sub
     'For 5 level commands -Checks for the command and validates through end_cmd command
@@ -334,6 +340,7 @@ Partial Module modsim
                 cmd_status = ""
             End If
         End If
+        dataReader.Close()
     End Sub
     'To 6 level Commands
     Private Sub check_commandinsixthlevel(ByVal leaf_stmt As Boolean)
@@ -406,6 +413,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If Not config_rename_check(routvbles, stmtpath, cmd_typed_split(6)) Then
                         statementpathcheck = False
+                        reader_Interface.Close()
                         Exit Sub
                     End If
 
@@ -419,6 +427,7 @@ Partial Module modsim
                     cmdindex(6) = reader_Interface.Item("cmd_index")
 
                     leaf_stmt = reader_Interface.Item("leaf_stmt")
+                    reader_Interface.Close()
                     check_commandinseventhlevel(leaf_stmt)
 
                 ElseIf reader_Interface.Item("nextlevel") = False And UBound(cmd_typed_split) >= 7 Then
@@ -460,9 +469,11 @@ Partial Module modsim
 
                     ' Stays Incomplete Command unless the seventh-level end check clears it; it
                     ' relies on cmdindex(6) set above.
+                    reader_Interface.Close()
                     checkfor_endcommandin_seventhlevel(leaf_stmt, nxtcmdher_five)
 
                 End If
+                reader_Interface.Close()
 
             End If
         Else
