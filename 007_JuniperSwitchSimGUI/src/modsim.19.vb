@@ -18,6 +18,7 @@ Partial Module modsim
         Dim cmdexecute4 As OleDbCommand = New OleDbCommand(sqlcmd4, Connection)
         Dim dbr4 As OleDbDataReader = cmdexecute4.ExecuteReader()
         If dbr4.HasRows Then
+            dbr4.Close()
             cmd_status = ""
             For n = 0 To UBound(routvbles) Step 1
                 routvbles(n) = ""
@@ -45,6 +46,7 @@ Partial Module modsim
                 config_modify(routvbles, finalCommandToStore, "")
             End If
         Else
+            dbr4.Close()
             If cmd_typed_split(0) = "edit" And leaf_stmt Then
                 cmd_status = "Synatx error,cannot move to that hiererchy"
                 Exit Sub
@@ -94,6 +96,7 @@ Partial Module modsim
                 cmd_status = ""
                 cmdexecute7 = New OleDbCommand(sqlcmd7, Connection)
                 dbr7 = cmdexecute7.ExecuteReader
+                Try
                 dbr7.Read()
                 ' commands(6), cmd_smae_hier(6) and blnLeafStmt(6) describe level 7, but
                 ' cmdindex(7) holds that row's key. The eighth-level query depends on this offset
@@ -126,6 +129,7 @@ Partial Module modsim
                 If dbr7("nextlevel") = True And UBound(cmd_typed_split) > 7 Then
                     cmdindex(7) = dbr7("cmd_index")
                     leaf_stmt = dbr7("leaf_stmt")
+                    dbr7.Close()
                     check_commandineigthlevel(leaf_stmt)
                 ElseIf dbr7("nextlevel") = False And UBound(cmd_typed_split) >= 8 Then
 
@@ -161,9 +165,13 @@ Partial Module modsim
                     cmd_status = "Incomplete Command"
                     leaf_stmt = dbr7("leaf_stmt")
                     Dim nxtcmdher As Boolean = dbr7("nextcmd_same_hierarchy")
+                    dbr7.Close()
                     checkfor_endcommandin_eighthlevel(leaf_stmt, nxtcmdher)
 
                 End If
+                Finally
+                    dbr7.Close()
+                End Try
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
@@ -185,6 +193,7 @@ Partial Module modsim
         Dim dbr7 As OleDbDataReader = cmdexecute7.ExecuteReader
         Dim finalstmt As String
 
+        Try
         While dbr7.Read
             dbcmd = dbr7("command")
             userinput = cmd_typed_split(7)
@@ -243,6 +252,9 @@ Partial Module modsim
 
             End If
         End While
+        Finally
+            dbr7.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -259,6 +271,7 @@ Partial Module modsim
         cmdexecute4 = New OleDbCommand(sqlcmd4, Connection)
         dbr4 = cmdexecute4.ExecuteReader()
         If dbr4.HasRows Then
+            dbr4.Close()
             cmd_status = ""
             For n = 0 To UBound(routvbles) Step 1
                 routvbles(n) = ""
@@ -284,6 +297,7 @@ Partial Module modsim
 
 
         Else
+            dbr4.Close()
             If cmd_typed_split(0) = "edit" And leaf_stmt Then
                 cmd_status = "Synatx error,cannot move to that hiererchy"
 
@@ -328,6 +342,7 @@ Partial Module modsim
             ElseIf NoOfCmd8 = 1 Then
                 cmdexecute8 = New OleDbCommand(sqlcmd8, Connection)
                 dbr8 = cmdexecute8.ExecuteReader
+                Try
                 dbr8.Read()
 
                 cmd_status = ""
@@ -362,6 +377,7 @@ Partial Module modsim
                 If dbr8("nextlevel") = True And UBound(cmd_typed_split) > 8 Then
                     cmdindex(8) = dbr8("cmd_index")
                     leaf_stmt = dbr8("leaf_stmt")
+                    dbr8.Close()
                     check_commandinninethlevel(leaf_stmt)
                 ElseIf dbr8("nextlevel") = False And UBound(cmd_typed_split) >= 9 Then
 
@@ -397,10 +413,14 @@ Partial Module modsim
 
                     leaf_stmt = dbr8("leaf_stmt")
                     Dim nxtcmdher As Boolean = dbr8("nextcmd_same_hierarchy")
+                    dbr8.Close()
                     checkfor_endcommandin_ninethlevel(leaf_stmt, nxtcmdher)
 
                     Exit Sub
                 End If
+                Finally
+                    dbr8.Close()
+                End Try
             End If
 
         Else
