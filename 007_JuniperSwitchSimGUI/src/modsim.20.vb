@@ -60,6 +60,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, outstring, cmd_typed_split(8)) = False Then
                         statementpathcheck = False
+                        dr.Close()
                         Exit Sub
                     End If
                 Else
@@ -108,6 +109,7 @@ Partial Module modsim
                     Dim leaf_stmt As Boolean
                     leaf_stmt = dr("leaf_stmt")
                     check_commandinninethlevel(leaf_stmt)
+                    Exit While
                 End If
             End If
         End While
@@ -186,6 +188,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, outstring, cmd_typed_split(9)) = False Then
                         statementpathcheck = False
+                        dr.Close()
                         Exit Sub
                     End If
                 Else
@@ -242,6 +245,7 @@ Partial Module modsim
                     checkfor_endcommandin_tenthlevel(leaf_stmt, same_hier)
 
                 End If
+                dr.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
@@ -330,6 +334,7 @@ Partial Module modsim
                     Dim leaf_stmt As Boolean
                     leaf_stmt = dr("leaf_stmt")
                     check_commandintenthlevel(leaf_stmt)
+                    Exit While
 
                 End If
             End If
@@ -391,7 +396,7 @@ Partial Module modsim
 
                 Dim outstring1 As String
 
-                outstring1 = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & cmd_typed_split(8)
+                outstring1 = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & " " & cmd_typed_split(8)
                 If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
                     outstring1 = outstring1 & " " & cmd_typed_split(9)
                 End If
@@ -400,6 +405,7 @@ Partial Module modsim
                     If config_rename_check(routvbles, outstring1, cmd_typed_split(10)) = False Then
 
                         statementpathcheck = False
+                        dr.Close()
                         Exit Sub
                     End If
                 Else
@@ -422,7 +428,7 @@ Partial Module modsim
                         cmd_status = "Synatx error,cannot move to that hiererchy"
                     Else
                         cmd_status = ""
-                        ChkForHieriarchy(cmd_smae_hier(8), blnLeafStmt(8), 8)
+                        ChkForHieriarchy(cmd_smae_hier(9), blnLeafStmt(9), 9)
 
                         For i1 = 0 To UBound(routvbles)
                             routvbles(i1) = ""
@@ -430,18 +436,18 @@ Partial Module modsim
                         find_rout_vbles(SQL)
 
                         outstring1 = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & " " & cmd_typed_split(8)
-                        If cmd_smae_hier(6) = True Or blnLeafStmt(7) = False Then
-                            outstring1 = outstring1 & " " & cmd_typed_split(8)
+                        If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
+                            outstring1 = outstring1 & " " & cmd_typed_split(9)
                         End If
                         If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
-                            If config_rename_check(routvbles, outstring1, cmd_typed_split(9)) = False Then
+                            If config_rename_check(routvbles, outstring1, cmd_typed_split(10)) = False Then
                                 statementpathcheck = False
 
                             Else
 
                             End If
                         Else
-                            config_modify(routvbles, outstring1, cmd_typed_split(9))
+                            config_modify(routvbles, outstring1, cmd_typed_split(10))
                         End If
                     End If
 
@@ -454,6 +460,7 @@ Partial Module modsim
                     checkfor_endcommandin_eleventhlevel(leaf_stmt, same_hier)
 
                 End If
+                dr.Close()
             End If
         Else
             cmd_status = "Synatx error,cannot move to that hiererchy"
