@@ -142,6 +142,7 @@ Partial Module modsim
             End While
             nego_rd1.Close()
         End If
+        nego_rd.Close()
         ' With no row for the device, an empty string is returned without a header.
         Return strdisplaybinding
     End Function
@@ -170,6 +171,7 @@ Partial Module modsim
             ' and raises an error.
             strDisplayDhcppool = strDisplayDhcppool + vbNewLine + strpoolname + Space(22 - Len(strpoolname)) + strlowaddr + Space(20 - Len(strlowaddr)) + strhighaddr + Space(20 - Len(strhighaddr)) + "-"
         End If
+        nego_rd.Close()
         Return strDisplayDhcppool
     End Function
 
@@ -214,6 +216,7 @@ Partial Module modsim
             End While
             nego_rd1.Close()
         End If
+        nego_rd.Close()
         Return strdisplayclient
     End Function
 
@@ -253,6 +256,7 @@ Partial Module modsim
             End While
             nego_read.Close()
         Else
+            nego_read.Close()
             strMplsdisp = "MPLS not configured"
         End If
         Return strMplsdisp
@@ -318,8 +322,11 @@ Partial Module modsim
         sel_read = command.ExecuteReader()
         If sel_read.HasRows Then
             sel_read.Read()
-            Return sel_read(0)
+            Dim strloopaddr As String = sel_read(0)
+            sel_read.Close()
+            Return strloopaddr
         End If
+        sel_read.Close()
         Return ""
 
     End Function
@@ -415,12 +422,14 @@ Partial Module modsim
                             strtmpnewline = functo_retroutingoptionsdet()
                             straddfam = functo_dispbgpnegdet()
                             strfirewallfilter = fetch_policyoptionsdet()
-                            ' Routing options and BGP text are placed before the header only when
-                            ' both are non-empty. Firewall filters are appended only when routing
+                            ' Routing options are placed before the header, followed by BGP text
+                            ' when it is non-empty. Firewall filters are appended only when routing
                             ' options are empty.
                             If strtmpnewline <> "" Then
                                 If straddfam <> "" Then
                                     straddline = strtmpnewline + vbNewLine + straddfam + vbNewLine + straddline
+                                Else
+                                    straddline = strtmpnewline + vbNewLine + straddline
                                 End If
                             Else
                                 If strtmpnewline = "" Then
@@ -511,9 +520,9 @@ Partial Module modsim
                 straddmaskadd = neg_read(3)
             End If
             neg_read.Close()
-            ' When no interface row matches, straddress stays "unassigned" and the mask stays
-            ' empty, so the line ends in "unassigned/".
-            If straddress <> "UA" Then
+            ' When no interface row matches, straddress stays "unassigned" and the line is
+            ' kept as it was.
+            If straddress <> "UA" And straddress <> "unassigned" Then
                 strnewline = straddline(0) & straddress & "/" & straddmaskadd
 
             Else
