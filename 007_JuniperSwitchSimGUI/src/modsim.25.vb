@@ -385,6 +385,7 @@ Partial Module modsim
             policythenactcmd = New OleDbCommand("select * from then_actions_pmt where dev_num=" & devnum & " and policy_name=?", Connection)
             policythenactcmd.Parameters.AddWithValue("@policy_name", policymatchrd.Item(1))
             policythenactrd = policythenactcmd.ExecuteReader
+            pmtdetails = ""
             ' Only the first then-action row per policy is used, and its column 3 is printed
             ' as-is.
             If policythenactrd.HasRows = True Then
