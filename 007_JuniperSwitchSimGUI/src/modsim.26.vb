@@ -314,7 +314,7 @@ Partial Module modsim
         While (dr_bgp_sum.Read())
             peer_as = dr_bgp_sum.Item(0)
             peer_add = dr_bgp_sum.Item(1)
-            summary_info = summary_info & Chr(13) & Chr(10) & dr_bgp_sum.Item(1) & Space(18 - Len(peer_add)) & peer_as & Space(7 - Len(CStr(peer_as))) & "NA     " & "NA      " & "NA    " & "NA"
+            summary_info = summary_info & Chr(13) & Chr(10) & dr_bgp_sum.Item(1) & Space(18 - Len(peer_add)) & peer_as & Space(Math.Max(0, 7 - Len(CStr(peer_as)))) & "NA     " & "NA      " & "NA    " & "NA"
         End While
         dr_bgp_sum.Close()
         ' summary_info already holds the header here, so the footer is always appended.
