@@ -103,11 +103,11 @@ Partial Module modsim
             anglebrac_checkfor_helpcmdinseclevel(cmd_typed)
 
         ElseIf rows_counted >= 2 Then
-            ' Takes the first row returned for the prefix. The query has no ORDER BY, so which
-            ' match is used depends on the provider's row order.
+            ' Takes the first row returned for the prefix. Rows are ordered by command, so the
+            ' exact word comes before the longer commands it begins.
             If cmpart3_exact = "rip" Or cmpart3_exact = "ospf" Then
                 cmfetch_command3 = New OleDbCommand("SELECT * From commands2 WHERE commands2.command like ? and ref in" & _
-                                            "(select commands1.cmd_index from commands1 where commands1.cmd_index like ?) ", Connection)
+                                            "(select commands1.cmd_index from commands1 where commands1.cmd_index like ?) order by commands2.command ", Connection)
                 cmfetch_command3.Parameters.AddWithValue("@command", cmpart3)
                 cmfetch_command3.Parameters.AddWithValue("@cmd_index1", CStr(cmdindex(1)))
                 readr_fetch_command3 = cmfetch_command3.ExecuteReader
@@ -154,6 +154,7 @@ Partial Module modsim
                 ElseIf readr_fetch_command3("nextlevel") = False And UBound(cmd_typed_split) > 2 Then
 
                 End If
+                readr_fetch_command3.Close()
             End If
 
         ElseIf rows_counted = 1 Then
