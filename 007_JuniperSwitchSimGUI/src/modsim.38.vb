@@ -49,7 +49,7 @@ Partial Module modsim
                         End If
                         ' Pads the name out to column 40 so descriptions line up: a 4-character
                         ' name like "show" gets 36 spaces.
-                        cmd_help &= Space(40 - Len(reader("command"))) & reader("command_desc")
+                        cmd_help &= Space(40 - Len(If(reader("command") = "end_cmd", "carriage return", CStr(reader("command"))))) & reader("command_desc")
                     End If
                 End While
                 reader.Close()
