@@ -431,7 +431,7 @@ Partial Module modsim
         While dbread.Read()
 
             ident_command = CType(dbread.Item("command"), String)
-            cmd_typed = cmd_typed_split(10)
+            cmd_typed = cmd_typed_split(9)
 
 
             If identfier_syntax_validate(ident_command, cmd_typed) = True Then
