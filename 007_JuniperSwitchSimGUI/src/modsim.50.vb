@@ -224,9 +224,9 @@ nextupto_edit:
                     Dim tmpstr As String = browser_gcpth.GetValue("")
                     search_result = True
                     browser_gcpth.Close()
-                    browser_subk1.Close()
-                    browser_subk.Close()
                 Next
+                browser_subk1.Close()
+                browser_subk.Close()
 
             Else
                 search_result = False
@@ -478,6 +478,7 @@ nextupto_edit:
 
             inttmpcounter = inttmpcounter + 1
         End While
+        tmstaticrtdatareader.Close()
 
 
         ' With no routes the result is empty, with no header or count line.
