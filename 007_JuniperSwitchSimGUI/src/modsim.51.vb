@@ -18,7 +18,9 @@ Partial Module modsim
         tmpcmd = New OleDbCommand("select * from MPLS_det_temp  where interface_name=? and dev_num=" & intdev_num, Connection)
         tmpcmd.Parameters.AddWithValue("@interface_name", If(strintname, ""))
         tmprd = tmpcmd.ExecuteReader
-        If tmprd.HasRows() Then
+        Dim blexists As Boolean = tmprd.HasRows()
+        tmprd.Close()
+        If blexists Then
             Return True
         Else
             Return False
@@ -116,8 +118,9 @@ Partial Module modsim
         Else
             ' A UBound of 0 means no interface was enabled, so an empty string is returned.
             If UBound(mplsintarr) > 0 Then
+                mplsretstr = Space(10) & "mpls{" & vbCrLf
                 For cont1 = 0 To UBound(mplsintarr) - 1
-                    mplsretstr = Space(10) & "mpls{" & vbCrLf & _
+                    mplsretstr = mplsretstr & _
                                 Space(15) & "interface" & " " & mplsintarr(cont1) & vbCrLf
                 Next
                 mplsretstr = mplsretstr & vbCrLf & Space(10) & "}"
@@ -177,8 +180,9 @@ Partial Module modsim
         Else
             ' A UBound of 0 means no interface has LDP, so an empty string is returned.
             If UBound(ldpintarr) > 0 Then
+                ldpretstr = Space(10) & "ldp{" & vbCrLf
                 For cont1 = 0 To UBound(ldpintarr) - 1
-                    ldpretstr = Space(10) & "ldp{" & vbCrLf & _
+                    ldpretstr = ldpretstr & _
                                 Space(15) & "interface" & " " & ldpintarr(cont1) & vbCrLf
                 Next
                 ldpretstr = ldpretstr & vbCrLf & Space(10) & "}"
@@ -222,10 +226,6 @@ Partial Module modsim
             stnextip = tmprd.Item(3)
             If checkmplsenabledonthedevice(intdevnum, strintname) Then
                 strretval = strretval & fetch_negipnetworkaddrdet(stnextdev, stnextip, strintname)
-            Else
-                ' An interface without MPLS clears everything gathered so far, the header
-                ' included.
-                strretval = ""
             End If
         Loop
         tmprd.Close()
@@ -365,7 +365,7 @@ Partial Module modsim
         tmpcmd = New OleDbCommand("select * from sourcenat_pmt where ref=" & intdevnum, Connection)
         tmprd = tmpcmd.ExecuteReader
         Do While tmprd.Read
-            ' Rule columns: 0 is the rule name, 4 the rule set, 7 the action, 1 the source and 3
+            ' Rule columns: 0 is the rule set, 4 the rule name, 7 the action, 1 the source and 3
             ' the destination.
             stnrulename = tmprd.Item(0)
             stnruleset = tmprd.Item(4)
@@ -383,7 +383,7 @@ Partial Module modsim
                     stndstaddress = sttmpmasterstndstaddress
                 End If
             End If
-            strretnoofrulesstr = strretnoofrulesstr & vbCrLf & stnruleset & Space(15 - Len(stnruleset)) & stnrulename & Space(15 - Len(stnrulename)) & stnsrcaddress & Space(15 - Len(stnsrcaddress)) & stndstaddress & Space(15 - Len(stndstaddress)) & strruleaction
+            strretnoofrulesstr = strretnoofrulesstr & vbCrLf & stnrulename & Space(15 - Len(stnrulename)) & stnruleset & Space(15 - Len(stnruleset)) & stnsrcaddress & Space(15 - Len(stnsrcaddress)) & stndstaddress & Space(15 - Len(stndstaddress)) & strruleaction
             ' The carried values are the ones just printed, after any substitution. A run of rows
             ' with the same name therefore keeps passing the first real value along.
             sttmpmastercheckrulesetname = stnrulename
@@ -478,7 +478,7 @@ Partial Module modsim
         tmpcmd = New OleDbCommand("select * from destnat_pmt where ref=" & intdevnum, Connection)
         tmprd = tmpcmd.ExecuteReader
         Do While tmprd.Read
-            ' Rule columns: 0 is the rule name, 3 the rule set, 6 the action, 1 the source and 2
+            ' Rule columns: 0 is the rule set, 3 the rule name, 6 the action, 1 the source and 2
             ' the destination.
             stnrulename = tmprd.Item(0)
             stnruleset = tmprd.Item(3)
@@ -504,7 +504,7 @@ Partial Module modsim
             ElseIf stnsrcaddress_v2 <> "UA" And stndstaddress_v2 <> "UA" Then
                 stnsrcaddress = stndstaddress_v2
             End If
-            strretnoofrulesstr = strretnoofrulesstr & vbCrLf & stnruleset & Space(15 - Len(stnruleset)) & stnrulename & Space(15 - Len(stnrulename)) & stnsrcaddress & Space(15 - Len(stnsrcaddress)) & strruleaction
+            strretnoofrulesstr = strretnoofrulesstr & vbCrLf & stnrulename & Space(15 - Len(stnrulename)) & stnruleset & Space(15 - Len(stnruleset)) & stnsrcaddress & Space(15 - Len(stnsrcaddress)) & strruleaction
             sttmpmastercheckpoolname_v2 = stnrulename
             sttmpmastercheckpoolname = stnsrcaddress_v2
         Loop
@@ -574,7 +574,7 @@ Partial Module modsim
         stradd2 = strarrip2(3)
 
         Dim stradd As String
-        stradd = stradd2
+        stradd = CStr(CInt(stradd2) - CInt(stradd1) + 1)
         Return stradd
     End Function
 
