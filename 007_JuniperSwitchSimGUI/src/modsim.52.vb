@@ -179,7 +179,7 @@ Partial Module modsim
                 strtmpipaddr = red3.Item(1)
                 straddress1 = CStr(red3.Item(3))
                 straddress1 = destntion_prefix_calculation(straddress1)
-                If InStr(UCase(strtmpint), "LO0") > 0 Then
+                If InStr(UCase(strtmpint), "LO0") > 0 Or strtmpipaddr = "UA" Then
                     strtmpipaddr = strtmpipaddr
                 Else
                     strtmpipaddr = subnetanding(strtmpipaddr, straddress1)
@@ -337,6 +337,7 @@ Partial Module modsim
                     flg = True
                 Else
                     flg = False
+                    red1.Close()
                     Exit For
                 End If
             End If
@@ -416,6 +417,7 @@ Partial Module modsim
         Dim intexptoutfile As Integer = FreeFile()
         Dim intdev As Integer
         Dim strgrpline As String = ""
+        Dim blngrpopen As Boolean = False
 
         Dim strgrpname, strexport, strnbrname, strimport As String
         Dim cmd As OleDbCommand
@@ -439,6 +441,10 @@ Partial Module modsim
         cmd = New OleDbCommand("select * from gropus_temp where dev_num=" & intdev, Connection)
         red2 = cmd.ExecuteReader()
         Do While red2.Read
+            If blngrpopen Then
+                strripnginitdetline = strripnginitdetline & vbCrLf & Space(15) & "}" & vbCrLf
+            End If
+            blngrpopen = True
             strgrpname = red2.Item(1)
             strexport = red2.Item(2)
             strripnginitdetline = strripnginitdetline & Space(15) & "group " & strgrpname & "{" & vbCrLf & Space(20) & "export " & strexport
@@ -463,6 +469,9 @@ Partial Module modsim
             strripnginitdetline = strgrpline & vbCrLf & Space(15) & "}"
         ElseIf strripnginitdetline <> "" And strgrpline = "" Then
             strripnginitdetline = strripnginitdetline & vbCrLf & Space(15) & "}"
+        End If
+        If blngrpopen Then
+            strripnginitdetline = strripnginitdetline & vbCrLf & Space(10) & "}"
         End If
         ' The closing brace for "protocols" is always appended, even when nothing else was built.
         strripnginitdetline = strripnginitdetline & vbCrLf & Space(5) & "}"
