@@ -1,5 +1,7 @@
 Partial Module modsim
 
+    Private ipv6_path_found As Boolean
+
 
     ''' <summary>
     ''' Starts a search from each address of system_device and follows next_hopip entries.
@@ -27,6 +29,7 @@ Partial Module modsim
         Dim temp1 As String = ""
         ReDim path(0)
         ReDim used_ip(0)
+        ipv6_path_found = False
         ' Zero means system_device has no address in IPV6_Info_pmt other than empty or "UA".
         no_found = functo_ret_srcipv6address()
 
@@ -35,6 +38,8 @@ Partial Module modsim
                 src1_ip = src_ipaddress(i)
                 k = 0
                 cond = False
+                nexthop_ip = ""
+                If i > 0 Then uip_index = UBound(used_ip) + 1
                 ReDim Preserve used_ip(uip_index)
                 ReDim path(k)
                 For x = 0 To UBound(used_ip)
@@ -106,6 +111,7 @@ Partial Module modsim
                     ' index of -1.
                     no_found = condtocheckforipv6_l(nexthop_dev, nexthop_ip, ifaceName)
                     Call condforipv6_l(nexthop_dev, nexthop_ip, ifaceName, no_found, k, uip_index) ' calling the function will have all the subinterface present in the pll device 
+                    If ipv6_path_found Then Exit Sub
                 End If
             Next
 
@@ -263,6 +269,7 @@ Partial Module modsim
                 k = CType(arr(1), Integer)
             End If
             If oufrot = True Then
+                ipv6_path_found = True
                 calculate_path()
                 Exit Sub
             End If
@@ -367,6 +374,7 @@ Partial Module modsim
                     flag1 = True
                     tempstr = CType(flag1, String) & "#" & k 'true is present and u is the position of the device in the path
                     fetch_otheripdet1_foripv6 = tempstr
+                    DataReader1.Close()
                     Exit Function
                 End If
             End While
@@ -532,6 +540,7 @@ Partial Module modsim
             End If
             If DataReader1.Item(1) = DestinationIp And boolsubico = True And bl_neigh = True Then
                 fetch_otheripv6det = True
+                DataReader1.Close()
                 Exit Function ' true for present and false for not present
             End If
         End While
