@@ -186,7 +186,9 @@ Partial Module modsim
                 str_convert = leftpartnew
             End If
             'add elements as per the number of elemnets entered
-            If Len(str_convert) = 9 Then
+            If Len(str_convert) = 4 Then
+                str_level1 = ":0000:0000:0000:0000:0000:0000:0000:"
+            ElseIf Len(str_convert) = 9 Then
                 str_level1 = ":0000:0000:0000:0000:0000:0000:"
             ElseIf Len(str_convert) = 14 Then
                 str_level1 = ":0000:0000:0000:0000:0000:"
