@@ -421,11 +421,12 @@ Partial Public Class CiscoSwitchSimForm
                 mycommand2 = New OleDbCommand("select * from device where Device_Name = ? ", con)
                 mycommand2.Parameters.AddWithValue("@Device_Name", tmpstr1)
                 reader2 = mycommand2.ExecuteReader()
-                ' When no device row has this column's name, device_id keeps the value from the
-                ' previous column, or stays empty for the first column.
+                ' When no device row has this column's name, device_id is empty for this column.
                 If reader2.HasRows Then
                     reader2.Read()
                     device_id = reader2.Item(1)
+                Else
+                    device_id = ""
                 End If
                 reader2.Close()
                 tmpstr2 = "<" & device_id & ">"
