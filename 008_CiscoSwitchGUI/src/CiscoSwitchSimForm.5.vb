@@ -37,6 +37,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from access_list", con)
             rdr = cmd.ExecuteReader
@@ -74,7 +75,9 @@ Partial Public Class CiscoSwitchSimForm
 
             Loop
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -114,6 +117,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from Ext_Aclist", con)
             rdr = cmd.ExecuteReader
@@ -152,7 +156,9 @@ Partial Public Class CiscoSwitchSimForm
 
             Loop
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -193,6 +199,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from Namd_Aclist", con)
             rdr = cmd.ExecuteReader
@@ -231,7 +238,9 @@ Partial Public Class CiscoSwitchSimForm
 
             Loop
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -271,6 +280,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from Namd_Aclist_Det", con)
             rdr = cmd.ExecuteReader
@@ -309,7 +319,9 @@ Partial Public Class CiscoSwitchSimForm
 
             Loop
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -348,6 +360,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from ARP", con)
             rdr = cmd.ExecuteReader
@@ -386,7 +399,9 @@ Partial Public Class CiscoSwitchSimForm
 
             Loop
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -425,6 +440,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from IPV_Info", con)
             rdr = cmd.ExecuteReader
@@ -465,7 +481,9 @@ Partial Public Class CiscoSwitchSimForm
 
 
             Loop
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -501,6 +519,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             Dim str3 As String = "select * from dhcp_info_tbl"
             cmd = New OleDbCommand(str3, con)
@@ -544,7 +563,9 @@ Partial Public Class CiscoSwitchSimForm
                     x = x + 1
                 End If
             Loop
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -587,6 +608,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from redist_tbl", con)
             rdr = cmd.ExecuteReader
@@ -627,7 +649,9 @@ Partial Public Class CiscoSwitchSimForm
 
             Loop
 
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -665,6 +689,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from devicenames", con)
             rdr = cmd.ExecuteReader
@@ -703,7 +728,9 @@ Partial Public Class CiscoSwitchSimForm
 
 
             Loop
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         End If
 
         cmd = New OleDbCommand("select * from devicenames", con)
@@ -745,6 +772,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from eigrp_asnum", con)
             rdr = cmd.ExecuteReader
@@ -783,7 +811,9 @@ Partial Public Class CiscoSwitchSimForm
 
 
             Loop
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
@@ -820,6 +850,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Loop
 
+            Try
             ' first retrieve the column names fromm the database
             cmd = New OleDbCommand("select * from dev_conntype", con)
             rdr = cmd.ExecuteReader
@@ -858,7 +889,9 @@ Partial Public Class CiscoSwitchSimForm
 
 
             Loop
-            sr.Close()
+            Finally
+                sr.Close()
+            End Try
         Else
             Return
         End If
