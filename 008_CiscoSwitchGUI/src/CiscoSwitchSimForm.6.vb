@@ -30,6 +30,7 @@ Partial Public Class CiscoSwitchSimForm
 
             fstream = New System.IO.FileStream(fname, IO.FileMode.Open, IO.FileAccess.Read)
             sreader = New System.IO.StreamReader(fstream)
+            Try
             ' The file is left positioned just after the "mplsdet" line, so the next loop starts
             ' at the first value. If the marker is missing, no records are read.
             Do While sreader.Peek <> -1
@@ -83,7 +84,9 @@ Partial Public Class CiscoSwitchSimForm
                     findex = findex + 1
                 End If
             Loop
-            sreader.Close()
+            Finally
+                sreader.Close()
+            End Try
         End If
     End Sub
 
@@ -207,7 +210,7 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             Next
         Else
-            For i = 2 To tblcols Step 2
+            For i = 2 To tblcols - 1 Step 2
                 If oledbdataread.Item(i) = device Then
                     deviceused = oledbdataread.GetName(i)
                     Exit For
