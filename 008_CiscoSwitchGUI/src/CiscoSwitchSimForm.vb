@@ -226,7 +226,7 @@ Partial Public Class CiscoSwitchSimForm
 
                 If gintlabcomplete = 1 Then
                     ProgressBar1.Value = ProgressBar1.Maximum
-                    procto_increment_labprogresstext_forlabsuccess()
+                    procto_increment_labprogresstext_forcompletion()
                     gblnlabsuccess = False
                     save_labcompleted()
 
@@ -535,6 +535,7 @@ Partial Public Class CiscoSwitchSimForm
 
             End If
             txtlabsteps(intcntr).Visible = True
+            txtincsteps(intcntr).Visible = True
             intcntr = intcntr + 1
             incr = incr + 1
             intcnt = intsteps
