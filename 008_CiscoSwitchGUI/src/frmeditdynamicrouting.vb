@@ -28,7 +28,7 @@ Public Class frmeditdynamicrouting
         If rdoripdefault.Checked = True Then
             intversno = 0
         ElseIf rdoripvers1.Checked = True Then
-            intversno = 0
+            intversno = 1
         ElseIf rdoripvers2.Checked = True Then
             intversno = 2
         End If
