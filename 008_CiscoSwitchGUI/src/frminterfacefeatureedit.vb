@@ -404,7 +404,7 @@ Public Class frminterfacefeatureedit
         End While
         dbrd.Close()
 
-        If instr = 1 Or check_iprepeatfuncfor_loopbackaddress = True Or checkval = True Then
+        If instr >= 1 Or check_iprepeatfuncfor_loopbackaddress = True Or checkval = True Then
             Return True
         Else
             Return False
