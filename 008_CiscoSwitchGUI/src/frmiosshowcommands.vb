@@ -163,6 +163,11 @@ Public Class frmiosshowcommands
             lblportnum.Visible = True
             txtportnumber.Visible = False
             cbointport.Visible = True
+        ElseIf (show_cmd = "show spanning-tree vlan") And dev_used_ind = 2 Then
+            lblportnum.Visible = True
+            lblportnum.Text = "Vlan Number:"
+            txtportnumber.Visible = False
+            cbointport.Visible = True
 
         End If
 
