@@ -50,6 +50,7 @@ Public Class frmnetworkdgm
                 strInterfaceName = dr(2)
                 strswhostname = fetchhostname(intDevIndex)
                 dgcommunityinfo.Rows.Add()
+                strinterfacename1 = functocheck_waninterfaces(strInterfaceName)
                 If strInterfaceIp = "UA" Then
                     strInterfaceIp = "Not Set"
                     strinterfacename1 = strInterfaceName
@@ -507,6 +508,7 @@ Public Class frmnetworkdgm
                 colname = colname & dr.GetName(x) & ","
                 coltyp(x) = dr.GetFieldType(x).ToString
             Next
+            dr.Close()
             colname = Strings.Left(colname, Len(colname) - 1)
             i = 0
             cmd = New OleDb.OleDbCommand("delete * from netdgm_devcoord", con)
