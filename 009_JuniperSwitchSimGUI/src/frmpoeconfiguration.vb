@@ -219,8 +219,6 @@ Public Class frmpoeconfiguration
                     cmd = "set interface all priority " & cbopowerpriority.Text
                     condfor_commandtyped(cmd)
                     procto_commit()
-                    tmpuservalue = "all#" & txtmaxpower.Text
-                    checkfor_useranswers(tmpuservalue)
                     tmpuservalue = "all#" & cbopowerpriority.Text
                     checkfor_useranswers(tmpuservalue)
                 ElseIf rdoselpoepriority.Checked = True Then
