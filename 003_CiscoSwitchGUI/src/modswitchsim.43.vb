@@ -191,9 +191,9 @@ Partial Module modswitchsim
                 rdobj = cmd.ExecuteReader()
                 If rdobj.HasRows = True Then
                     rdobj.Read()
-                    ' If no device row matches, os keeps the value from the previous column, which
-                    ' is empty for the first one.
                     os = rdobj(1)
+                Else
+                    os = ""
                 End If
                 rdobj.Close()
                 str = "<" & os & ">"
