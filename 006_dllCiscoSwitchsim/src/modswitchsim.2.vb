@@ -343,9 +343,9 @@ Partial Module modswitchsim
                 dr2 = queryresult.ExecuteReader
                 If dr2.HasRows Then
                     dr2.Read()
-                    ' If no device row matches, strnam keeps the previous device's name, or "" on
-                    ' the first pass.
                     strnam = dr2.Item(1)
+                Else
+                    strnam = ""
                 End If
                 dr2.Close()
 
