@@ -385,6 +385,14 @@ Public Class CiscoSwitchGUITests
         Activate(f)
         Dim counters = CType(GetType(CiscoSwitchSimForm).GetField("txtlabsteps", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Label())
         Assert.Equal("1/3", counters(0).Text)
+        Dim bars = CType(GetType(CiscoSwitchSimForm).GetField("txtincsteps", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), TextBox())
+        Assert.True(bars(0).Visible)
+        ' A lab attempted before whose answers now all succeed shows each bar full once: 5 + 3 steps * 3.
+        Scalar("update LabDemoGUI_CorAnswers set userans=1")
+        Scalar("update Lab_DemoGUIAnswers set labsuccess=1")
+        Scalar("update Lab_DemoGUIExercises set last_attempted=1")
+        Activate(f)
+        Assert.Equal(14, bars(0).Width)
         CloseAll()
     End Sub
 
