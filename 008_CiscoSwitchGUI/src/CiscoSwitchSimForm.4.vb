@@ -34,12 +34,12 @@ Partial Public Class CiscoSwitchSimForm
                 ' Only addresses with exactly four dot-separated parts compete.
                 If UBound(mystr) = 3 And UBound(readstr) = 3 Then
 
-                    Dim mysubnet As String = mystr(0)
-                    Dim readsubnet As String = readstr(0)
+                    Dim mysubnet As String = mystr(0).PadLeft(3, "0"c)
+                    Dim readsubnet As String = readstr(0).PadLeft(3, "0"c)
                     For i As Integer = 1 To 3
 
-                        mysubnet = mysubnet + mystr(i)
-                        readsubnet = readsubnet + readstr(i)
+                        mysubnet = mysubnet + mystr(i).PadLeft(3, "0"c)
+                        readsubnet = readsubnet + readstr(i).PadLeft(3, "0"c)
                     Next
                     If mysubnet < readsubnet Then
                         myip = iddr(0)         'choses highest interface
