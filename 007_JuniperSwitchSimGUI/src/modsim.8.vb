@@ -15,6 +15,7 @@ Partial Module modsim
         Dim strTempRows() As String
         Dim iFF As Integer = FreeFile()
         FileOpen(iFF, strFileName, OpenMode.Input)
+        Try
         Dim rowcounter As Integer = 1
         Dim first As Boolean = True
         Dim sqlcmd As OleDbCommand
@@ -31,7 +32,7 @@ Partial Module modsim
                     sqlcmd.ExecuteNonQuery()
                 Else
                     ' Process Normal Data
-                    strTempRows = Split(strLine, ":")
+                    strTempRows = Split(strLine, ":", 2)
                     strTempRows(0) = Trim(strTempRows(0))
                     strTempRows(1) = Trim(strTempRows(1))
 
@@ -111,7 +112,9 @@ Partial Module modsim
 
 
         End If
+        Finally
         FileClose(iFF)
+        End Try
     End Sub
     ''' <summary>
     ''' Brackets a table or column name for the SQL text, doubling any closing bracket, e.g. "a]b"
@@ -119,6 +122,10 @@ Partial Module modsim
     ''' </summary>
     Private Function QuoteDbName(ByVal name As String) As String
         Return "[" & Replace(name, "]", "]]") & "]"
+    End Function
+    Private Function hexgroup_equals(ByVal grp As String, ByVal num As Integer) As Boolean
+        Dim v As Integer
+        Return Integer.TryParse(grp, System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, v) AndAlso v = num
     End Function
     Private Function routerid_checking_forhost(ByVal identifier As String, ByVal identifier_value As String) As Boolean
         Dim brtn As Boolean = False
@@ -352,7 +359,7 @@ Partial Module modsim
                 For i = 0 To UBound(strtmp) - 1
                     If Len(strtmp(i)) > 0 And Len(strtmp(i)) <= 4 Then
                         strch = Left(strtmp(0), 1)
-                        If strtmp(i) = 0 And strtmp(7) = 1 Then
+                        If hexgroup_equals(strtmp(i), 0) And hexgroup_equals(strtmp(7), 1) Then
                             booltmp = True
                         Else
                             If strch Like "[2-9 a-e A-E]" Then
@@ -566,7 +573,7 @@ Partial Module modsim
                     If IsNumeric(strvlan(1)) = True Then
                         If strvlan(1) >= 0 And strvlan(1) <= 4096 Then
 
-                            If strvlan(1) < strvlan(0) Then
+                            If CDbl(strvlan(1)) < CDbl(strvlan(0)) Then
                                 brtn = False
                             Else
                                 brtn = True
