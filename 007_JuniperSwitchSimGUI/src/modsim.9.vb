@@ -186,6 +186,7 @@ Partial Module modsim
                 End If
             End While
         End If
+        dr.Close()
         Return chk_filtername
     End Function
     ''' <summary>
@@ -479,7 +480,6 @@ Partial Module modsim
             blnLeafStmt(interator) = False
         Next
         cmd_typed = Replace(cmd_typed, "'", "''")
-        cmd_typed = Replace(cmd_typed, "[", "''")
 
         If mode = "om" Then
             ' Operational-mode input gets the "omcmd " prefix, so its first token is "omcmd".
