@@ -959,9 +959,8 @@ Module modswitchsim
                     Else
                         ' Field values are matched to columns by position, not by the name before
                         ' the colon, so a section's lines must follow the table's current column
-                        ' order. Only the text between the first and second colon is kept, so a
-                        ' value that contains a colon is cut short.
-                        strFields = Split(strTabRec, ":")
+                        ' order.
+                        strFields = Split(strTabRec, ":", 2)
                         strFields(0) = Trim(strFields(0))
                         strFields(1) = Trim(strFields(1))
                         strval = configstr(strFields(1), tmpstrFields(iinfo))
