@@ -194,6 +194,10 @@ Public Class CiscoSwitchGUITests
         TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butshowcmd.PerformClick())
         Assert.StartsWith(device & "#", d.txtshowcmd.Text)
         Assert.True(d.txtshowcmd.Text.Length > device.Length + 3)
+        ' The VLAN list stays in view and a missing VLAN is asked for.
+        d.cboshowcmd.SelectedItem = "show spanning-tree vlan"
+        Assert.Contains("select vlan number", TestSupport.Messages(MsgBoxResult.Ok, Sub() d.butshowcmd.PerformClick()))
+        Assert.True(d.cbointport.Visible)
         CloseAll()
     End Sub
 
@@ -280,15 +284,18 @@ Public Class CiscoSwitchGUITests
     Public Sub DiagramAndConsoleEachOpenAndGiveTheWindowBack()
         Dim f = OpenGui()
         Dim t As New Timer() With {.Interval = 200}
+        Dim r1name As Object = Nothing
         AddHandler t.Tick, Sub()
                                For Each d In Application.OpenForms.OfType(Of frmnetworkdgm)().ToList()
                                    t.Stop()
+                                   r1name = d.dgcommunityinfo.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "192.168.1.1").Cells(1).Value
                                    d.butclose.PerformClick()
                                Next
                            End Sub
         t.Start()
         f.cmdnetwdgm.PerformClick()
         t.Dispose()
+        Assert.Equal("FastEthernet0/0", r1name)
         Assert.False(gblnnetdgmclose)
         f.butconsole.PerformClick()
         Dim c = Application.OpenForms.OfType(Of frmconsole)().Single()
@@ -371,10 +378,13 @@ Public Class CiscoSwitchGUITests
     <Fact>
     Public Sub OpenExportedFileLoadsItsNetwork()
         Dim f = OpenGui()
+        Scalar("insert into ospf_dev (dev_no, dev_name) values (1, 'R1')")
+        Scalar("insert into ospf_ip (ip, ref) values ('9.1.1.1', 1), ('10.1.1.1', 1)")
         TestSupport.WithFile(Path.Combine(TestSupport.AppDir, "labs", "gui_hostname.exp"), Sub() ClickNode(f, "Open Exported File"))
         Activate(f)
         Assert.Equal({"[SELECT]", "Switch"}, f.cbocomumember.Items.Cast(Of String)())
         Assert.True(gblnopenexp)
+        Assert.Equal("10.1.1.1", Scalar("select device_id from ospf_dev where dev_no=1"))
         CloseAll()
     End Sub
 

@@ -133,6 +133,8 @@ Public Class JuniperSwitchSimGUITests
         Assert.EndsWith("user@SW2>show ", term.txtconsole.Text)
         TypeLine(term.txtconsole, "version")
         Assert.EndsWith("user@SW2>", term.txtconsole.Text)
+        TypeLine(term.txtconsole, "ping fe80:0:0:0:0:0:0:1")
+        Assert.EndsWith("user@SW2>", term.txtconsole.Text)
         TypeKeys(term.txtconsole, "conf")
         Key(term.txtconsole, Keys.Tab, 9)
         Assert.EndsWith("user@SW2>configure", term.txtconsole.Text)
