@@ -523,6 +523,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If Not config_rename_check(routvbles, stmtpath, cmd_typed_split(6)) Then
                         statementpathcheck = False
+                        reader_Interface.Close()
                         Exit Sub
                     Else
                     End If
