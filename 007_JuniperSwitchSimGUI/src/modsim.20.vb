@@ -297,6 +297,7 @@ Partial Module modsim
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                     If config_rename_check(routvbles, outstring, cmd_typed_split(9)) = False Then
                         statementpathcheck = False
+                        dr.Close()
                         Exit Sub
                     End If
                 Else
