@@ -183,6 +183,7 @@ Partial Public Class frmswitchsim
                     res_reg_rename = config_rename_check(routvbles, command_modified, cmd_typed_split(8))
                     If (res_reg_rename = False) Then
                         statementpathcheck = False
+                        recangle8.Close()
                         Exit Sub
                     End If
                 Else
@@ -217,6 +218,7 @@ Partial Public Class frmswitchsim
                     Dim lef_stmt_8 As Boolean
                     lef_stmt_8 = recangle8("leaf_stmt")
                     Call check_commandinninethlevel(lef_stmt_8)
+                    Exit While
                 End If
             End If
         End While
@@ -383,6 +385,7 @@ Partial Public Class frmswitchsim
                     res_reg_rename = config_rename_check(routvbles, command_modified, cmd_typed_split(9))
                     If (res_reg_rename = False) Then
                         statementpathcheck = False
+                        recangle9.Close()
                         Exit Sub
                     End If
                 Else
@@ -414,6 +417,7 @@ Partial Public Class frmswitchsim
                     Dim lef_stmt_9 As Boolean
                     lef_stmt_9 = recangle9("leaf_stmt")
                     Call check_commandintenthlevel(lef_stmt_9)
+                    Exit While
                 End If
             End If
         End While
