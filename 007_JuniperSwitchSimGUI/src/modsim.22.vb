@@ -47,6 +47,7 @@ Partial Module modsim
         Else
             routvbles(3) = ""
         End If
+        rr.Close()
 
     End Sub
     ' + + + + + + + + + + + + + + + + + + + + + + + + + + + + + + + +
@@ -594,16 +595,15 @@ DO_ANOTHER:
 
                 If InStr(temp_chkcmds_show, temp_search_string) <> 0 Then
 
-                    ' Removes as many characters from the front as cmd_banner has, brackets
-                    ' included: for "[edit system login]" (19) and "edit system login user
-                    ' admin" (28), the last 9 remain, "ser admin", and its first word is
-                    ' matched below by substring.
-                    temp_search_string = Right(temp_chkcmds_show, Len(temp_chkcmds_show) - Len(cmd_banner))
+                    ' Keeps what follows the banner path and its blank: for "[edit system
+                    ' login]" and "edit system login user admin", "user admin" remains, and
+                    ' its first word is matched below by substring.
+                    temp_search_string = Mid(temp_chkcmds_show, Len(temp_search_string) + 2)
 
                     find_string = Split(temp_search_string, " ")
 
                     For k2 = 1 To UBound(cmds_show)
-                        If InStr(cmds_show(k2), find_string(0)) <> 0 Then
+                        If find_string(0) <> "" And InStr(cmds_show(k2), find_string(0)) <> 0 Then
                             token_ind = k2
                             Exit For
                         End If
