@@ -331,13 +331,13 @@ last_line:
             head_cmd = Strings.Right(head_cmd, Len(head_cmd) - 1)
 
             If InStr(show_cmd_check, head_cmd) <> 0 Then
-                ' Cuts as many leading characters as cmd_banner has, brackets included. The first
-                ' remaining word is then matched as a substring of the cmds_show entries.
-                head_cmd = Strings.Right(show_cmd_check, Len(show_cmd_check) - Len(cmd_banner))
+                ' Keeps what follows the banner path and its blank. The first remaining word is
+                ' then matched as a substring of the cmds_show entries.
+                head_cmd = Strings.Mid(show_cmd_check, Len(head_cmd) + 2)
                 search_nsc = Split(head_cmd, " ")
 
                 For i = 1 To UBound(cmds_show)
-                    If InStr(cmds_show(i), search_nsc(0)) <> 0 Then
+                    If search_nsc(0) <> "" And InStr(cmds_show(i), search_nsc(0)) <> 0 Then
 
                         show_cmd_found1 = i
                         Exit For
