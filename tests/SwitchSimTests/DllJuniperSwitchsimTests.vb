@@ -168,6 +168,9 @@ Public Class DllJuniperSwitchsimTests
         Try
             Assert.Contains("[edit]", Run(f, "configure"))
             Assert.Contains("[edit vlans]", Run(f, "edit vlans"))
+            ' config_stmt.txt as a vlans set without a value line leaves it: it ends at the banner.
+            File.WriteAllText(Path.Combine(TestSupport.AppDir, "config_stmt.txt"), "     vlans {" & vbCrLf)
+            Assert.Matches("^show\r?\n\[edit vlans\]\r?\nuser@SW1#$", Run(f, "show"))
             Assert.Contains("[edit]", Run(f, "up"))
             Assert.Contains("Incomplete Command", Run(f, "set vlans"))
             Assert.Contains("commit complete", Run(f, "commit"))

@@ -143,6 +143,11 @@ Public Class JuniperSwitchSimGUITests
         Assert.EndsWith("user@SW2>configure", term.txtconsole.Text)
         TypeLine(term.txtconsole, "")
         Assert.Equal("#", prompt)
+        TypeLine(term.txtconsole, "edit vlans")
+        ' config_stmt.txt as a vlans set without a value line leaves it: it ends at the banner.
+        File.WriteAllText(Path.Combine(TestSupport.AppDir, "config_stmt.txt"), "     vlans {" & vbCrLf)
+        TypeLine(term.txtconsole, "show")
+        Assert.Matches("#show\r?\n\[edit vlans\]\r?\nuser@SW2#$", term.txtconsole.Text)
         Dim msgs = TestSupport.Messages(MsgBoxResult.Ok, Sub() TypeLine(term.txtconsole, "set system host-name X1"))
         Assert.Contains("You must have full version to run this Command", msgs)
         CloseWindow(term)
