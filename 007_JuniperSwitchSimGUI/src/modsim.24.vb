@@ -124,22 +124,22 @@ Partial Module modsim
             If strsysconfig <> "" Then
                 strrouteropconfig = "     routing-options{" & vbCrLf & _
                                     Space(10) + "autonomous-system " & strautsys & vbCrLf & _
-                                    Space(10) + "router-id" & struarouterid & vbCrLf & strsysconfig & vbCrLf & _
+                                    Space(10) + "router-id " & struarouterid & vbCrLf & strsysconfig & vbCrLf & _
                                     Space(5) & "}"
             Else
                 strrouteropconfig = "     routing-options{" & vbCrLf & _
                                     Space(10) + "autonomous-system " & strautsys & vbCrLf & _
-                                    Space(10) + "router-id" & struarouterid & vbCrLf & _
+                                    Space(10) + "router-id " & struarouterid & vbCrLf & _
                                     Space(5) & "}"
             End If
         ElseIf strautsys = 0 And struarouterid <> "UA" Then
             If strsysconfig <> "" Then
                 strrouteropconfig = "     routing-options{" & vbCrLf & _
-                                    Space(10) + "router-id" & struarouterid & vbCrLf & strsysconfig & vbCrLf & _
+                                    Space(10) + "router-id " & struarouterid & vbCrLf & strsysconfig & vbCrLf & _
                                     Space(5) & "}"
             Else
                 strrouteropconfig = "     routing-options{" & vbCrLf & _
-                                    Space(10) + "router-id" & struarouterid & vbCrLf & _
+                                    Space(10) + "router-id " & struarouterid & vbCrLf & _
                                     Space(5) & "}"
             End If
         Else
@@ -217,13 +217,14 @@ Partial Module modsim
         While dr.Read
             strrouteopconfig = strrouteopconfig & vbCrLf & Space(15) & "group " & dr.Item(0) & "{" & vbCrLf & _
                                 Space(20) & "type " & dr.Item(1)
-            ' This query selects every peer of the device, not only the peers of the current
-            ' group.
-            cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdev_num, Connection)
+            ' This query selects only the peers of the current group.
+            cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdev_num & " and group_name=?", Connection)
+            cmd.Parameters.AddWithValue("@group_name", dr.Item(0))
             dr1 = cmd.ExecuteReader()
+            lngpeeras = 0
             While dr1.Read()
-                ' lngpeeras keeps the peer AS of the previous row and is never reset between
-                ' groups. Only the very first neighbor puts peer-as at group level. Later
+                ' lngpeeras keeps the peer AS of the previous row and is reset for each
+                ' group. The first neighbor of a group puts peer-as at group level. Later
                 ' neighbors with the same AS are listed bare, and a different AS gets its own
                 ' neighbor block.
                 If lngpeeras = 0 Then
@@ -394,6 +395,9 @@ Partial Module modsim
         While dr.Read
             stribgroup = dr.Item(1)
             stribelement = dr(2)
+            If strripgroup <> "" Then
+                strripgroup = strripgroup & vbCrLf & Space(15) & "}" & vbCrLf
+            End If
             strripgroup = strripgroup & Space(15) & "group " & stribgroup & "{" & vbCrLf & Space(20) & "export " & stribelement
         End While
         dr.Close()
