@@ -116,12 +116,14 @@ Partial Module modsim
         If dr.HasRows = True Then
             dr.Read()
             Dim vstpcount As Integer = dr.Item(0)
+            dr.Close()
             If vstpcount > 1 Then 'if no. of devices is greater than one, then display more than one bridge and assign appropriate role to the ports
                 proctosel_desport_forvstp(vlannum)
             Else
                 Exit Sub
             End If
         End If
+        dr.Close()
     End Sub
 
     ''' <summary>
@@ -283,8 +285,8 @@ Partial Module modsim
                                         End If
                                         drdev12.Close()
                                     End If
-                                    drdev1.Close()
                                 End If
+                                drdev1.Close()
                             Else 'root switch priority is compared with the minimum of the next hop's priority values
                                 ' Among the neighbours at that priority the lowest MAC wins.
                                 minmacadd = ""
@@ -310,6 +312,7 @@ Partial Module modsim
                         End If
                     End If
                 Loop
+                drdev.Close()
             Next
         End If
     End Sub
@@ -466,8 +469,8 @@ Partial Module modsim
         ' be blank.
         If count <> 0 Then
             If count > 1 Then
-                ' The lowest MAC is taken over every device listed for this VLAN.
-                que = New OleDbCommand("select dev_name from vstp_details_pmt where vlan_id=" & vlnum, Connection)
+                ' The lowest MAC is taken over every device at the minimum priority for this VLAN.
+                que = New OleDbCommand("select dev_name from vstp_details_pmt where vlan_id=" & vlnum & " and bridge_priority=" & rootpriority, Connection)
                 drdev = que.ExecuteReader
                 Do While drdev.Read
                     devname(UBound(devname)) = drdev.Item(0)
