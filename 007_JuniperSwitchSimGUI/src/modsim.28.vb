@@ -89,9 +89,10 @@ Partial Module modsim
         ' Second pass: linked ports that have no tempvstp row are added as BLK/DIS, so each linked
         ' port appears once across both passes.
         For y = 0 To UBound(templastcoststpinterface) - 1
-            cmddatarecinfo = New OleDbCommand("select ports from tempvstp where devname=? and ports=?", Connection)
+            cmddatarecinfo = New OleDbCommand("select ports from tempvstp where devname=? and ports=? and vlannum=?", Connection)
             cmddatarecinfo.Parameters.AddWithValue("?", system_device)
             cmddatarecinfo.Parameters.AddWithValue("?", templastcoststpinterface(y))
+            cmddatarecinfo.Parameters.AddWithValue("?", CLng(commands(4)))
             rstdatarecinfo = cmddatarecinfo.ExecuteReader
             If rstdatarecinfo.HasRows = False Then
                 ' The reader has no rows here, so Read returns False and nothing is consumed.
@@ -176,6 +177,7 @@ Partial Module modsim
             temp_str_stpportid = commands(3) & ".0"
             temp_str_stp_info = temp_str_stp_info & temp_str_stpportid & Space(13 - Len(temp_str_stpportid)) & temp_portid & Space(9 - Len(CStr(temp_portid))) & temp_portid & Space(20 - Len(CStr(temp_portid))) & tmpdevmacaddr & Space(22 - Len(tmpdevmacaddr)) & "19" & Space(11 - Len("19")) & "BLK" & Space(7 - Len("BLK")) & "DIS" & vbNewLine
         End If
+        rstdatarecinfo.Close()
         Return temp_str_stp_info
     End Function
 
