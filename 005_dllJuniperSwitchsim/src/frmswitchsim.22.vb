@@ -642,15 +642,14 @@ Partial Public Class frmswitchsim
         End While
 
         nextinter_spanningreader.Close()
-        ' Linked ports with no tempvstp row for this device are listed as blocked. The lookup is
-        ' not filtered by VLAN and relies on tempvstp being emptied at the start of each role
-        ' calculation.
+        ' Linked ports with no tempvstp row for this device and VLAN are listed as blocked.
         For m = 0 To UBound(desport) - 1
 
 
-            Dim cmd1 As New OleDbCommand("select ports from tempvstp where devname=? and ports=?", con)
+            Dim cmd1 As New OleDbCommand("select ports from tempvstp where devname=? and ports=? and vlannum=?", con)
             cmd1.Parameters.AddWithValue("?", If(system_device, ""))
             cmd1.Parameters.AddWithValue("?", desport(m))
+            cmd1.Parameters.AddWithValue("?", Val(commands(4)))
             reader = cmd1.ExecuteReader
             If Not (reader.HasRows) Then
                 reader.Read()
