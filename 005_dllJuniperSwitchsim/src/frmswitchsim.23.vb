@@ -85,6 +85,7 @@ Partial Public Class frmswitchsim
             ' columns.
             procstring += tmpintname & Space(13 - Len(tmpintname)) & prtidentifier & Space(9 - Len(CStr(prtidentifier))) & prtidentifier & Space(20 - Len(CStr(prtidentifier))) & macaddress & Space(22 - Len(macaddress)) & "19" & Space(11 - Len("19")) & "BLK" & Space(7 - Len("BLK")) & "DIS" & vbCrLf
         End If
+        tmpreader.Close()
         result = procstring
         Return result
     End Function
