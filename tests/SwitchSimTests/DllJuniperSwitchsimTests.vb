@@ -96,6 +96,13 @@ Public Class DllJuniperSwitchsimTests
             Assert.Matches("10\.1\.1\.2 +4200000001NA", Run(f, "show bgp summary"))
             TestSupport.Sql("junos_switchsim", "insert into interface_details_pmt(interface_name,int_status,dev_num) values('me0',1,1)")
             Assert.Matches("Physical interface: me0, Enabled, Physical link is up\r?\nLink-level type: PPP, MTU: 4474, Clocking: Internal,  mode", Run(f, "show interfaces brief"))
+            ' VSTP runs on VLAN 10 only; VLAN 20's report still lists the linked ports.
+            For Each q In {"insert into stp_details_pmt(dev_num,dev_name) values(1,'SW1'),(2,'SW2'),(3,'SW3')", "insert into vstp_details_pmt(dev_num,dev_name,vlan_id) values(1,'SW1',10),(2,'SW2',10)",
+                           "insert into vstp_details_temp select * from vstp_details_pmt", "insert into vlan_details_temp(vlan_id,vlan_name,dev_ref) values(10,'v10',1),(20,'v20',1)"}
+                TestSupport.Sql("junos_switchsim", q)
+            Next
+            Run(f, "show spanning-tree interface vlan-id 10")
+            Assert.Matches("ge-0/0/0\.0 .+BLK +DIS", Run(f, "show spanning-tree interface vlan-id 20"))
         Finally
             CloseConsole(f)
         End Try
