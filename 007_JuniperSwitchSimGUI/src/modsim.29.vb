@@ -65,6 +65,8 @@ Partial Module modsim
         Dim stpupdcmd As OleDbCommand
         Dim stpprioreader As OleDbDataReader
         Dim sw1name, sw1port, sw2name, sw2port As String
+        q1swpriority = 32768
+        q2swpriority = 32768
         sw1name = cmbps11(0)
         sw1port = cmbps11(1)
         sw2name = cmbps22(0)
@@ -84,7 +86,7 @@ Partial Module modsim
         End If
         stpprioreader.Close()
         ' The switch with the numerically lower bridge priority owns the designated port on this
-        ' link. A device missing from stp_details_pmt keeps priority 0 and so wins.
+        ' link. A device missing from stp_details_pmt counts as the default priority 32768.
         If q1swpriority < q2swpriority Then
             ' Deleting before inserting keeps at most one tempstp row per devname and port when a
             ' link is evaluated again.
@@ -188,8 +190,10 @@ Partial Module modsim
                 ElseIf shtprioreccount = 1 Then
                     stpcmd = createparamcommand("select mac_addr from switch_macaddr where dev_name=?", seldevname)
                     stpdevreader = stpcmd.ExecuteReader
-                    stpdevreader.Read()
-                    selshortestmac = stpdevreader.Item(0)
+                    If stpdevreader.HasRows Then
+                        stpdevreader.Read()
+                        selshortestmac = stpdevreader.Item(0)
+                    End If
                 End If
                 stpdevreader.Close()
             End If
@@ -353,6 +357,7 @@ Partial Module modsim
             Else
                 tmpvlanname = "Default"
             End If
+            getvlandetreader.Close()
             ' Interface names with ".0" over 18 characters, or VLAN names over 18, make Space
             ' fail.
             rettext = rettext & tmpintnam & Space(18 - Len(tmpintnam)) + tmpportstatus + Space(7 - Len(tmpportstatus)) + tmpvlanname + Space(18 - Len(tmpvlanname)) + "unblocked" + vbCrLf
@@ -459,7 +464,7 @@ Partial Module modsim
         Dim retext, lnetaddr As String
         Dim tmparcount As Integer
         retext = "" : lnetaddr = "0.0.0.0" : tmparcount = -1
-        arcmd = createparamcommand("select distinct area_num from area_pmt inner join dev_names on dev_names.dev_num =area_pmt.dev_num where dev_names.dev_name=?", system_device & " ")
+        arcmd = createparamcommand("select distinct area_num from area_pmt inner join dev_names on dev_names.dev_num =area_pmt.dev_num where dev_names.dev_name=?", system_device)
         arreader = arcmd.ExecuteReader
         tcount = 0
         ReDim tmparnum(0)
@@ -485,7 +490,7 @@ Partial Module modsim
                 "Type      ID                    Adv Rtr               Seq            Age   Opt   Cksum   Len" + vbCrLf + _
                 "Router    *" & lnetaddr & Space(22 - Len(lnetaddr) - 1) & lnetaddr & Space(22 - Len(lnetaddr)) + "0x80000002     215   0x20  0xfeec  28" + vbCrLf
             Else
-                retext = retext + "Router    *" & lnetaddr & Space(22 - Len(lnetaddr) - 1) & lnetaddr & Space(22 - Len(lnetaddr)) + "0x80000002     215   0x20  0xfeec  28"
+                retext = retext + "Router    *" & lnetaddr & Space(22 - Len(lnetaddr) - 1) & lnetaddr & Space(22 - Len(lnetaddr)) + "0x80000002     215   0x20  0xfeec  28" + vbCrLf
             End If
             tmparcount = tmparnum(tcount)
             tcount = tcount + 1
