@@ -499,8 +499,8 @@ Partial Public Class frmswitchsim
         Dim devname1port As String = tmparry1(1)
         Dim devname2 As String = tmparry2(0)
         Dim devname2port As String = tmparry2(1)
-        ' A device with no stp_details_pmt row keeps priority 0, so it wins the comparison.
-        Dim priority1, priority2 As Long
+        ' A device with no stp_details_pmt row counts as the default priority 32768.
+        Dim priority1 As Long = 32768, priority2 As Long = 32768
         Dim devcmd5 As New OleDbCommand("select bridge_priority from stp_details_pmt where dev_name=?", con)
         devcmd5.Parameters.AddWithValue("?", devname1)
         Dim devreader As OleDbDataReader
