@@ -72,10 +72,10 @@ Partial Public Class frmswitchsim
                     cmd = New OleDbCommand("select mac_addr from switch_macaddr where dev_name=?", modswitchsim.con)
                     cmd.Parameters.AddWithValue("?", resname)
                     cmdreader = cmd.ExecuteReader()
-                    ' This branch reads without checking HasRows, so the lowest-priority device
-                    ' must have a row in switch_macaddr or Item(0) throws.
-                    cmdreader.Read()
-                    macaddr = cmdreader.Item(0)
+                    If cmdreader.HasRows Then
+                        cmdreader.Read()
+                        macaddr = cmdreader.Item(0)
+                    End If
                 End If
                 ' Closes whichever reader the tie branch or the single-match branch opened.
                 cmdreader.Close()
@@ -390,9 +390,7 @@ Partial Public Class frmswitchsim
         ' No area number is -1, so the first interface always opens a new area header.
         Dim prevarea As Integer = -1
         Dim cmd = New OleDbCommand("select distinct area_num from area_pmt inner join dev_names on dev_names.dev_num =area_pmt.dev_num where dev_names.dev_name=?", con)
-        ' The device name is matched here with one trailing space appended, while the interface
-        ' query below uses it unchanged.
-        cmd.Parameters.AddWithValue("?", system_device & " ")
+        cmd.Parameters.AddWithValue("?", system_device)
         dtrd = cmd.ExecuteReader()
         Dim m As Integer = 0
         ' arr starts with one slot and grows by one after every read, so it always ends one
@@ -426,7 +424,7 @@ Partial Public Class frmswitchsim
                 "Type      ID                    Adv Rtr               Seq            Age   Opt   Cksum   Len" & vbCrLf &
                 "Router    *" & add & Space(22 - Len(add) - 1) & add & Space(22 - Len(add)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             Else
-                resstr = resstr & "Router    *" & add & Space(22 - Len(add) - 1) & add & Space(22 - Len(add)) & "0x80000002     215   0x20  0xfeec  28"
+                resstr = resstr & "Router    *" & add & Space(22 - Len(add) - 1) & add & Space(22 - Len(add)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             End If
             prevarea = arr(m)
             m = m + 1
