@@ -205,9 +205,9 @@ Partial Module modsim
             temp_var2 = dbreader.Item(1)
             temp_var3 = dbreader.Item(2)
             temp_var4 = dbreader.Item(3)
-            ' Fields are padded to widths 10, 18 and 15; for example, "root" gets 6 spaces. Space
-            ' raises an error on a negative count, so each field must fit its width.
-            ret_str = ret_str & vbCrLf & temp_var1 & Space(10 - Len(temp_var1)) & temp_var3 & Space(18 - Len(temp_var3)) & temp_var2 & Space(15 - Len(temp_var2)) & " -      cli"
+            ' Fields are padded to widths 10, 18 and 15; for example, "root" gets 6 spaces. A
+            ' longer user name or source gets no padding.
+            ret_str = ret_str & vbCrLf & temp_var1 & Space(Math.Max(0, 10 - Len(temp_var1))) & temp_var3 & Space(Math.Max(0, 18 - Len(temp_var3))) & temp_var2 & Space(15 - Len(temp_var2)) & " -      cli"
         End While
         dbreader.Close()
         functoret_system_usersdet = ret_str
