@@ -193,7 +193,7 @@ Partial Public Class frmswitchsim
             logintty = drruserslogininfo(2)
             devnumid = drruserslogininfo(3)
             strus = strus & vbCrLf & _
-           username & Space(10 - Len(username)) & logintty & Space(18 - Len(logintty)) & logintimeinfo & Space(15 - Len(logintimeinfo)) & " -      cli"
+           username & Space(Math.Max(0, 10 - Len(username))) & logintty & Space(Math.Max(0, 18 - Len(logintty))) & logintimeinfo & Space(15 - Len(logintimeinfo)) & " -      cli"
         End While
         drruserslogininfo.Close()
         functoret_system_usersdet = strus
