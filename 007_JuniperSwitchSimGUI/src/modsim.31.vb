@@ -25,6 +25,7 @@ Partial Module modsim
         cmdsql = New OleDbCommand("select interface_details_pmt.interface_name,interface_details_pmt.int_status,interface_details_pmt.interface_ip from interface_details_pmt inner join dev_names on interface_details_pmt.dev_num=dev_names.dev_num where dev_names.dev_name=?", Connection)
         cmdsql.Parameters.AddWithValue("@dev_name", If(system_device, ""))
         rsql = cmdsql.ExecuteReader()
+        Try
         While rsql.Read()
             ''Iterating through the dataset, populating 
             'the variables with values from db
@@ -57,7 +58,9 @@ Partial Module modsim
             End If
         End While
 
-        rsql.Close()
+        Finally
+            rsql.Close()
+        End Try
         ''returning the variable which has the
         'formatted details of the interface to populate the screen
         Return ret1
@@ -129,13 +132,12 @@ Partial Module modsim
         append_add = ""
         append_add1 = ""
         subnet_mask = ""
-        cmdsql = New OleDbCommand("select dev_names.dev_num from dev_names where dev_names.dev_name like ? ", Connection)
+        cmdsql = New OleDbCommand("select dev_names.dev_num from dev_names where dev_names.dev_name = ? ", Connection)
         cmdsql.Parameters.AddWithValue("@dev_name", If(system_device, ""))
         rsql = cmdsql.ExecuteReader()
         rsql.Read()
         ' There is no check on Read, so system_device must match a row in dev_names or this line
-        ' throws. Because LIKE is used, wildcard characters in the name can match other devices,
-        ' and the first match is taken.
+        ' throws. The first match is taken.
         devnum = rsql(0)
         rsql.Close()
         ' devnum is an Integer, so joining it into the SQL text only ever adds digits.
@@ -433,7 +435,7 @@ Partial Module modsim
     Private Sub procto_showversion_brief()
         'Function to return version details of the system
 
-        cmd_status = "System " + system_device + vbCrLf + "model: " & device_cat & vbCrLf & "JUNOS Base OS boot [5.5R2.3]" & vbCrLf & "JUNOS Base OS Software Suite [5.5R2.3]" & vbCrLf & "JUNOS Kernel Software Suite  [5.5R2.3]" & vbCrLf & "JUNOS Packet Forwarding Engine Support [5.5R2.3]" & vbCrLf & "JUNOS Routing Software Suite [5.5R2.3]" & vbCrLf & "JUNOS Online Documentation   [5.5R2.3]JUNOS Crypto Software Suite  [5.5R2.3]"
+        cmd_status = "System " + system_device + vbCrLf + "model: " & device_cat & vbCrLf & "JUNOS Base OS boot [5.5R2.3]" & vbCrLf & "JUNOS Base OS Software Suite [5.5R2.3]" & vbCrLf & "JUNOS Kernel Software Suite  [5.5R2.3]" & vbCrLf & "JUNOS Packet Forwarding Engine Support [5.5R2.3]" & vbCrLf & "JUNOS Routing Software Suite [5.5R2.3]" & vbCrLf & "JUNOS Online Documentation   [5.5R2.3]" & vbCrLf & "JUNOS Crypto Software Suite  [5.5R2.3]"
 
     End Sub
     Private Sub procto_showcli_history()
@@ -465,10 +467,9 @@ Partial Module modsim
         ' Index 0 of cmds_show is never used. Entries start at 1, so cmds_show must have at least
         ' one element past index 0.
         For x = 1 To UBound(cmds_show)
-            ' Begin and End are removed in any letter case and anywhere in the text, including
-            ' inside longer words.
-            cmds_show(x) = Replace(cmds_show(x), "Begin", "", 1, -1, CompareMethod.Text)
-            cmds_show(x) = Replace(cmds_show(x), "End", "", 1, -1, CompareMethod.Text)
+            ' Begin and End are removed in any letter case wherever they stand as whole words.
+            cmds_show(x) = System.Text.RegularExpressions.Regex.Replace(cmds_show(x), "\bBegin\b", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            cmds_show(x) = System.Text.RegularExpressions.Regex.Replace(cmds_show(x), "\bEnd\b", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             cmds_show(x) = Trim(cmds_show(x))
         Next
         ' tempstr always keeps one empty slot at the end. UBound(tempstr) - 1 is the last real
