@@ -167,7 +167,7 @@ Partial Module modsim
                         ' j1 counts blocks entered that are not on the searched path. Nested
                         ' blocks are only compared while j1 is zero, so a same-named block inside
                         ' an unrelated section is not matched.
-                        If InStr(search_string, strBeforeDot) <> 0 And j1 = 0 Then
+                        If InStr(search_string & " ", strBeforeDot & " ") <> 0 And j1 = 0 Then
                             group_name_tmp = strBeforeDot
                             ReDim Preserve cmds_show(UBound(cmds_show) + 1)
                             cmds_show(UBound(cmds_show)) = cfgline
