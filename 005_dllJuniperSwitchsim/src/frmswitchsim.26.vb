@@ -38,9 +38,9 @@ Partial Public Class frmswitchsim
         Dim contin As Boolean = False
         ReDim lscmds_show(0)
         For lM1 = 1 To UBound(cmds_show)
-            ' Every occurrence is removed, in any letter case, not only the leading keyword.
-            cmds_show(lM1) = Replace(cmds_show(lM1), "Begin", "", 1, -1, CompareMethod.Text)
-            cmds_show(lM1) = Replace(cmds_show(lM1), "End", "", 1, -1, CompareMethod.Text)
+            ' Begin and End are removed in any letter case wherever they stand as whole words.
+            cmds_show(lM1) = System.Text.RegularExpressions.Regex.Replace(cmds_show(lM1), "\bBegin\b", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            cmds_show(lM1) = System.Text.RegularExpressions.Regex.Replace(cmds_show(lM1), "\bEnd\b", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             cmds_show(lM1) = Trim(cmds_show(lM1))
         Next
         ' cmds_show needs at least index 1 here. Index 0 is never read by this method.
@@ -206,7 +206,7 @@ Partial Public Class frmswitchsim
                         End If
                         ' A block is entered only when its path occurs in search_string and j is
                         ' 0. j rises on each unmatched Begin and falls on each End.
-                        If InStr(search_string, temp_string_concat) And j = 0 Then
+                        If InStr(search_string & " ", temp_string_concat & " ") And j = 0 Then
                             temp_string3 = temp_string_concat
                             ReDim Preserve cmds_show(UBound(cmds_show) + 1)
                             cmds_show(UBound(cmds_show)) = temp_string
