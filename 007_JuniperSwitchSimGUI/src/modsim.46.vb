@@ -109,7 +109,7 @@ Partial Module modsim
                                 Next
                             End If
                             'this subpart is found so resume writing skip only if subpart is a list and then found additional subparts
-                            If ((InStr(search_string, key_string)) And (level = 0)) Then
+                            If ((InStr(search_string & " ", key_string & " ")) And (level = 0)) Then
                                 ' Matching is only tried at level 0, that is, outside any block
                                 ' whose key was not contained in search_string. InStr tests
                                 ' containment, not a prefix.
@@ -157,7 +157,6 @@ Partial Module modsim
                             End If
 
                         ElseIf InStr(temp, "End") Then
-                            'does not check between 2 similar searchstrings!!!!
                             level = level - 1
                             PrintLine(outfile2, temp)
                         Else
