@@ -292,7 +292,7 @@ Partial Public Class frmswitchsim
                             ' InStr accepts any part of the search string, so parent blocks on the
                             ' path are followed. cont_flag rises on each non-matching Begin and
                             ' falls on every End, and matching only happens while it is zero.
-                            If InStr(search_string, tbanner) <> 0 And cont_flag = 0 Then
+                            If InStr(search_string & " ", tbanner & " ") <> 0 And cont_flag = 0 Then
                                 tbanner_name = tbanner
                                 ' Only a path equal to the whole search string, ignoring case, is
                                 ' replaced. A partial match is written unchanged and the walk goes
