@@ -103,6 +103,11 @@ Public Class DllJuniperSwitchsimTests
             Next
             Run(f, "show spanning-tree interface vlan-id 10")
             Assert.Matches("ge-0/0/0\.0 .+BLK +DIS", Run(f, "show spanning-tree interface vlan-id 20"))
+            TestSupport.Sql("junos_switchsim", "insert into userlogin_info values('CoreSwitch01','10:00:00','10.1.1.2',1)")
+            Assert.Contains("CoreSwitch0110.1.1.2          10:00:00", Run(f, "show system users"))
+            TestSupport.Sql("junos_switchsim", "insert into area_pmt(area_index,area_num,dev_num) values(1,1,1)")
+            TestSupport.Sql("junos_switchsim", "update interface_details_pmt set interface_protocol='o' where interface_name='ge-0/0/0' and dev_num=1")
+            Assert.Contains("OSPF link state database, Area 0.0.0.1", Run(f, "show ospf database"))
         Finally
             CloseConsole(f)
         End Try
@@ -121,6 +126,14 @@ Public Class DllJuniperSwitchsimTests
             Next
             Run(f, "show spanning-tree interface")
             Assert.Equal("ge-0/0/1", TestSupport.Sql("junos_switchsim", "select group_concat(ports) from tempstp where devname='SW4' and rootport"))
+            ' SW3 without a row counts as 32768, so SW2 (4096) holds the designated port of their link.
+            TestSupport.Sql("junos_switchsim", "delete from stp_details_pmt where dev_name='SW3'")
+            Run(f, "show spanning-tree interface")
+            Assert.Equal(1L, TestSupport.Sql("junos_switchsim", "select count(*) from tempstp where devname='SW2' and ports='ge-0/0/1' and desport"))
+            ' The root, SW1, has no MAC row.
+            TestSupport.Sql("junos_switchsim", "delete from switch_macaddr where dev_name='SW1'")
+            Run(f, "show spanning-tree interface")
+            Assert.Equal(2L, TestSupport.Sql("junos_switchsim", "select count(*) from tempstp where devname='SW1' and rootswitch"))
         Finally
             CloseConsole(f)
         End Try

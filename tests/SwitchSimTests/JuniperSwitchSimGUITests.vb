@@ -142,6 +142,13 @@ Public Class JuniperSwitchSimGUITests
         n = term.txtconsole.TextLength
         TypeLine(term.txtconsole, "show spanning-tree interface vlan-id 20")
         Assert.Matches("ge-0/0/0\.0 .+BLK +DIS", term.txtconsole.Text.Substring(n))
+        Scalar("insert into userlogin_info values('CoreSwitch01','10:00:00','10.1.1.1',2)")
+        TypeLine(term.txtconsole, "show system users")
+        Assert.Contains("CoreSwitch0110.1.1.1          10:00:00", term.txtconsole.Text)
+        Scalar("insert into area_pmt(area_index,area_num,dev_num) values(1,1,2)")
+        Scalar("update interface_details_pmt set interface_protocol='o' where interface_name='ge-0/0/0' and dev_num=2")
+        TypeLine(term.txtconsole, "show ospf database")
+        Assert.Contains("OSPF link state database, Area 0.0.0.1", term.txtconsole.Text)
         TypeKeys(term.txtconsole, "show ?")
         Assert.Contains("Possible completions:", term.txtconsole.Text)
         Assert.EndsWith("user@SW2>show ", term.txtconsole.Text)
@@ -212,6 +219,16 @@ Public Class JuniperSwitchSimGUITests
         Dim stpinfo = CType(OpenTask(main, "STP Information"), frmstpinformation)
         Assert.NotEqual("", stpinfo.txtstpinfo.Text)
         CloseWindow(stpinfo)
+        ' SW1 (0) is root; SW3 without a row counts as 32768, so SW2 (4096) holds the designated
+        ' port of their link.
+        Scalar("delete from stp_details_temp")
+        Scalar("insert into stp_details_temp(dev_num,dev_name,bridge_priority) values(1,'SW1',0),(2,'SW2',4096)")
+        CloseWindow(OpenTask(main, "STP Information"))
+        Assert.Equal(1L, Scalar("select count(*) from tempstp where devname='SW2' and ports='ge-0/0/1' and desport"))
+        ' The root, SW1, has no MAC row.
+        Scalar("delete from switch_macaddr where dev_name='SW1'")
+        CloseWindow(OpenTask(main, "STP Information"))
+        Assert.Equal(2L, Scalar("select count(*) from tempstp where devname='SW1' and rootswitch"))
         Assert.Equal(">", prompt)
         Dim vlan = CType(OpenTask(main, "VLAN Configuration"), frmvlanconfiguration)
         Assert.Contains("You must have full version to run this feature", Click(vlan.butok))
