@@ -116,7 +116,7 @@ Partial Module modsim
                 record = command.ExecuteReader
                 record.Read()
                 commands(9) = record("command")
-                cmdindex(9) = record("cmd_index")
+                cmdindex(10) = record("cmd_index")
                 ' UBound above 10 means another word follows, so the search descends to the
                 ' eleventh level.
                 If (record("nextlevel") = True And UBound(cmd_typed_split) > 10) Then
@@ -183,7 +183,7 @@ Partial Module modsim
         End If
 
         Do While record.Read
-            If (record("ref") = cmdindex(9) And (record("leaf_stmt") = False Or (cmd_typed_split(0) <> "edit"))) Then
+            If (record("ref") = cmdindex(10) And (record("leaf_stmt") = False Or (cmd_typed_split(0) <> "edit"))) Then
                 If (record("command") = "end_cmd") Then
                     cmd_help = cmd_help & vbCrLf & "carriage return"
                 Else
@@ -210,8 +210,8 @@ Partial Module modsim
             cmd_db = record("command")
             cmd_typed1 = cmd_typed_split(11)
             If (identfier_syntax_validate(cmd_db, cmd_typed1)) Then
-                commands(10) = cmd_typed_split(10)
-                If (record("nextlevel") = False And UBound(cmd_typed_split) >= 11) Then
+                commands(10) = cmd_typed_split(11)
+                If (record("nextlevel") = False And UBound(cmd_typed_split) >= 12) Then
                     Exit Do
                 ElseIf (record("nextlevel") = True And UBound(cmd_typed_split) = 11) Then
                     Exit Do
@@ -243,6 +243,10 @@ Partial Module modsim
                 If (record("nextlevel") = False And UBound(cmd_typed_split) >= 11) Then
                     Exit Do
                 ElseIf (record("nextlevel") = True And UBound(cmd_typed_split) = 10) Then
+                    cmdindex(10) = record("cmd_index")
+                    Dim leaf_stmt As Boolean = record("leaf_stmt")
+                    Dim nextcmd_same_hierarchy As Boolean = record("nextcmd_same_hierarchy")
+                    cmd_help = check_nextlevelhelpcommand_fortenthlevel(cmd_typed, leaf_stmt, nextcmd_same_hierarchy)
                     Exit Do
                 ElseIf (record("nextlevel") = False And UBound(cmd_typed_split) = 10) Then
                     cmd_help = cmd_help & vbCrLf & "carriage return"
