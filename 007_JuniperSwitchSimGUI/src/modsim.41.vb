@@ -338,9 +338,9 @@ Partial Module modsim
                 Do While Not EOF(jconfig_tmp)
                     cfg_lne = LineInput(jconfig_tmp)
                     Line = Trim(cfg_lne)
-                    ' booking_banner is always empty here, so a blank or whitespace-only line also
-                    ' counts as a match.
-                    If Line = "Begin " & search_string Or Line = booking_banner Then
+                    ' booking_banner is always empty here and is compared only when set, so a
+                    ' blank or whitespace-only line does not count as a match.
+                    If Line = "Begin " & search_string Or (booking_banner <> "" And Line = booking_banner) Then
                         cmd_status = ""
                         ' InStr is 1-based, so booking_ln - 1 is the indent: "    Begin x" gives
                         ' 5, which means 4 spaces. The comment is written at that indent directly
@@ -475,6 +475,7 @@ Partial Module modsim
                                         booking_ln = InStr(cfg_lne, Line)
                                         hier_spc = Space(booking_ln - 1)
                                         prnt_line = Space(booking_ln - 1) + comment + vbCrLf + Space(booking_ln - 1) + Line
+                                        config_modified = True
                                         PrintLine(jconfig_tmp1, prnt_line)
 
 
