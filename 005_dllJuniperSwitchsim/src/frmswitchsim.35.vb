@@ -308,7 +308,7 @@ skip_read:
                 Do While Not EOF(FileIn)
                     Line = LineInput(FileIn)
                     trim_line = Trim(Line)
-                    If trim_line = "Begin" + " " + search_string Or trim_line = banner_search Then
+                    If trim_line = "Begin" + " " + search_string Or (banner_search <> "" And trim_line = banner_search) Then
                         cmd_status = ""
                         ' pos - 1 is the line's indentation. For "    Begin vlans", pos is 5, so
                         ' the comment gets 4 spaces and lines up with the statement.
