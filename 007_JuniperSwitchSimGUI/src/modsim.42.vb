@@ -431,8 +431,17 @@ Partial Module modsim
                     End If
                 Next
 
+                ip_next = ""
+                strDestIFaceName = ""
+                src_interface_name = ""
+                strDestIFaceAddrFamW = ""
+
                 'fetch the next device's interface ip of the source device from interface_ip database
                 If used_ip_flag = False Then
+                    If used_ip(count_2) <> "" Then
+                        count_2 = count_2 + 1
+                        ReDim Preserve used_ip(count_2)
+                    End If
                     used_ip(count_2) = src_ip
                     path(countrow_temp) = src_ip
                     cmd = New OleDbCommand("SELECT dev_names.dev_name,interface_details_pmt.interface_ip,interface_details_pmt.next_interface_ip,interface_details_pmt.next_dev,interface_details_pmt.interface_name,interface_details_pmt.int_status,interface_details_pmt.interface_group,interface_details_pmt.next_interface_name FROM dev_names INNER JOIN interface_details_pmt ON dev_names.dev_num = interface_details_pmt.dev_num where interface_details_pmt.interface_ip = ? and interface_details_pmt.int_status = true", Connection)
