@@ -266,6 +266,10 @@ Partial Public Class frmswitchsim
                 Next
                 next_ip = ""
                 If Not sucess_flag Then
+                    If used_ip(counter) <> "" Then
+                        counter = counter + 1
+                        ReDim Preserve used_ip(counter)
+                    End If
                     used_ip(counter) = src_ip
                     path(z) = src_ip
                     ' Only rows with int_status true are returned, so a down source interface
