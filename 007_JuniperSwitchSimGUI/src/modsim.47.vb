@@ -367,6 +367,7 @@ Partial Module modsim
                     If rdr_testsub.HasRows = False Then
                         export_check = False
                         rdr_testsub.Close()
+                        rdr_test.Close()
                         Exit Function
                     Else
                         While rdr_testsub.Read()
