@@ -354,6 +354,7 @@ start:
             If Not objReader1.HasRows Then
                 export_check = False
                 objReader1.Close()
+                objReader.Close()
                 Exit Function
             End If
             Do While objReader1.Read
