@@ -277,6 +277,8 @@ Partial Module modsim
             myreader.Close()
             ' strjfilepath is cleared only after the rows have been written.
             strjfilepath = ""
+        Else
+            myreader.Close()
         End If
     End Sub
     ''' <summary>
