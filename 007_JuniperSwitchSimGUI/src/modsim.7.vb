@@ -73,6 +73,7 @@ Partial Module modsim
                 End If
             Loop
         End If
+        dr.Close()
         check_poolnameexists = ret_status
     End Function
     ''' <summary>
@@ -106,6 +107,7 @@ Partial Module modsim
             ' holds.
             cmd_status = cmd_status + " or neighbor ip address is not configured"
         End If
+        dr.Close()
         condfor_bgpipaddressexists = ret_status
     End Function
     Private Function validate_ipv6_destinationprefix(ByVal strv As String) As Boolean
