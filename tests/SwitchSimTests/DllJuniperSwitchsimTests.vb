@@ -187,6 +187,13 @@ Public Class DllJuniperSwitchsimTests
         Dim f = OpenConsole()
         Try
             Assert.Contains("[edit]", Run(f, "configure"))
+            ' A blank line above the statement: the comment goes right above the statement.
+            Dim cfg = Path.Combine(TestSupport.AppDir, "jconfig_tmp.jcf")
+            Dim lines = File.ReadAllLines(cfg).ToList()
+            lines.Insert(lines.IndexOf("     Begin system"), "")
+            File.WriteAllLines(cfg, lines)
+            Run(f, "annotate system ""core""")
+            Assert.Equal({"Begin SW1", "", "     ""core""", "     Begin system"}, File.ReadAllLines(cfg).Take(4).ToArray())
             Assert.Contains("[edit vlans]", Run(f, "edit vlans"))
             ' config_stmt.txt as a vlans set without a value line leaves it: it ends at the banner.
             File.WriteAllText(Path.Combine(TestSupport.AppDir, "config_stmt.txt"), "     vlans {" & vbCrLf)

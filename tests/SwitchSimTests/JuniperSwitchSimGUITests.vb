@@ -161,6 +161,19 @@ Public Class JuniperSwitchSimGUITests
         Assert.EndsWith("user@SW2>configure", term.txtconsole.Text)
         TypeLine(term.txtconsole, "")
         Assert.Equal("#", prompt)
+        ' A blank line above the statement: the comment goes right above the statement. The
+        ' quote is raised as the key it is; TypeKeys would send its code as Page Down.
+        Dim cfg = Path.Combine(TestSupport.AppDir, "jconfig_tmp.jcf")
+        lines = File.ReadAllLines(cfg).ToList()
+        lines.Insert(lines.IndexOf("     Begin system", lines.IndexOf("Begin " & system_device)), "")
+        File.WriteAllLines(cfg, lines)
+        TypeKeys(term.txtconsole, "annotate system ")
+        Key(term.txtconsole, &HDE, 34)
+        TypeKeys(term.txtconsole, "core")
+        Key(term.txtconsole, &HDE, 34)
+        TypeLine(term.txtconsole, "")
+        lines = File.ReadAllLines(cfg).ToList()
+        Assert.Equal({"", "     ""core""", "     Begin system"}, lines.Skip(lines.IndexOf("Begin " & system_device) + 1).Take(3).ToArray())
         TypeLine(term.txtconsole, "edit vlans")
         ' config_stmt.txt as a vlans set without a value line leaves it: it ends at the banner.
         File.WriteAllText(Path.Combine(TestSupport.AppDir, "config_stmt.txt"), "     vlans {" & vbCrLf)
