@@ -94,6 +94,10 @@ Partial Public Class frmswitchsim
                 Next
 
                 If z = False Then
+                    If used_ip(value) <> "" Then
+                        value = value + 1
+                        ReDim Preserve used_ip(0 To value)
+                    End If
                     used_ip(value) = src_ip
                     path(i) = src_ip
                     sel_commd3 = New OleDbCommand("SELECT dev_names.dev_name,interface_details_pmt.interface_ip,interface_details_pmt.next_interface_ip,interface_details_pmt.next_dev,interface_details_pmt.next_interface_name,interface_details_pmt.int_status FROM dev_names INNER JOIN interface_details_pmt ON dev_names.dev_num = interface_details_pmt.dev_num where interface_details_pmt.interface_ip = ?", con)
