@@ -24,13 +24,14 @@ Partial Module modsim
             config_cmd = New OleDbCommand("select * from then_actions_temp where dev_num=" & device_num & " and policy_name=?", Connection)
             config_cmd.Parameters.AddWithValue("@policy_name", config_rs2.Item(1))
             config_rs3 = config_cmd.ExecuteReader
+            tempstr = ""
 
             If config_rs3.HasRows = True Then
                 ' Only the first then_actions_temp row for a policy is used, and only its fourth
                 ' column.
                 config_rs3.Read()
-                ' tempstr is not cleared inside the loop, so it keeps its last value until another
-                ' policy with a then-action overwrites it.
+                ' tempstr is cleared for each policy, so a policy without a then-action gets no
+                ' then block.
                 tempstr = Space(20) & "then{" & Chr(13) & Chr(10) & Space(25) & config_rs3.Item(3) & Chr(13) & Chr(10) & Space(20) & "}"
 
             End If
@@ -80,16 +81,17 @@ Partial Module modsim
             routerid = config_rs4.Item(1)
 
         End If
+        config_rs4.Close()
 
         ' With no BGP_details_temp row, asnum stays 0 and routerid stays empty. If asnum is 0 and
         ' routerid is "UA", no branch runs and only an empty line is written.
         If asnum <> 0 And routerid = "UA" Then
             config_str = Space(5) & "routing-options{" & Chr(13) & Chr(10) & Space(10) & "autonomous-system " & asnum & Chr(13) & Chr(10) & Space(5) & "}"
         ElseIf asnum <> 0 And routerid <> "UA" Then
-            config_str = Space(5) & "routing-options{" & Chr(13) & Chr(10) & Space(10) & "autonomous-system " & asnum & Chr(13) & Chr(10) & Space(10) & "router-id" & routerid _
+            config_str = Space(5) & "routing-options{" & Chr(13) & Chr(10) & Space(10) & "autonomous-system " & asnum & Chr(13) & Chr(10) & Space(10) & "router-id " & routerid _
                 & Chr(13) & Chr(10) & Space(5) & "}"
         ElseIf asnum = 0 And routerid <> "UA" Then
-            config_str = Space(5) & "routing-options{" & Chr(13) & Chr(10) & Space(10) & "router-id" & routerid & Chr(13) & Chr(10) & Space(5) & "}"
+            config_str = Space(5) & "routing-options{" & Chr(13) & Chr(10) & Space(10) & "router-id " & routerid & Chr(13) & Chr(10) & Space(5) & "}"
 
         End If
 
