@@ -172,12 +172,12 @@ Partial Module modsim
     Private Function check_rulesetexists(tblname As String, intdevnum As Integer) As Boolean
         Dim cmd As OleDbCommand
         Dim blnrulesetfound As Boolean = False
-        cmd = New OleDbCommand("select ruleset_name from " & tblname & " where ref=" & intdevnum, Connection)
+        cmd = create_natcommand("select ruleset_name from " & tblname & " where ref=" & intdevnum & " and ruleset_name=?", commands(4))
         Dim rdr As OleDbDataReader = cmd.ExecuteReader()
         If rdr.HasRows = True Then
             rdr.Read()
-            ' Only the first row returned for the device is compared, so this is True only when
-            ' that row's rule set is the one named in commands(4).
+            ' Only rows of the rule set named in commands(4) are returned, so this is True when
+            ' that rule set exists for the device.
             If commands(4) = rdr(0) Then
                 blnrulesetfound = True
             End If
@@ -334,7 +334,7 @@ Partial Module modsim
             End If
         Loop
         rdr.Close()
-        strsourcetext = Space(5) & "source {" & vbCrLf & strpoolright & vbCrLf & Space(5) & "}"
+        strsourcetext = Space(5) & "destination {" & vbCrLf & strpoolright & vbCrLf & Space(5) & "}"
         ' OpenMode.Output replaces the file, so each save rewrites it from every pool row with
         ' this device's ref.
         FileOpen(intfilenumber, App_path() & "\config_stmt.txt", OpenMode.Output)
