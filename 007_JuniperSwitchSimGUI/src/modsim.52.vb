@@ -367,6 +367,7 @@ Partial Module modsim
         Else
             strfinal = ""
         End If
+        red3.Close()
 
         Dim strdataforstaticroute As String = "     routing-options{" & vbCrLf & Space(10) & strfinal & vbCrLf & Space(5) & "}"
 
@@ -402,6 +403,7 @@ Partial Module modsim
         Else
             strfinal = ""
         End If
+        red3.Close()
 
         Dim strdataforstaticroute As String = "     routing-options{" & vbCrLf & Space(10) & strfinal & vbCrLf & Space(5) & "}"
 
