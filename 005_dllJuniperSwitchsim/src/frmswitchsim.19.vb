@@ -300,9 +300,8 @@ Partial Public Class frmswitchsim
 
             retnegstr = retnegstr & vbCrLf & Space(15) & "group " & inrec_findbgpgro.Item(0) & "{" & vbCrLf & Space(20) & "type " & inrec_findbgpgro.Item(1)
             dbpeeras = 0
-            Dim cmd_findbgppraddre As New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdevnum & " and group_name=? and type_name=?", con)
+            Dim cmd_findbgppraddre As New OleDbCommand("select peer_address,peer_as from BGP_negdetails_pmt where dev_num=" & intdevnum & " and group_name=?", con)
             cmd_findbgppraddre.Parameters.AddWithValue("@group_name", inrec_findbgpgro.Item(0).ToString())
-            cmd_findbgppraddre.Parameters.AddWithValue("@type_name", inrec_findbgpgro.Item(1).ToString())
             Dim inrec_findbgppraddre As OleDbDataReader
             inrec_findbgppraddre = cmd_findbgppraddre.ExecuteReader()
             While inrec_findbgppraddre.Read()
