@@ -134,11 +134,10 @@ Partial Module modsim
 
             config_str = config_str & Chr(13) & Chr(10) & Space(15) & "group " & config_rs5.Item(0) & "{" & Chr(13) & Chr(10) & Space(20) & "type " & config_rs5.Item(1)
 
-            ' Only the peers of this group and type are listed.
+            ' Only the peers of this group are listed.
             asnum = 0
-            config_cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_temp where dev_num=" & device_num & " and group_name=? and type_name=?", Connection)
+            config_cmd = New OleDbCommand("select peer_address,peer_as from BGP_negdetails_temp where dev_num=" & device_num & " and group_name=?", Connection)
             config_cmd.Parameters.AddWithValue("@group_name", config_rs5.Item(0).ToString())
-            config_cmd.Parameters.AddWithValue("@type_name", config_rs5.Item(1).ToString())
             config_rs6 = config_cmd.ExecuteReader
 
             Do While config_rs6.Read
