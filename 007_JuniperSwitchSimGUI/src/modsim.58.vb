@@ -81,6 +81,8 @@ Partial Module modsim
                         Else
                             tarr(1) = Trim(tarr(1)) & ":" & Trim(tarr(2)) & ":" & Trim(tarr(3)) & ":" & Trim(tarr(4))
                         End If
+                    Else
+                        tarr(1) = Trim(Mid(strnew, InStr(strnew, ":") + 1))
                     End If
                     svalues.Add(configvalue(tarr(1), xtarr(temp_field)))
                     sval = sval & "?,"
