@@ -80,6 +80,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
             While mytext.Peek <> -1
                 card = mytext.ReadLine
                 card = Trim(card)
@@ -103,7 +104,9 @@ Partial Public Class CiscoSwitchSimForm
             End While
 
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -122,6 +125,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
             While mytext.Peek <> -1
 
                 card = mytext.ReadLine
@@ -191,7 +195,9 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             End While
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -211,6 +217,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
             While mytext.Peek <> -1
 
                 card = mytext.ReadLine
@@ -275,7 +282,9 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             End While
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     Private Sub port_security_fromfile(ByVal fname As String)
@@ -293,6 +302,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -367,7 +377,9 @@ Partial Public Class CiscoSwitchSimForm
 
             dr.Close()
 
+            Finally
             mytext.Close()
+            End Try
         ' The row opened after the last EOR receives no fields, so it is deleted by its index
         ' before the key column is dropped.
         cmd1 = New OleDbCommand("DELETE * from port_security where rec_index = " & rec_index, con)
@@ -397,6 +409,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -463,7 +476,9 @@ Partial Public Class CiscoSwitchSimForm
                 End If
             End While
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     Private Sub intdev_fromfile(ByVal fname As String)
@@ -487,6 +502,7 @@ Partial Public Class CiscoSwitchSimForm
         If System.IO.File.Exists(fname) Then
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -556,7 +572,9 @@ Partial Public Class CiscoSwitchSimForm
             End While
 
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     Private Sub intdet_fromfile(ByVal fname As String)
@@ -672,6 +690,7 @@ Partial Public Class CiscoSwitchSimForm
             Dim gitem As String = ""
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -764,7 +783,9 @@ Partial Public Class CiscoSwitchSimForm
 
             dr.Close()
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -784,6 +805,7 @@ Partial Public Class CiscoSwitchSimForm
 
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -870,7 +892,9 @@ Partial Public Class CiscoSwitchSimForm
 
             dr.Close()
 
+            Finally
             mytext.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -890,6 +914,7 @@ Partial Public Class CiscoSwitchSimForm
 
             fs = New FileStream(fname, FileMode.Open, FileAccess.Read)
             mytext = New StreamReader(fs)
+            Try
 
             While mytext.Peek <> -1
 
@@ -954,13 +979,15 @@ Partial Public Class CiscoSwitchSimForm
 
             dr.Close()
 
-            mytext.Close()
             ' Removes the empty row opened after the last EOR, then drops the temporary key
             ' column.
             cmd1 = New OleDbCommand("DELETE * from " & tbl_nat_inout & " where rec_index = " & rec_index, con)
             cmd1.ExecuteNonQuery()
             cmd1 = New OleDbCommand("ALTER TABLE " & tbl_nat_inout & " DROP COLUMN rec_index ", con)
             cmd1.ExecuteNonQuery()
+            Finally
+            mytext.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
