@@ -658,6 +658,7 @@ Partial Module modswitchsim
         If IO.File.Exists(fname) = True Then
             Dim f As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim strm As New StreamReader(f)
+            Try
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
                 strbuf = Trim(strbuf)
@@ -705,7 +706,9 @@ Partial Module modswitchsim
                     fieldnum = fieldnum + 1
                 End If
             End While
+            Finally
             strm.Close()
+            End Try
         End If
     End Sub
     Private Sub port_security_fromfile(ByVal fname As String)
@@ -719,6 +722,7 @@ Partial Module modswitchsim
         If IO.File.Exists(fname) = True Then
             Dim f As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim strm As New StreamReader(f)
+            Try
             Dim dataend As Integer
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
@@ -784,7 +788,9 @@ Partial Module modswitchsim
             End If
             End While
             rd.Close()
+            Finally
             strm.Close()
+            End Try
 
         ' Removes the working row and the temporary column, so port_security keeps its schema
         ' across loads.
@@ -816,6 +822,7 @@ Partial Module modswitchsim
         If IO.File.Exists(fname) = True Then
             Dim f As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim strm As New StreamReader(f)
+            Try
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
                 strbuf = Trim(strbuf)
@@ -861,7 +868,9 @@ Partial Module modswitchsim
                     fieldnum = fieldnum + 1
                 End If
             End While
+            Finally
             strm.Close()
+            End Try
         End If
     End Sub
     Private Sub net_des_fromfile(ByVal fname As String)
@@ -873,6 +882,7 @@ Partial Module modswitchsim
         If IO.File.Exists(fname) = True Then
             Dim f As New FileStream(fname, FileMode.Open, FileAccess.Read)
             Dim strm As New StreamReader(f)
+            Try
             While (strm.Peek <> -1)
                 strbuf = strm.ReadLine()
                 strbuf = Trim(strbuf)
@@ -894,7 +904,9 @@ Partial Module modswitchsim
                 End If
                 net_des = net_des & vbCrLf & strbuf1
             End While
+            Finally
             strm.Close()
+            End Try
         End If
     End Sub
 
