@@ -193,7 +193,7 @@ Partial Module modswitchsim
                     cmd.Parameters.AddWithValue("@Device_Name", value)
                     cmd.ExecuteNonQuery()
                     Call addingcolumnto_routervariables_table(value)
-                Else
+                ElseIf InStr(tmpstring, ":") > 0 Then
                     Dim separatorindex As Integer = InStr(tmpstring, ":")
                     Dim cmdstring As String = Right(tmpstring, Len(tmpstring) - separatorindex)
                     Dim Config_Variable As String = Left(tmpstring, Len(tmpstring) - (Len(tmpstring) - (separatorindex - 1)))

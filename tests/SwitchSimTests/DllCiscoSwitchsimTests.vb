@@ -157,6 +157,24 @@ Public Class DllCiscoSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub ALabWithABlankLineAmongTheDeviceSettingsLoads()
+        Dim lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, "labs", "ios_hostname.exp")).ToList()
+        lines.Insert(lines.IndexOf("vtp_mode:server"), "")
+        Dim labfile As String = Path.Combine(TestSupport.AppDir, "labs", "blank_line.exp")
+        File.WriteAllLines(labfile, lines)
+        Try
+            Dim swsim As New dllCiscoSwitchsim.clsciscoswitchsim
+            swsim.getdatabase_path = TestSupport.AppDir
+            swsim.loadthelab("\labs\blank_line.exp", "Setting Host Name")
+        Finally
+            File.Delete(labfile)
+        End Try
+        Key(Keys.Enter)
+        Assert.Equal("Switch>", LastLine())
+        Assert.Equal("server", Sql("select SW1 from switchvariables where Config_Variable='vtp_mode'"))
+    End Sub
+
+    <Fact>
     Public Sub LeavingAResetLabClearsOnlyItsOwnResetFlag()
         Sql("insert into Lab_DemoExercises (labind, labname, labfile, labdesc, lab_reset) values (2, 'Other', '\labs\other.exp', 'Other', 1)")
         Sql("update Lab_DemoExercises set lab_reset=1")
