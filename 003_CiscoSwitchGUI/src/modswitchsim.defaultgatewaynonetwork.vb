@@ -10,12 +10,12 @@ Partial Module modswitchsim
     '################################# Function defined for Default Gateway #################################################
 
     'This function is to be used only when there is no network defined in a switch
-    Private Function default_gateway1(ByVal ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal used_ip() As String, ByVal path() As String, ByVal def_dev1 As String, ByVal current_dev1 As String, ByVal k As Integer)
+    Private Function default_gateway1(ByRef ipaddress1() As String, ByVal current_dev_int1() As String, ByVal ip_add1 As String, ByVal uip_index As Integer, ByVal used_ip() As String, ByRef path() As String, ByVal def_dev1 As String, ByVal current_dev1 As String, ByRef k As Integer)
 
         ' Walks from the default-gateway device def_dev1 toward DestinationIp. It records the path
         ' when the destination is reached, appends usable next hops to ipaddress1, or stops when
         ' there are none and the gateway is refused. Results leave through ping_success,
-        ' calculatepath and module fields.
+        ' calculatepath, module fields and the caller's ipaddress1, k and path.
         Dim a As String
         Dim nexthop_ip As String
         Dim interface_up_exists, loopcheck, condition_satisfied As Boolean
@@ -248,8 +248,7 @@ Partial Module modswitchsim
                         ' This applies only for the "all_int_down" caller. The last collected
                         ' address is dropped, and path is cut just before its first occurrence. A
                         ' match at index 0 leaves path empty, since it is redimensioned to -1.
-                        ' Here path is the parameter, which hides the module field of the same
-                        ' name.
+                        ' The cut and the lowered k reach the caller.
                         If def_called_from = "all_int_down" Then
                             a = ipaddress1(k)
                             k = k - 1
