@@ -243,7 +243,8 @@ Partial Module modswitchsim
                 Else
                     If (condition_satisfied = True) Then
                         current_dev1 = current_dev
-                        ip_add1 = current_dev2
+                        ip_add1 = defgateip_add
+                        def_dev1 = def_dev
                     Else
                         ' This applies only for the "all_int_down" caller. The last collected
                         ' address is dropped, and path is cut just before its first occurrence. A
@@ -370,6 +371,8 @@ point_1:
                     ' equals ip_current or ip_prev.
                     If (StrComp(b, "Unassigned", vbTextCompare) <> 0 And b <> "<>" And ipused_exists = False And def_dev1 <> def_dev_prev And current_dev_intexists = False And sourcedev_int_exists = False And interface_up_exists = True And b <> ip_current And b <> ip_prev And subnet_route_exists = True) Then
                         condfor_defgatewayaddress1 = True
+                        defgateip_add = b
+                        def_dev = def_dev1
                     End If
 
                     Exit For
@@ -382,7 +385,8 @@ point_1:
 
     ''' <summary>
     ''' This works like condfor_defgatewayaddress1, with three differences. It leaves the gateway
-    ''' address in defgateip_add and its owning device in def_dev for the caller. It checks against
+    ''' address in defgateip_add and its owning device in def_dev even when it refuses the gateway,
+    ''' where condfor_defgatewayaddress1 leaves them only for a gateway it accepts. It checks against
     ''' the module array current_dev_int. It searches the routing table of nexthop_dev.
     ''' </summary>
     Private Function condtocheck_defaultgateway1(ByVal used_ip() As String, ByVal present_dev As String, ByVal previous_dev As String, ByVal next_dev As String, ByVal nexthop_dev As String) As Boolean
