@@ -79,8 +79,8 @@ Partial Module modswitchsim
                             ip_mast = mast_lookup(add)
                             If UBound(ip_mast) > 0 Then
                                 For k = 1 To UBound(ip_mast)
-                                    add = ip_mast(k)
-                                    ping_success = route_trace(add, temp_add)
+                                    ip_add = ip_mast(k)
+                                    ping_success = route_trace(ip_add, temp_add)
                                     If ping_success = True Then
                                         Exit For
                                     End If
@@ -97,11 +97,11 @@ Partial Module modswitchsim
                                     rd1 = cmd.ExecuteReader()
                                     If rd1.HasRows Then
                                         rd1.Read()
-                                        ip_mast = rd1(0)
+                                        temp_add1 = rd1(0)
                                     End If
                                     rd1.Close()
                                     response = vbCrLf + "Type escape sequence to abort." + vbCrLf + _
-                                                                      "Sending 5,100-byte ICMP Echos to  " & UBound(ip_mast) & " ," + vbCrLf + _
+                                                                      "Sending 5,100-byte ICMP Echos to  " & temp_add1 & " ," + vbCrLf + _
                                                                       "Timeout is 2 seconds:" + vbCrLf + _
                                                                       " !!!!! " + vbCrLf + _
                                                                       "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" + vbCrLf + vbCrLf + response + vbCrLf
@@ -168,6 +168,7 @@ Partial Module modswitchsim
         If add <> "" And add <> "UA" And StrComp(add, "Unassigned", CompareMethod.Text) <> 0 Then
             passed = True
             If dev_used_ind <> 1 Then
+                ping_same = False
                 src_dev_mast = mast_rout_lookup()
                 If UBound(src_dev_mast) > 0 Then
                     For j = 1 To UBound(src_dev_mast)
@@ -178,8 +179,8 @@ Partial Module modswitchsim
                         ip_mast = mast_lookup(add)
                         If UBound(ip_mast) > 0 Then
                             For k = 1 To UBound(ip_mast)
-                                add = ip_mast(k)
-                                ping_success = route_trace(add, temp_add)
+                                ip_add = ip_mast(k)
+                                ping_success = route_trace(ip_add, temp_add)
                                 If ping_success = True Then
                                     Exit For
                                 End If
@@ -194,11 +195,11 @@ Partial Module modswitchsim
                                 rd1 = cmd.ExecuteReader()
                                 If rd1.HasRows Then
                                     rd1.Read()
-                                    ip_mast = rd1(0)
+                                    temp_add1 = rd1(0)
                                 End If
                                 rd1.Close()
                                 response = vbCrLf + "Type escape sequence to abort." + vbCrLf + _
-                                                                  "Sending 5,100-byte ICMP Echos to  " & UBound(ip_mast) & " ," + vbCrLf + _
+                                                                  "Sending 5,100-byte ICMP Echos to  " & temp_add1 & " ," + vbCrLf + _
                                                                   "Timeout is 2 seconds:" + vbCrLf + _
                                                                   " !!!!! " + vbCrLf + _
                                                                   "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" + vbCrLf + vbCrLf + response + vbCrLf

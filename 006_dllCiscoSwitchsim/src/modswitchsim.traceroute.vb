@@ -67,8 +67,7 @@ Partial Module modswitchsim
                             int_ips = mast_lookup(address_from_table)
                             If UBound(int_ips) > 0 Then
                                 For j As Integer = 1 To UBound(int_ips)
-                                    address_from_table = int_ips(j)
-                                    ping_success = route_trace(address_from_table, ip_add_actual)
+                                    ping_success = route_trace(int_ips(j), ip_add_actual)
                                     If ping_success = True Then
                                         Exit For
                                     End If
@@ -79,15 +78,16 @@ Partial Module modswitchsim
                             If ping_success = True Then
 
                                 If src_dev <> deviceused And ping_same = False Then
+                                    Dim rip_mast_ip As String = ""
                                     Dim com_int_dev_names As New OleDbCommand("select mast_ip from sw_riplist where mast_dev = ?", Connection)
                                     com_int_dev_names.Parameters.AddWithValue("?", If(src_dev, ""))
                                     rip_dev_names = com_int_dev_names.ExecuteReader()
                                     If rip_dev_names.HasRows Then
                                         rip_dev_names.Read()
-                                        int_ips = rip_dev_names.Item(0)
+                                        rip_mast_ip = rip_dev_names.Item(0)
                                     End If
                                     rip_dev_names.Close()
-                                    response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & UBound(int_ips) & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
+                                    response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & rip_mast_ip & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
 
                                 End If
                                 ' Stops at the first source device that reaches the address.
@@ -137,6 +137,7 @@ Partial Module modswitchsim
         If address_from_table <> "" And address_from_table <> "UA" And StrComp(address_from_table, "Unassigned", CompareMethod.Text) <> 0 Then
             avd_task_completed = True
             If dev_used_ind <> 1 Then
+                ping_same = False
                 rip_mast = mast_rout_lookup()
                 If UBound(rip_mast) > 0 Then
                     For i As Integer = 1 To UBound(rip_mast)
@@ -146,8 +147,7 @@ Partial Module modswitchsim
                         int_ips = mast_lookup(address_from_table)
                         If UBound(int_ips) > 0 Then
                             For j As Integer = 1 To UBound(int_ips)
-                                address_from_table = int_ips(j)
-                                ping_success = route_trace(address_from_table, ip_add_actual)
+                                ping_success = route_trace(int_ips(j), ip_add_actual)
                                 If ping_success = True Then
                                     Exit For
                                 End If
@@ -158,15 +158,16 @@ Partial Module modswitchsim
                         If ping_success = True Then
                             If src_dev <> deviceused And ping_same = False Then
                                 Dim int_dev_names As OleDbDataReader
+                                Dim rip_mast_ip As String = ""
                                 Dim com_int_dev_names As New OleDbCommand("select mast_ip from sw_riplist where mast_dev = ?", Connection)
                                 com_int_dev_names.Parameters.AddWithValue("?", If(src_dev, ""))
                                 int_dev_names = com_int_dev_names.ExecuteReader()
                                 If int_dev_names.HasRows Then
                                     int_dev_names.Read()
-                                    int_ips = int_dev_names.Item(0)
+                                    rip_mast_ip = int_dev_names.Item(0)
                                 End If
                                 int_dev_names.Close()
-                                response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & UBound(int_ips) & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
+                                response = vbCrLf & "Type escape sequence to abort." & vbCrLf & "Sending 5,100-byte ICMP Echos to  " & rip_mast_ip & " ," & vbCrLf & "Timeout is 2 seconds:" & vbCrLf & " !!!!! " & vbCrLf & "Success rate is 100 percent (5/5), round-trip min/avg/max = 6/6/6 ms" & vbCrLf & vbCrLf & response & vbCrLf
                             End If
                             Exit For
                         End If
@@ -427,8 +428,8 @@ Partial Module modswitchsim
         dt = cmddt3.ExecuteReader()
         While dt.Read
             ' Matches only when the destination is an interface of start_dev itself with
-            ' int_status true. ping_same stays True afterwards, and only
-            ' condfor_tracerout_when_devind_isnot_two resets it.
+            ' int_status true. ping_same stays True afterwards, until one of the two
+            ' condfor_tracerout_when_devind_ routines resets it.
             If dt(1) = DestinationIp And dt(0) = start_dev And dt(1) <> "UA" And dt(2) = True Then
                 ping_same = True
                 task_completed = True

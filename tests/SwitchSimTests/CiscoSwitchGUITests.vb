@@ -201,6 +201,63 @@ Public Class CiscoSwitchGUITests
         CloseAll()
     End Sub
 
+    ''' <summary>Clicks Traceroute for dest in the open Ping and Traceroute window and returns its answer.</summary>
+    Private Shared Function Traced(p As frmtestconnectivity, dest As String) As String
+        p.txtdestination.Text = dest
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() p.buttraceroute.PerformClick())
+        Return p.txtpingresponse.Text
+    End Function
+
+    <Fact>
+    Public Sub ATraceByNameThroughAnotherRouterOpensWithThePingOfTheRouterItLookedUp()
+        Dim f = OpenGui()
+        ' SW3 is served by R2, which links to R1 and to R3; SW2 hangs off R3.
+        Scalar("insert into device values (1, '2621XM', 'R2'), (1, '2621XM', 'R3')")
+        Scalar("insert into switch_dev values (5, 'R2'), (6, 'R3')")
+        Scalar("update switch_ip set nw_protocol='r' where ref=4")
+        Scalar("insert into switch_ip (int_name, ip, mask, next_hop_devname, next_hop_intname, next_hopip, next_hopmask, int_status, nw_protocol, ref) values " &
+               "('Serial0/0', '10.0.0.1', '255.255.255.0', 'R2', 'Serial0/0', '10.0.0.2', '255.255.255.0', 1, 'r', 4), " &
+               "('Serial0/0', '10.0.0.2', '255.255.255.0', 'R1', 'Serial0/0', '10.0.0.1', '255.255.255.0', 1, 'r', 5), " &
+               "('Serial0/1', '10.0.4.1', '255.255.255.0', 'R3', 'Serial0/0', '10.0.4.2', '255.255.255.0', 1, 'r', 5), " &
+               "('Serial0/0', '10.0.4.2', '255.255.255.0', 'R2', 'Serial0/1', '10.0.4.1', '255.255.255.0', 1, 'r', 6), " &
+               "('FastEthernet0/0', '10.0.5.1', '255.255.255.0', 'SW2', 'FastEthernet0/1', 'UA', 'UA', 1, 'r', 6)")
+        Scalar("update switchvariables set SW2='10.0.5.2' where Config_Variable='FastEthernet1_ip_address'")
+        Scalar("update eth_iplist set master_ip='10.0.5.1', sub_ip='10.0.5.2' where sub_ip='192.168.1.3'")
+        Scalar("update sw_riplist set mast_dev='R3', mast_ip='10.0.5.1', mast_int='FastEthernet0/0' where sub_dev='SW2'")
+        Scalar("update sw_riplist set mast_dev='R2', mast_ip='10.0.3.1', mast_int='FastEthernet0/0' where sub_dev='SW3'")
+        Scalar("alter table switchvariables add column R2 TEXT default 'UA'")
+        Scalar("alter table switchvariables add column R3 TEXT default 'UA'")
+        Scalar("update switchvariables set R2='R2', R3='R3' where Config_Variable='hostname'")
+        ChooseDevice(f, "SW3")
+        Dim p = CType(ClickTask(f, "Ping and Traceroute"), frmtestconnectivity)
+        Const Ping As String = "Sending 5,100-byte ICMP Echos to  192.168.1.1 ,"
+        Dim strtrace As String = Traced(p, "R3")
+        Assert.Contains(Ping, strtrace)
+        Assert.Contains("Tracing route to  10.0.4.2", strtrace)
+        strtrace = Traced(p, "SW2")
+        Assert.Contains(Ping, strtrace)
+        Assert.Contains("Tracing route to  10.0.5.2", strtrace)
+        ' R2 answers for itself, without the ping, and the next trace has it again.
+        Assert.DoesNotContain("Sending", Traced(p, "R2"))
+        Assert.Contains(Ping, Traced(p, "SW2"))
+        CloseAll()
+    End Sub
+
+    <Fact>
+    Public Sub ATraceFromASwitchWithTwoRoutersNamesTheTargetWhenTheFirstRouterFails()
+        Dim f = OpenGui()
+        ' SW1 reaches SW2 through R1, whose interface is shut, and through R2 on the same segment.
+        Scalar("insert into device values (1, '2621XM', 'R2')")
+        Scalar("insert into switch_dev values (5, 'R2')")
+        Scalar("insert into switch_ip (int_name, ip, mask, next_hop_devname, int_status, ref) values ('FastEthernet0/0', '192.168.1.5', '255.255.255.0', 'SW1', 1, 5)")
+        Scalar("insert into eth_iplist values ('192.168.1.5', '192.168.1.3')")
+        Scalar("insert into sw_riplist values ('SW1', '192.168.1.5', 'FastEthernet0/0', 'R2')")
+        Scalar("update switch_ip set int_status=0 where ip='192.168.1.1'")
+        Dim p = CType(ClickTask(f, "Ping and Traceroute"), frmtestconnectivity)
+        Assert.EndsWith("Tracing route to  192.168.1.3 1000 msec 8 msec 4 msec", Traced(p, "SW2"))
+        CloseAll()
+    End Sub
+
     <Fact>
     Public Sub TheRouterAnswersEnableShowVersionAndPing()
         Dim f = OpenGui()
