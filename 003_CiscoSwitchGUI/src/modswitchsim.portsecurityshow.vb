@@ -249,7 +249,7 @@ Partial Module modswitchsim
             If macaddr1 = "UA" Then
                 macaddr1 = "0000.0000.0000"
             End If
-            action1 = CStr(dattread(2))
+            action1 = CStr(dattread(5))
             If action1 = "UA" Then
                 action1 = "shutdown"
             End If
@@ -267,7 +267,7 @@ Partial Module modswitchsim
                 maxcnt = "1"
             End If
             ' Any sticky value other than "UA" shows as 1.
-            stickstr = CStr(dattread(5))
+            stickstr = CStr(dattread(2))
             If stickstr = "UA" Then
                 stickstr = "0"
             Else

@@ -383,6 +383,23 @@ Public Class CiscoSwitchGUITests
     End Sub
 
     <Fact>
+    Public Sub ShowPortSecurityOfAnInterfaceGivesItsViolationModeAndStickyCount()
+        Dim f = OpenGui()
+        f.butconsole.PerformClick()
+        Dim c = Application.OpenForms.OfType(Of frmconsole)().Single()
+        Dim key = Sub(k As Keys) c.GetType().GetMethod("txtconsole_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {c.txtconsole, New KeyEventArgs(k)})
+        key(Keys.Enter)
+        For Each line In {"enable", "configure terminal", "interface fastethernet 0/1", "switchport port-security violation restrict", "end", "show port-security interface FastEthernet 0/1"}
+            c.txtconsole.AppendText(line)
+            key(Keys.Enter)
+        Next
+        Dim strshow As String = c.txtconsole.Text.Substring(c.txtconsole.Text.LastIndexOf("show port-security"))
+        Assert.Contains("Violation Mode             : restrict", strshow)
+        Assert.Contains("Sticky MAC Addresses       : 0", strshow)
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub ExitSavesTheLabAndRemovesTheMarker()
         Dim f = OpenGui(True)
         TestSupport.Messages(MsgBoxResult.Ok, Sub() f.butexit.PerformClick())
