@@ -473,11 +473,10 @@ Partial Public Class frmswitchsim
             Next
         End If
         ' The leading "top" is removed only when at least three words were typed and word 1 is
-        ' "edit" or word 2 is "set". Otherwise cmd_typed is passed on unchanged.
+        ' "edit" or "set". Otherwise cmd_typed is passed on unchanged.
         If UBound(cmd_typed_params) > 0 Then
             If UBound(cmd_typed_params) > 1 Then
-                ' Or evaluates both sides. Both indexes exist here because UBound is at least 2.
-                If cmd_typed_params(1) = "edit" Or cmd_typed_params(2) = "set" Then
+                If cmd_typed_params(1) = "edit" Or cmd_typed_params(1) = "set" Then
                     cmd_typed = cmd_typed_params(1)
                     For i = 2 To UBound(cmd_typed_params)
                         cmd_typed = cmd_typed + " " + cmd_typed_params(i)

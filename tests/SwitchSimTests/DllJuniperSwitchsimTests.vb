@@ -198,6 +198,10 @@ Public Class DllJuniperSwitchsimTests
             ' config_stmt.txt as a vlans set without a value line leaves it: it ends at the banner.
             File.WriteAllText(Path.Combine(TestSupport.AppDir, "config_stmt.txt"), "     vlans {" & vbCrLf)
             Assert.Matches("^show\r?\n\[edit vlans\]\r?\nuser@SW1#$", Run(f, "show"))
+            ' "top set vlans" is "set vlans" at the top level, which lacks its value.
+            Dim topset As String = ""
+            Assert.Empty(TestSupport.Messages(MsgBoxResult.Ok, Sub() topset = Run(f, "top set vlans")))
+            Assert.Contains("Incomplete Command", topset)
             Assert.Contains("[edit]", Run(f, "up"))
             Assert.Contains("Incomplete Command", Run(f, "set vlans"))
             Assert.Contains("commit complete", Run(f, "commit"))
