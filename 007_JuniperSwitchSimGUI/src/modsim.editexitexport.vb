@@ -220,7 +220,8 @@ Partial Module modsim
 
         ' l counts how many trailing words are dropped. For "[edit protocols ospf area]", x is
         ' {"edit","protocols","ospf","area"}, so l=1 tries "[edit protocols ospf]" and l=2 tries
-        ' "[edit protocols]". Once l reaches UBound(x), the candidate is "[edit]".
+        ' "[edit protocols]". Once l reaches UBound(x), the candidate is "[edit]", which is returned
+        ' even when the console no longer shows it.
         l = 1
         Do
             'extract cmd word
@@ -267,6 +268,7 @@ Partial Module modsim
                 exit_findbanner = verify_cmdchk(i)
                 Exit Function
             End If
+            If cmd_chk = "[edit]" Then Return cmd_chk
             l = l + 1
         Loop
 

@@ -364,4 +364,23 @@ Public Class JuniperSwitchSimGUITests
         Assert.DoesNotContain("2001:db8::2", info.txtintefaceinfo.Text)
         CloseWindow(main)
     End Sub
+
+    <Fact>
+    Public Sub ExitFromAnEditLevelAfterTheConsoleWasClearedGoesToTheTop()
+        Dim main = OpenSimulator()
+        Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
+        FocusOn(term, term.txtconsole)
+        TypeLine(term.txtconsole, "")
+        TypeLine(term.txtconsole, "configure")
+        TypeLine(term.txtconsole, "edit vlans")
+        ' The user deletes everything above the prompt line, banners included.
+        term.txtconsole.Select(0, term.txtconsole.Text.LastIndexOf(vbLf))
+        Key(term.txtconsole, Keys.Delete, 0)
+        term.txtconsole.Select(term.txtconsole.TextLength, 0)
+        TypeLine(term.txtconsole, "exit")
+        Assert.Equal("[edit]", cmd_banner)
+        Assert.Matches("exit\n\[edit\]\r?\nuser@SW1#$", term.txtconsole.Text)
+        CloseWindow(term)
+        CloseWindow(main)
+    End Sub
 End Class
