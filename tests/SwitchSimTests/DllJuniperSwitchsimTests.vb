@@ -222,6 +222,22 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub ExitFromAnEditLevelAfterTheConsoleWasClearedGoesToTheTop()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            Run(f, "edit vlans")
+            ' The user deletes everything above the prompt line, banners included.
+            f.txtconsole.Select(0, f.txtconsole.Text.LastIndexOf(vbLf))
+            Keys(f, "{DEL}")
+            f.txtconsole.Select(f.txtconsole.TextLength, 0)
+            Assert.Matches("^exit\r?\n\[edit\]\r?\nuser@SW1#$", Run(f, "exit"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub HelpCompletionAndAnUnknownWord()
         Dim f = OpenConsole()
         Try
