@@ -140,6 +140,19 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub ATieOnTheLowestPriorityGoesToTheLowerMacOfTheTiedSwitches()
+        Dim f = OpenConsole()
+        Try
+            ' SW2 and SW3 tie at 0; SW1 has the lowest MAC but priority 4096.
+            TestSupport.Sql("junos_switchsim", "insert into stp_details_pmt(dev_num,dev_name,bridge_priority) values(1,'SW1',4096),(2,'SW2',0),(3,'SW3',0)")
+            Run(f, "show spanning-tree interface")
+            Assert.Equal("SW2", TestSupport.Sql("junos_switchsim", "select group_concat(distinct devname) from tempstp where rootswitch"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PingTelnetAndQuitBack()
         Dim f = OpenConsole()
         Try
