@@ -7,6 +7,8 @@ Public Class StpConfigurationForm
     ''' have already been committed and checked, and the form stays open. Empty fields are skipped.
     ''' </summary>
     Private Sub butok_Click(sender As Object, e As EventArgs) Handles butok.Click
+        ' Cleared once per submit, so a field that completes the lab keeps it raised for the rest.
+        gblnlabsuccess = False
         ' Only dev_used_ind 2 is configured. Any other value shows a message and the form still
         ' closes.
         If dev_used_ind = 2 Then
@@ -132,9 +134,8 @@ Public Class StpConfigurationForm
 
 
     Private Sub checkfor_useranswers(ByVal tmpuservalue As String)
-        ' This is cleared on every check. Only update_labanswerstable sets it again, and only when
-        ' the lab completes for the first time.
-        gblnlabsuccess = False
+        ' Only update_labanswerstable raises gblnlabsuccess, and only when the lab completes for the
+        ' first time.
         Dim cmd_answers As New OleDb.OleDbCommand("select * from LabGUI_CorAnswers where labind=" & gintlabind & " and devname=?", con)
         cmd_answers.Parameters.AddWithValue("devname", If(system_device, ""))
         Dim dbread_corans As OleDb.OleDbDataReader = cmd_answers.ExecuteReader

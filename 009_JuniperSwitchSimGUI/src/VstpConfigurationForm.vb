@@ -109,6 +109,8 @@ Public Class VstpConfigurationForm
         Dim strvlanval As String = ""
         Dim strintval As String = ""
         Dim strvstpuseransval As String = ""
+        ' Cleared once per submit, so a field that completes the lab keeps it raised for the rest.
+        gblnlabsuccess = False
 
         ' Commands are sent only when dev_used_ind is 2. Any other value shows a message and
         ' closes the form.
@@ -348,10 +350,6 @@ Public Class VstpConfigurationForm
     Private Sub checkfor_useranswers(ByVal tmpuservalue As String)
         Dim dbcomm As OleDb.OleDbCommand
         Dim dbread As OleDb.OleDbDataReader
-
-        ' Reset on every call, so this is True only right after the call that first marks the lab
-        ' passed. A later call leaves it False even when the lab is already passed.
-        gblnlabsuccess = False
 
         dbcomm = New OleDb.OleDbCommand("select * from LabGUI_CorAnswers where labind=? and devname=?", con)
         dbcomm.Parameters.AddWithValue("?", gintlabind)

@@ -89,6 +89,8 @@ Public Class frmpoeconfiguration
         Dim tmpuservalue As String
         tmpdevnum = function_toretdevicenumber(system_device)
         tmpuservalue = String.Empty
+        ' Cleared once per submit, so a section that completes the lab keeps it raised for the rest.
+        gblnlabsuccess = False
         ' Only dev_used_ind = 2 reaches the PoE sections. Any other value shows the unsupported
         ' message and closes the form.
         If dev_used_ind = 2 Then
@@ -250,8 +252,8 @@ Public Class frmpoeconfiguration
 
     ''' <summary>
     ''' Marks every expected-answer row for this lab and device whose corans equals tmpuservalue.
-    ''' After each match it checks whether the device is now complete. gblnlabsuccess is cleared on
-    ''' every call, so afterwards it is True only if this call moved the lab to success.
+    ''' After each match it checks whether the device is now complete, and raises gblnlabsuccess if
+    ''' this call moved the lab to success.
     ''' </summary>
     Private Sub checkfor_useranswers(ByVal tmpuservalue As String)
         Dim olecmd As OleDbCommand
@@ -260,7 +262,6 @@ Public Class frmpoeconfiguration
         Dim tmpdevident As String
         Dim tmpcorans As String
         Dim tmpuservalind As String
-        gblnlabsuccess = False
         olecmd = New OleDbCommand("select * from LabGUI_CorAnswers where labind=" & gintlabind & " and devname=?", con)
         olecmd.Parameters.AddWithValue("@devname", system_device)
         oledr = olecmd.ExecuteReader
@@ -318,7 +319,7 @@ Public Class frmpoeconfiguration
 
     ''' <summary>
     ''' Sets labsuccess and raises gblnlabsuccess only on the first transition to success, so a
-    ''' repeated completion leaves gblnlabsuccess False.
+    ''' repeated completion does not raise it again.
     ''' </summary>
     Private Sub update_labanswerstable()
         Dim blnlabsuccessstatus As Boolean
