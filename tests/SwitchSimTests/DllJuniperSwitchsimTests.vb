@@ -140,6 +140,19 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub ATieOnTheLowestPriorityGoesToTheLowerMacOfTheTiedSwitches()
+        Dim f = OpenConsole()
+        Try
+            ' SW2 and SW3 tie at 0; SW1 has the lowest MAC but priority 4096.
+            TestSupport.Sql("junos_switchsim", "insert into stp_details_pmt(dev_num,dev_name,bridge_priority) values(1,'SW1',4096),(2,'SW2',0),(3,'SW3',0)")
+            Run(f, "show spanning-tree interface")
+            Assert.Equal("SW2", TestSupport.Sql("junos_switchsim", "select group_concat(distinct devname) from tempstp where rootswitch"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PingTelnetAndQuitBack()
         Dim f = OpenConsole()
         Try
@@ -198,6 +211,10 @@ Public Class DllJuniperSwitchsimTests
             ' config_stmt.txt as a vlans set without a value line leaves it: it ends at the banner.
             File.WriteAllText(Path.Combine(TestSupport.AppDir, "config_stmt.txt"), "     vlans {" & vbCrLf)
             Assert.Matches("^show\r?\n\[edit vlans\]\r?\nuser@SW1#$", Run(f, "show"))
+            ' "top set vlans" is "set vlans" at the top level, which lacks its value.
+            Dim topset As String = ""
+            Assert.Empty(TestSupport.Messages(MsgBoxResult.Ok, Sub() topset = Run(f, "top set vlans")))
+            Assert.Contains("Incomplete Command", topset)
             Assert.Contains("[edit]", Run(f, "up"))
             Assert.Contains("Incomplete Command", Run(f, "set vlans"))
             Assert.Contains("commit complete", Run(f, "commit"))
@@ -212,6 +229,22 @@ Public Class DllJuniperSwitchsimTests
             Run(f, "edit protocols")
             Assert.Contains("[edit]", Run(f, "exit"))
             Assert.EndsWith("user@SW1>", Run(f, "exit"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExitFromAnEditLevelAfterTheConsoleWasClearedGoesToTheTop()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            Run(f, "edit vlans")
+            ' The user deletes everything above the prompt line, banners included.
+            f.txtconsole.Select(0, f.txtconsole.Text.LastIndexOf(vbLf))
+            Keys(f, "{DEL}")
+            f.txtconsole.Select(f.txtconsole.TextLength, 0)
+            Assert.Matches("^exit\r?\n\[edit\]\r?\nuser@SW1#$", Run(f, "exit"))
         Finally
             CloseConsole(f)
         End Try
