@@ -49,7 +49,7 @@ Partial Module modsim
                 commands(10) = cmdrd("command")
                 cmd_smae_hier(10) = cmdrd("nextcmd_same_hierarchy")
                 blnLeafStmt(10) = cmdrd("leaf_stmt")
-                ChkForHieriarchy(cmd_smae_hier(9), blnLeafStmt(9), 9)
+                ChkForHieriarchy(cmd_smae_hier(10), blnLeafStmt(10), 10)
 
                 ' Clear every slot before find_rout_vbles fills them, so values from the previous
                 ' command cannot leak into this one.
@@ -57,22 +57,22 @@ Partial Module modsim
                     routvbles(a) = ""
                 Next
                 find_rout_vbles(statement)
-                Dim formatted As String = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & cmd_typed_split(8) & " " & cmd_typed_split(9)
+                Dim formatted As String = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & " " & cmd_typed_split(8) & " " & cmd_typed_split(9)
 
-                If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
-                    formatted = formatted & " " & cmd_typed_split(9)
+                If cmd_smae_hier(8) = True Or blnLeafStmt(9) = False Then
+                    formatted = formatted & " " & cmd_typed_split(10)
                 End If
                 ' rename and annotate only check that the path already exists in the
                 ' configuration, and a failed check clears statementpathcheck. Every other verb
                 ' writes through config_modify.
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
-                    If config_rename_check(routvbles, formatted, cmd_typed_split(10)) = False Then
+                    If config_rename_check(routvbles, formatted, cmd_typed_split(11)) = False Then
                         statementpathcheck = False
 
                     Else
                     End If
                 Else
-                    config_modify(routvbles, formatted, cmd_typed_split(10))
+                    config_modify(routvbles, formatted, cmd_typed_split(11))
                 End If
             End If
         Else
@@ -94,9 +94,9 @@ Partial Module modsim
                 routvbles(a) = ""
             Next
             find_rout_vbles(statement)
-            Dim formatted As String = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7)
-            If cmd_smae_hier(6) = True Or blnLeafStmt(7) = False Then
-                formatted = formatted & " " & cmd_typed_split(8)
+            Dim formatted As String = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & " " & cmd_typed_split(8)
+            If cmd_smae_hier(7) = True Or blnLeafStmt(8) = False Then
+                formatted = formatted & " " & cmd_typed_split(9)
             End If
             If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
                 If config_rename_check(routvbles, formatted, "") = False Then
@@ -226,16 +226,16 @@ Partial Module modsim
                 Next
                 find_rout_vbles(stmt)
                 formatted = cmd_typed_split(1) & " " & cmd_typed_split(2) & " " & cmd_typed_split(3) & " " & cmd_typed_split(4) & " " & cmd_typed_split(5) & " " & cmd_typed_split(6) & " " & cmd_typed_split(7) & " " & cmd_typed_split(8) & " " & cmd_typed_split(9)
-                If cmd_smae_hier(9) = True Or blnLeafStmt(10) = False Then
+                If cmd_smae_hier(8) = True Or blnLeafStmt(9) = False Then
                     formatted = formatted & " " & cmd_typed_split(10)
                 End If
                 If cmd_typed_split(0) = "rename" Or cmd_typed_split(0) = "annotate" Then
-                    If config_rename_check(routvbles, formatted, cmd_typed_split(10)) = False Then
+                    If config_rename_check(routvbles, formatted, cmd_typed_split(11)) = False Then
                         statementpathcheck = False
                         Exit Sub
                     End If
                 Else
-                    config_modify(routvbles, formatted, cmd_typed_split(10))
+                    config_modify(routvbles, formatted, cmd_typed_split(11))
                 End If
                 ' UBound 11 or less means nothing was typed past the identifier at index 11.
                 If cmdrd("nextlevel") = True And UBound(cmd_typed_split) <= 11 Then
