@@ -37,8 +37,9 @@ Partial Module modsim
                 temp = LineInput(tempfile)
                 ' The default file is read in lockstep with the working file, one line for each
                 ' line. So inside a deleted block, line N of the output comes from line N of
-                ' jconfig_def.jcf, and both files must keep the same layout.
-                matching_string1 = LineInput(outfile1)
+                ' jconfig_def.jcf, and both files must keep the same layout up to the end of that
+                ' block. The working file may run on past the end of the default file.
+                If Not EOF(outfile1) Then matching_string1 = LineInput(outfile1)
                 If temp = tempstring1 Then
                     ' Only the whole-device delete sets this flag here.
                     config_modified = True
@@ -83,7 +84,7 @@ Partial Module modsim
         Else
             While Not EOF(tempfile)
                 temp = LineInput(tempfile)
-                matching_string1 = LineInput(outfile1)
+                If Not EOF(outfile1) Then matching_string1 = LineInput(outfile1)
 
                 If temp = tempstring1 Then
                     PrintLine(outfile2, temp)
@@ -91,7 +92,7 @@ Partial Module modsim
                     ' stopping at the device's closing End.
                     While Not EOF(tempfile)
                         temp = LineInput(tempfile)
-                        matching_string1 = LineInput(outfile1)
+                        If Not EOF(outfile1) Then matching_string1 = LineInput(outfile1)
                         If InStr(temp, "Begin") Then
                             temp_pair = Split(Trim(temp), " ")
                             If name_stack = "" Then
@@ -126,7 +127,7 @@ Partial Module modsim
                                         matching_string1 = LineInput(outfile1)
                                         If InStr(temp, "Begin") Then
                                             If i = j Then
-                                                PrintLine(outfile2, matching_string1)
+                                                PrintLine(outfile2, temp)
                                                 Exit While
                                             Else
                                                 PrintLine(outfile2, temp)
@@ -398,8 +399,8 @@ Partial Module modsim
         Dim tempcomm As OleDb.OleDbCommand
 
         dev_num = function_toretdevicenumber(system_device)
-        ' Matches "rip" anywhere in the path, not only as a whole word.
-        If InStr(search_string, "rip") > 0 Then
+        ' Matches "rip" only as a whole word of the path, so "description" does not.
+        If InStr(" " & search_string & " ", " rip ") > 0 Then
             tempcomm = New OleDb.OleDbCommand("delete * from gropus_temp where dev_num=" & dev_num, Connection)
             tempcomm.ExecuteNonQuery()
             tempcomm = New OleDb.OleDbCommand("delete * from neighbors_temp where dev_num=" & dev_num, Connection)

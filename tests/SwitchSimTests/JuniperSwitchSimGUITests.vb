@@ -364,4 +364,46 @@ Public Class JuniperSwitchSimGUITests
         Assert.DoesNotContain("2001:db8::2", info.txtintefaceinfo.Text)
         CloseWindow(main)
     End Sub
+
+    <Fact>
+    Public Sub DeletingAnInterfaceKeepsTheBlockThatFollowsIt()
+        Dim main = OpenSimulator()
+        Dim conf = CType(OpenTask(main, "Interface Configuration"), frminterfaceconfiguration)
+        ' me0 follows ge-0/0/0 in the working file; the default file has ge-0/0/1 there.
+        Dim cfg = Path.Combine(TestSupport.AppDir, "jconfig_tmp1.jcf")
+        Dim lines = File.ReadAllLines(cfg).ToList()
+        Dim ge0 = lines.IndexOf("          Begin ge-0/0/0", lines.IndexOf("Begin SW1"))
+        lines.InsertRange(ge0 + 3, {"          Begin me0", "               speed = 1g", "          End"})
+        File.WriteAllLines(cfg, lines)
+        For Each r As DataGridViewRow In conf.dginterface.Rows
+            r.Selected = CStr(r.Cells(0).Value) = "ge-0/0/0"
+        Next
+        Click(conf.butdelete)
+        lines = File.ReadAllLines(cfg).ToList()
+        Assert.Equal("          Begin me0", lines(ge0 + 3))
+        Assert.Equal(1, lines.Take(lines.IndexOf("Begin SW2")).Count(Function(l) l = "          Begin ge-0/0/1"))
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTheDeviceWorksWhenALaterDeviceHasAComment()
+        Dim main = OpenSimulator()
+        Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
+        FocusOn(term, term.txtconsole)
+        TypeLine(term.txtconsole, "")
+        TypeLine(term.txtconsole, "configure")
+        ' The comment makes the working file a line longer than the default file.
+        Dim lines As List(Of String) = Nothing
+        For Each name In {"jconfig_tmp.jcf", "jconfig_tmp1.jcf"}
+            lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, name)).ToList()
+            lines.Insert(lines.IndexOf("Begin SW3") + 1, "     ""core""")
+            File.WriteAllLines(Path.Combine(TestSupport.AppDir, name), lines)
+        Next
+        TypeLine(term.txtconsole, "delete")
+        TypeLine(term.txtconsole, "yes")
+        Assert.Equal(lines, File.ReadAllLines(Path.Combine(TestSupport.AppDir, "jconfig_tmp1.jcf")))
+        Assert.EndsWith("user@SW1#", term.txtconsole.Text)
+        CloseWindow(term)
+        CloseWindow(main)
+    End Sub
 End Class
