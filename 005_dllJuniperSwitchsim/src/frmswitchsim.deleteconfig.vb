@@ -209,8 +209,9 @@ Partial Public Class frmswitchsim
                 net_line = LineInput(tempfile)
                 ' The defaults file is read one line for every line of the current file, even
                 ' where that line goes unused, so both files stay on the same line number. The two
-                ' files must therefore have the same layout line for line.
-                temp_string = LineInput(test_file)
+                ' files must therefore have the same layout line for line up to the end of the
+                ' replaced block; the current file may run on past the end of the defaults file.
+                If Not EOF(test_file) Then temp_string = LineInput(test_file)
                 If net_line = proper_spot Then
                     config_modified = True
                     t = t + 1   'keepiing brace count
@@ -259,7 +260,7 @@ Partial Public Class frmswitchsim
 
             Do While Not EOF(tempfile)
                 net_line = LineInput(tempfile)
-                temp_string = LineInput(test_file)
+                If Not EOF(test_file) Then temp_string = LineInput(test_file)
                 If net_line = proper_spot Then
                     PrintLine(con_config_tmp, net_line)
 
@@ -267,7 +268,7 @@ Partial Public Class frmswitchsim
                     ' the file, including later devices.
                     Do Until EOF(tempfile)
                         net_line = LineInput(tempfile)
-                        temp_string = LineInput(test_file)
+                        If Not EOF(test_file) Then temp_string = LineInput(test_file)
 
 
                         If InStr(net_line, "Begin") <> 0 Then
@@ -308,9 +309,9 @@ Partial Public Class frmswitchsim
 
                                         If InStr(net_line, "Begin") <> 0 Then
                                             If t = u Then
-                                                ' Unlike the [edit] branch, the Begin line that ends
-                                                ' the copy is taken from the defaults file.
-                                                PrintLine(con_config_tmp, temp_string)
+                                                ' As in the [edit] branch, the Begin line that ends
+                                                ' the copy keeps the current text.
+                                                PrintLine(con_config_tmp, net_line)
                                                 Exit Do
                                             Else
                                                 PrintLine(con_config_tmp, net_line)

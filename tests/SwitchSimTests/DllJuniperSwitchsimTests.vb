@@ -388,4 +388,47 @@ Public Class DllJuniperSwitchsimTests
             CloseConsole(f)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub DeletingASectionKeepsTheBlockThatFollowsIt()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            ' vlans follows system in the working file; the default file has interfaces there.
+            Dim lines As List(Of String) = Nothing
+            For Each name In {"jconfig_tmp.jcf", "jconfig_tmp1.jcf"}
+                lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, name)).ToList()
+                lines.InsertRange(lines.IndexOf("     Begin interfaces"), {"     Begin vlans", "          Begin v10", "               vlan-id = 10", "          End", "     End"})
+                File.WriteAllLines(Path.Combine(TestSupport.AppDir, name), lines)
+            Next
+            Run(f, "edit system")
+            Run(f, "delete")
+            Run(f, "yes")
+            Assert.Equal(lines, File.ReadAllLines(Path.Combine(TestSupport.AppDir, "jconfig_tmp1.jcf")))
+            Assert.EndsWith("user@SW1#", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTheDeviceWorksWhenALaterDeviceHasAComment()
+        Dim f = OpenConsole()
+        Try
+            Run(f, "configure")
+            ' The comment makes the working file a line longer than the default file.
+            Dim lines As List(Of String) = Nothing
+            For Each name In {"jconfig_tmp.jcf", "jconfig_tmp1.jcf"}
+                lines = File.ReadAllLines(Path.Combine(TestSupport.AppDir, name)).ToList()
+                lines.Insert(lines.IndexOf("Begin SW3") + 1, "     ""core""")
+                File.WriteAllLines(Path.Combine(TestSupport.AppDir, name), lines)
+            Next
+            Run(f, "delete")
+            Run(f, "yes")
+            Assert.Equal(lines, File.ReadAllLines(Path.Combine(TestSupport.AppDir, "jconfig_tmp1.jcf")))
+            Assert.EndsWith("user@SW1#", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
 End Class
