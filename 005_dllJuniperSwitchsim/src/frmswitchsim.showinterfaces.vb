@@ -404,29 +404,27 @@ Partial Public Class frmswitchsim
         dtrd.Close()
 
         ' Only interfaces flagged 'o' that have an address other than 'UA' are listed.
-        cmd = New OleDbCommand("select interface_details_pmt.interface_ip,dev_names.dev_num from interface_details_pmt inner join dev_names on interface_details_pmt.dev_num = dev_names.dev_num where dev_names.dev_name =? and interface_details_pmt.interface_protocol = 'o' and interface_details_pmt.interface_ip<> 'UA' ", con)
+        cmd = New OleDbCommand("select interface_details_pmt.interface_ip,dev_names.dev_num,area_pmt.area_num from ((interface_details_pmt inner join dev_names on interface_details_pmt.dev_num = dev_names.dev_num) inner join ospf_interfaces_pmt on ospf_interfaces_pmt.interface_name = interface_details_pmt.interface_name) inner join area_pmt on (area_pmt.area_index = ospf_interfaces_pmt.ref and area_pmt.dev_num = interface_details_pmt.dev_num) where dev_names.dev_name =? and interface_details_pmt.interface_protocol = 'o' and interface_details_pmt.interface_ip<> 'UA' order by area_pmt.area_num", con)
         cmd.Parameters.AddWithValue("?", system_device)
         dtrd = cmd.ExecuteReader()
         m = 0
         While dtrd.Read
             add = dtrd.Item(0)
-            ' Areas and interfaces are paired by position: the m-th interface row is reported
-            ' under the m-th distinct area. arr ends with one spare slot holding 0, so one
-            ' interface beyond the area count is shown under area 0, and a second extra interface
-            ' runs past the array and throws IndexOutOfRangeException.
-            If arr(m) <> prevarea Then
+            ' Each interface row carries the area its ospf_interfaces_pmt row belongs to, and the
+            ' rows come sorted by area, so each area gets one header.
+            If dtrd.Item(2) <> prevarea Then
                 ' The area number becomes the last octet of a dotted ID, e.g. area 1 prints as
                 ' 0.0.0.1. The ID column gives up one space for the leading "*", so the ID and Adv
                 ' Rtr columns are both 22 characters wide. An address longer than 21 characters
                 ' makes Space negative, which throws ArgumentException.
                 resstr = resstr & vbCrLf &
-                "OSPF link state database, Area 0.0.0." & arr(m) & vbCrLf &
+                "OSPF link state database, Area 0.0.0." & dtrd.Item(2) & vbCrLf &
                 "Type      ID                    Adv Rtr               Seq            Age   Opt   Cksum   Len" & vbCrLf &
                 "Router    *" & add & Space(22 - Len(add) - 1) & add & Space(22 - Len(add)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             Else
                 resstr = resstr & "Router    *" & add & Space(22 - Len(add) - 1) & add & Space(22 - Len(add)) & "0x80000002     215   0x20  0xfeec  28" & vbCrLf
             End If
-            prevarea = arr(m)
+            prevarea = dtrd.Item(2)
             m = m + 1
         End While
         dtrd.Close()

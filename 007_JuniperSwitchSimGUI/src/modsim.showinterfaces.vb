@@ -477,22 +477,22 @@ Partial Module modsim
         End While
         arreader.Close()
         ' Interfaces whose IP is 'UA' are excluded, since they have no address to advertise.
-        ospfintcmd = createparamcommand("select interface_details_pmt.interface_ip,dev_names.dev_num from interface_details_pmt inner join dev_names on interface_details_pmt.dev_num = dev_names.dev_num where dev_names.dev_name =? and interface_details_pmt.interface_protocol = 'o' and interface_details_pmt.interface_ip<> 'UA' ", system_device)
+        ospfintcmd = createparamcommand("select interface_details_pmt.interface_ip,dev_names.dev_num,area_pmt.area_num from ((interface_details_pmt inner join dev_names on interface_details_pmt.dev_num = dev_names.dev_num) inner join ospf_interfaces_pmt on ospf_interfaces_pmt.interface_name = interface_details_pmt.interface_name) inner join area_pmt on (area_pmt.area_index = ospf_interfaces_pmt.ref and area_pmt.dev_num = interface_details_pmt.dev_num) where dev_names.dev_name =? and interface_details_pmt.interface_protocol = 'o' and interface_details_pmt.interface_ip<> 'UA' order by area_pmt.area_num", system_device)
         ospfintreader = ospfintcmd.ExecuteReader
         tcount = 0
         While ospfintreader.Read()
             lnetaddr = ospfintreader.Item(0)
-            ' OSPF interfaces are paired with the distinct areas by position: the n-th interface
-            ' row uses the n-th area. A header is written only when the area differs from the
+            ' Each interface row carries the area its ospf_interfaces_pmt row belongs to, and the
+            ' rows come sorted by area. A header is written only when the area differs from the
             ' previous row's, and tmparcount starts at -1 so the first row always gets one.
-            If tmparnum(tcount) <> tmparcount Then
-                retext = retext + vbCrLf + "OSPF link state database, Area 0.0.0." & tmparnum(tcount) & vbCrLf + _
+            If ospfintreader.Item(2) <> tmparcount Then
+                retext = retext + vbCrLf + "OSPF link state database, Area 0.0.0." & ospfintreader.Item(2) & vbCrLf + _
                 "Type      ID                    Adv Rtr               Seq            Age   Opt   Cksum   Len" + vbCrLf + _
                 "Router    *" & lnetaddr & Space(22 - Len(lnetaddr) - 1) & lnetaddr & Space(22 - Len(lnetaddr)) + "0x80000002     215   0x20  0xfeec  28" + vbCrLf
             Else
                 retext = retext + "Router    *" & lnetaddr & Space(22 - Len(lnetaddr) - 1) & lnetaddr & Space(22 - Len(lnetaddr)) + "0x80000002     215   0x20  0xfeec  28" + vbCrLf
             End If
-            tmparcount = tmparnum(tcount)
+            tmparcount = ospfintreader.Item(2)
             tcount = tcount + 1
         End While
         ospfintreader.Close()

@@ -106,6 +106,7 @@ Public Class DllJuniperSwitchsimTests
             TestSupport.Sql("junos_switchsim", "insert into userlogin_info values('CoreSwitch01','10:00:00','10.1.1.2',1)")
             Assert.Contains("CoreSwitch0110.1.1.2          10:00:00", Run(f, "show system users"))
             TestSupport.Sql("junos_switchsim", "insert into area_pmt(area_index,area_num,dev_num) values(1,1,1)")
+            TestSupport.Sql("junos_switchsim", "insert into ospf_interfaces_pmt(ospf_index,interface_name,ref) values(1,'ge-0/0/0',1)")
             TestSupport.Sql("junos_switchsim", "update interface_details_pmt set interface_protocol='o' where interface_name='ge-0/0/0' and dev_num=1")
             Assert.Contains("OSPF link state database, Area 0.0.0.1", Run(f, "show ospf database"))
         Finally
@@ -384,6 +385,45 @@ Public Class DllJuniperSwitchsimTests
             Assert.Contains("Press ""Enter"" to start", f.txtconsole.Text)
             Assert.Contains("model: EX3200-24P", f.txtconsole.Text)
             Assert.EndsWith("user@SW1>show cli", f.txtconsole.Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShowOspfDatabaseListsEachInterfaceUnderItsOwnArea()
+        Dim f = OpenConsole()
+        Try
+            ' SW1: ge-0/0/0, ge-0/0/2 and ge-0/0/3 in area 1, ge-0/0/1 in area 0.
+            For Each q In {"update interface_details_pmt set interface_ip='10.1.5.1' where interface_name='ge-0/0/2' and dev_num=1",
+                           "update interface_details_pmt set interface_ip='10.1.6.1' where interface_name='ge-0/0/3' and dev_num=1",
+                           "update interface_details_pmt set interface_protocol='o' where interface_name in ('ge-0/0/0','ge-0/0/1','ge-0/0/2','ge-0/0/3') and dev_num=1",
+                           "insert into area_pmt(area_index,area_num,dev_num) values(1,1,1),(2,0,1)",
+                           "insert into ospf_interfaces_pmt(ospf_index,interface_name,ref) values(1,'ge-0/0/0',1),(2,'ge-0/0/1',2),(3,'ge-0/0/2',1),(4,'ge-0/0/3',1)"}
+                TestSupport.Sql("junos_switchsim", q)
+            Next
+            Assert.Matches("Area 0\.0\.0\.0\r?\nType .+\r?\nRouter +\*10\.1\.3\.2 .+\r?\n\r?\nOSPF link state database, Area 0\.0\.0\.1\r?\nType .+\r?\nRouter +\*10\.1\.1\.1 .+\r?\nRouter +\*10\.1\.5\.1 .+\r?\nRouter +\*10\.1\.6\.1 ", Run(f, "show ospf database"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TelnetReachesOnlyAnAddressALinkLeadsTo()
+        Dim f = OpenConsole()
+        Try
+            ' SW4 and SW5 are linked to each other only.
+            For Each q In {"insert into dev_names values(4,'SW4'),(5,'SW5')",
+                           "insert into interface_details_pmt(interface_name,interface_ip,int_status,interface_mask,next_dev,next_interface_name,next_interface_ip,next_interface_mask,dev_num) values('ge-0/0/0','10.9.9.1',1,'24','SW5','ge-0/0/0','10.9.9.2','24',4),('ge-0/0/0','10.9.9.2',1,'24','SW4','ge-0/0/0','10.9.9.1','24',5)"}
+                TestSupport.Sql("junos_switchsim", q)
+            Next
+            Assert.Contains("% Destination unreachable; gateway or host down", Run(f, "telnet 10.9.9.2"))
+            Assert.EndsWith("user@SW1>", f.txtconsole.Text)
+            ' SW3's address on its link to SW2 is two links away through SW2.
+            Run(f, "telnet 10.1.2.2")
+            WaitForPrompt(f, "user@SW3>")
+            Assert.Contains("Connected to SW3.", f.txtconsole.Text)
+            Run(f, "quit")
         Finally
             CloseConsole(f)
         End Try

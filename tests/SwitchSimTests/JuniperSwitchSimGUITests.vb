@@ -146,6 +146,7 @@ Public Class JuniperSwitchSimGUITests
         TypeLine(term.txtconsole, "show system users")
         Assert.Contains("CoreSwitch0110.1.1.1          10:00:00", term.txtconsole.Text)
         Scalar("insert into area_pmt(area_index,area_num,dev_num) values(1,1,2)")
+        Scalar("insert into ospf_interfaces_pmt(ospf_index,interface_name,ref) values(1,'ge-0/0/0',1)")
         Scalar("update interface_details_pmt set interface_protocol='o' where interface_name='ge-0/0/0' and dev_num=2")
         TypeLine(term.txtconsole, "show ospf database")
         Assert.Contains("OSPF link state database, Area 0.0.0.1", term.txtconsole.Text)
@@ -362,6 +363,26 @@ Public Class JuniperSwitchSimGUITests
         Assert.StartsWith("Ipv6 Address", info.txtintefaceinfo.Text)
         Assert.Matches("2001:db8::1 +00:19:e2:50:3f:a1 +Stale .+ge-0/0/1", info.txtintefaceinfo.Text)
         Assert.DoesNotContain("2001:db8::2", info.txtintefaceinfo.Text)
+        CloseWindow(main)
+    End Sub
+
+    <Fact>
+    Public Sub ShowOspfDatabaseListsEachInterfaceUnderItsOwnArea()
+        Dim main = OpenSimulator()
+        main.cbocomumember.SelectedItem = "SW2"
+        Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
+        FocusOn(term, term.txtconsole)
+        TypeLine(term.txtconsole, "")
+        ' SW2: ge-0/0/0, ge-0/0/2 and ge-0/0/3 in area 1, ge-0/0/1 in area 0.
+        Scalar("update interface_details_pmt set interface_ip='10.1.5.1' where interface_name='ge-0/0/2' and dev_num=2")
+        Scalar("update interface_details_pmt set interface_ip='10.1.6.1' where interface_name='ge-0/0/3' and dev_num=2")
+        Scalar("update interface_details_pmt set interface_protocol='o' where interface_name in ('ge-0/0/0','ge-0/0/1','ge-0/0/2','ge-0/0/3') and dev_num=2")
+        Scalar("insert into area_pmt(area_index,area_num,dev_num) values(1,1,2),(2,0,2)")
+        Scalar("insert into ospf_interfaces_pmt(ospf_index,interface_name,ref) values(1,'ge-0/0/0',1),(2,'ge-0/0/1',2),(3,'ge-0/0/2',1),(4,'ge-0/0/3',1)")
+        Dim n = term.txtconsole.TextLength
+        TypeLine(term.txtconsole, "show ospf database")
+        Assert.Matches("Area 0\.0\.0\.0\r?\nType .+\r?\nRouter +\*10\.1\.2\.1 .+\r?\n\r?\nOSPF link state database, Area 0\.0\.0\.1\r?\nType .+\r?\nRouter +\*10\.1\.1\.2 .+\r?\nRouter +\*10\.1\.5\.1 .+\r?\nRouter +\*10\.1\.6\.1 ", term.txtconsole.Text.Substring(n))
+        CloseWindow(term)
         CloseWindow(main)
     End Sub
 End Class
