@@ -148,8 +148,8 @@ Partial Public Class frmswitchsim
                             Call calculate_path()
                             Exit Sub
                         End If
-                        ' The destination only has to appear in the table with ip True. No
-                        ' next-hop link to it is followed.
+                        ' The destination is reached when it is an interface of the device
+                        ' next_ip belongs to (dummy) and is up.
                         sel_commd3 = New OleDbCommand("SELECT dev_names.dev_name,interface_details_pmt.interface_ip,interface_details_pmt.next_interface_ip,interface_details_pmt.next_dev,interface_details_pmt.next_interface_name,interface_details_pmt.int_status FROM dev_names INNER JOIN interface_details_pmt ON dev_names.dev_num = interface_details_pmt.dev_num", con)
                         x = sel_commd3.ExecuteReader()
                         While x.Read
@@ -158,7 +158,7 @@ Partial Public Class frmswitchsim
                                 ip = interfaceup_check(next_ip2)
                             End If
 
-                            If x.Item(1) = des_ip And ip = True Then
+                            If x.Item(1) = des_ip And x.Item(0) = dummy And ip = True Then
                                 x.Close()
                                 Call calculate_path()
                                 Exit Sub
@@ -179,9 +179,9 @@ Partial Public Class frmswitchsim
 
                             End If
 
-                            ' Candidates are every interface that is up, other than next_ip, and
+                            ' Candidates are the other interfaces of that device that are up and
                             ' not "UA", "" or "Unassigned" (compared case-insensitively).
-                            If x.Item(1) <> next_ip And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
+                            If x.Item(1) <> next_ip And x.Item(0) = dummy And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
                                 count_temp = count_temp + 1
 
                             End If
@@ -207,7 +207,7 @@ Partial Public Class frmswitchsim
                                     ip = interfaceup_check(next_ip2)
                                 End If
 
-                                If x.Item(1) <> next_ip And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
+                                If x.Item(1) <> next_ip And x.Item(0) = dummy And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
                                     IpAddress(count_temp) = x.Item(1)
                                     count_temp = count_temp + 1
 
@@ -337,7 +337,7 @@ Partial Public Class frmswitchsim
                                         ip = interfaceup_check(next_ip2)
                                     End If
 
-                                    If x.Item(1) = des_ip And ip = True Then
+                                    If x.Item(1) = des_ip And x.Item(0) = dummy And ip = True Then
                                         x.Close()
                                         Call calculate_path()
                                         Exit Sub
@@ -360,7 +360,7 @@ Partial Public Class frmswitchsim
 
                                     ' Unlike the first scan, interfaces already in used_ip are
                                     ' excluded, so only new candidates are pushed.
-                                    If x.Item(1) <> next_ip1 And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
+                                    If x.Item(1) <> next_ip1 And x.Item(0) = dummy And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
                                         z = False
                                         For j = 0 To UBound(used_ip)
                                             If x.Item(1) = used_ip(j) Then
@@ -398,7 +398,7 @@ Partial Public Class frmswitchsim
                                             ip = interfaceup_check(next_ip2)
                                         End If
 
-                                        If x.Item(1) <> next_ip1 And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
+                                        If x.Item(1) <> next_ip1 And x.Item(0) = dummy And (x.Item(1) <> "UA" And x.Item(1) <> "") And StrComp(x.Item(1), "Unassigned", vbTextCompare) <> 0 And ip = True Then
                                             z = False
                                             For j = 0 To UBound(used_ip)
                                                 If x.Item(1) = used_ip(j) Then

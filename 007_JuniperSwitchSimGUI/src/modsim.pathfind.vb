@@ -150,6 +150,8 @@ Partial Module modsim
                             calculate_path()
                             Exit Sub
                         Else
+                            ' Only the interfaces of the device the link leads to (next_device1,
+                            ' and intf_ip further on) can be the destination or the next hops.
                             cmd = New System.Data.OleDb.OleDbCommand("SELECT dev_names.dev_name,interface_details_pmt.interface_ip,interface_details_pmt.next_interface_ip,interface_details_pmt.next_dev,interface_details_pmt.next_interface_name,interface_details_pmt.int_status FROM dev_names INNER JOIN interface_details_pmt ON dev_names.dev_num = interface_details_pmt.dev_num", Connection)
 
                             rd = cmd.ExecuteReader()
@@ -158,7 +160,7 @@ Partial Module modsim
                                     next_dev_des_ip1 = CStr(rd(1))
                                     interface_status = interfaceup_check(next_dev_des_ip1)
                                 End If
-                                If (rd(1) = DestinationIp And interface_status = True) Then
+                                If (rd(1) = DestinationIp And rd(0) = next_device1 And interface_status = True) Then
                                     rd.Close()
                                     calculate_path()
                                     ' Continue For resumes the outer loop over source IPs, so the
@@ -178,7 +180,7 @@ Partial Module modsim
                                     next_dev_des_ip1 = CStr(rd(1))
                                     interface_status = interfaceup_check(next_dev_des_ip1)
                                 End If
-                                If ((rd(1) <> next_src_ip1) And (rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
+                                If ((rd(1) <> next_src_ip1) And rd(0) = next_device1 And (rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
                                     tmp = tmp + 1
 
                                 End If
@@ -197,7 +199,7 @@ Partial Module modsim
                                         next_dev_des_ip1 = CStr(rd(1))
                                         interface_status = interfaceup_check(next_dev_des_ip1)
                                     End If
-                                    If ((rd(1) <> next_src_ip1) And (rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
+                                    If ((rd(1) <> next_src_ip1) And rd(0) = next_device1 And (rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
                                         IpAddress(d) = CStr(rd(1))
                                         d = d + 1
                                     End If
@@ -333,7 +335,7 @@ Partial Module modsim
                                             next_dev_des_ip1 = CStr(rd(1))
                                             interface_status = interfaceup_check(next_dev_des_ip1)
                                         End If
-                                        If (rd(1) = DestinationIp) And interface_status = True Then
+                                        If (rd(1) = DestinationIp) And rd(0) = intf_ip And interface_status = True Then
                                             rd.Close()
                                             calculate_path()
                                             Continue For
@@ -353,7 +355,7 @@ Partial Module modsim
 
                                         ' Only interfaces not yet in used_ip are counted, so a hop
                                         ' that was already visited is never pushed again.
-                                        If ((rd(1) <> next_src_ip And rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
+                                        If ((rd(1) <> next_src_ip And rd(0) = intf_ip And rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
                                             path_taken = False
                                             For m = 0 To UBound(used_ip)
                                                 If rd(1) = used_ip(m) Then
@@ -391,7 +393,7 @@ Partial Module modsim
                                                 next_dev_des_ip1 = CStr(rd(1))
                                                 interface_status = interfaceup_check(next_dev_des_ip1)
                                             End If
-                                            If ((rd(1) <> next_src_ip And rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
+                                            If ((rd(1) <> next_src_ip And rd(0) = intf_ip And rd(1) <> "UA" And rd(1) <> "") And ((StrComp(CStr(rd(1)), "Unassigned", vbTextCompare)) <> 0) And interface_status = True) Then
                                                 path_taken = False
 
                                                 For m = 0 To UBound(used_ip)

@@ -409,7 +409,7 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
-    Public Sub TelnetReachesOnlyAnAddressALinkLeadsTo()
+    Public Sub TelnetFollowsTheLinksToTheDestination()
         Dim f = OpenConsole()
         Try
             ' SW4 and SW5 are linked to each other only.
@@ -417,9 +417,9 @@ Public Class DllJuniperSwitchsimTests
                            "insert into interface_details_pmt(interface_name,interface_ip,int_status,interface_mask,next_dev,next_interface_name,next_interface_ip,next_interface_mask,dev_num) values('ge-0/0/0','10.9.9.1',1,'24','SW5','ge-0/0/0','10.9.9.2','24',4),('ge-0/0/0','10.9.9.2',1,'24','SW4','ge-0/0/0','10.9.9.1','24',5)"}
                 TestSupport.Sql("junos_switchsim", q)
             Next
-            Assert.Contains("% Destination unreachable; gateway or host down", Run(f, "telnet 10.9.9.2"))
+            Assert.Contains("% Destination unreachable; gateway or host down", Run(f, "telnet 10.9.9.1"))
             Assert.EndsWith("user@SW1>", f.txtconsole.Text)
-            ' SW3's address on its link to SW2 is two links away through SW2.
+            ' SW3's end of its link to SW2 is no far end of a link of SW1, yet is reachable.
             Run(f, "telnet 10.1.2.2")
             WaitForPrompt(f, "user@SW3>")
             Assert.Contains("Connected to SW3.", f.txtconsole.Text)
