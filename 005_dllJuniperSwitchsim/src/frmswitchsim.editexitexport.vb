@@ -5,9 +5,10 @@ Partial Public Class frmswitchsim
     Private Sub procto_settableto_defconf(ByVal search_string As String)
         Dim dev_num As Integer
         dev_num = function_toretdevicenumber(system_device) 'devnum variable created
-        ' Keywords are matched as substrings and only the first matching branch runs, so branch
-        ' order decides which tables are cleared.
-        If InStr(search_string, "rip") > 0 Then
+        ' "rip" is matched as a whole word, so "description" does not; the other keywords are
+        ' matched as substrings. Only the first matching branch runs, so branch order decides
+        ' which tables are cleared.
+        If InStr(" " & search_string & " ", " rip ") > 0 Then
             Dim del_brp6 As New OleDbCommand("delete * from gropus_temp where dev_num=" & dev_num, con)
             del_brp6.ExecuteNonQuery()
             Dim del_crp6 As New OleDbCommand("delete * from neighbors_temp where dev_num=" & dev_num, con)
