@@ -337,7 +337,7 @@ Partial Module modswitchsim
         If ip_ind = 0 Then
             'the given information is a hostname
             host_name = hostname_resolve(host_name)
-            ' ping_success is cleared only on the hostname path, before the reachability search.
+            ' ping_success is cleared before the reachability search, on both paths.
             ping_success = False
             Dim dvid As Integer = 0
             dvid = fetch_deviceid(host_name)
@@ -349,6 +349,7 @@ Partial Module modswitchsim
             End If
         Else
             'the given information is an ipaddress
+            ping_success = False
             procfor_telnet_whenipaddresstyped(inp)
         End If
     End Sub
