@@ -681,6 +681,7 @@ Partial Module modswitchsim
 
         ' dev_used_ind = 1 sends the trace down the router path instead.
         If dev_used_ind <> 1 Then
+            ping_same = False
             mast_rout_oct = mast_rout_lookup()
             ' Lookup arrays leave slot 0 unused, so UBound > 0 means at least one entry, and loops
             ' start at 1.

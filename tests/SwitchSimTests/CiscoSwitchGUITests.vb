@@ -239,6 +239,7 @@ Public Class CiscoSwitchGUITests
         Assert.Contains("Tracing route to  10.0.5.2", strtrace)
         ' R2 answers for itself, without the ping, and the next trace has it again.
         Assert.DoesNotContain("Sending", Traced(p, "R2"))
+        Assert.Contains(Ping, Traced(p, "10.0.5.2"))
         Assert.Contains(Ping, Traced(p, "SW2"))
         CloseAll()
     End Sub
