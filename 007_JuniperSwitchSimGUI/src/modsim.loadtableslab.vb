@@ -593,7 +593,8 @@ Partial Module modsim
                 'Save the labs file in the demoguiconfiguration files folder 
                 save_labattempted_configurationfile()
             Else 'Since the lab_reset flag is set we don't store the contents in he last  _attempted folder
-                rs = New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no", Connection)
+                rs = New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no where labind=?", Connection)
+                rs.Parameters.AddWithValue("?", gintlabind)
                 rs.ExecuteNonQuery()
             End If 'If of lab_reset
 

@@ -339,6 +339,17 @@ Public Class JuniperSwitchSimGUITests
     End Sub
 
     <Fact>
+    Public Sub ClosingAResetLabClearsOnlyItsOwnResetFlag()
+        Dim main = OpenSimulator()
+        Dim sim As New clsjuniperswitchgui
+        sim.loadthelab("\labs\jgui_showcommands.jcf", LabName)
+        Scalar("insert into Lab_DemoGUIExercises (labind, labname, labfile, labdesc) values (2, 'Other', '\labs\other.jcf', 'Other')")
+        Scalar("update Lab_DemoGUIExercises set lab_reset=1")
+        CloseWindow(main)
+        Assert.Equal("0,1", Scalar("select group_concat(lab_reset) from (select lab_reset from Lab_DemoGUIExercises order by labind)"))
+    End Sub
+
+    <Fact>
     Public Sub TheCliTerminalUpUpDownKeepsTheEarlierOutput()
         Dim main = OpenSimulator()
         Dim term = CType(OpenTask(main, "CLI Terminal"), frmcliterminal)
