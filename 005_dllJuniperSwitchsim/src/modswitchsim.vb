@@ -285,8 +285,10 @@ Module modswitchsim
                 save_labattempted_configurationfile()
             Else
                 ' When the lab's reset flag (column 6) is set, nothing is saved. lab_reset is then
-                ' cleared on every row of Lab_DemoExercises, not only on this lab.
-                Call New OleDbCommand("update Lab_DemoExercises set lab_reset=no", con).ExecuteNonQuery()
+                ' cleared on this lab's row only.
+                cmd = New OleDbCommand("update Lab_DemoExercises set lab_reset=no where labind=?", con)
+                cmd.Parameters.AddWithValue("@labind", gintlabind)
+                cmd.ExecuteNonQuery()
             End If
 
 

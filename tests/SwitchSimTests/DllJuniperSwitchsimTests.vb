@@ -357,6 +357,18 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub ClosingAResetLabClearsOnlyItsOwnResetFlag()
+        Dim f = OpenConsole()
+        Dim lab As New clsjuniperswitchsim
+        lab.getdatabase_path = TestSupport.AppDir
+        lab.loadthelab("\labs\junos_hostname.jcf", "Setting the Host name")
+        TestSupport.Sql("junos_switchsim", "insert into Lab_DemoExercises (labind, labname, labfile, labdesc) values (2, 'Other', '\labs\other.jcf', 'Other')")
+        TestSupport.Sql("junos_switchsim", "update Lab_DemoExercises set lab_reset=1")
+        CloseConsole(f)
+        Assert.Equal("0,1", TestSupport.Sql("junos_switchsim", "select group_concat(lab_reset) from (select lab_reset from Lab_DemoExercises order by labind)"))
+    End Sub
+
+    <Fact>
     Public Sub PrefixesMatchAndAShortPrefixIsAmbiguous()
         Dim f = OpenConsole()
         Try
