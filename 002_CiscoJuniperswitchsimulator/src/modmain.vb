@@ -69,7 +69,9 @@ Module modmain
         End If
         dr.Close()
         If blnlabreset Then
-            Call New OleDbCommand("update Lab_DemoExercises set lab_reset=no", conn).ExecuteNonQuery()
+            cmd = New OleDbCommand("update Lab_DemoExercises set lab_reset=no where labind=?", conn)
+            cmd.Parameters.AddWithValue("@labind", gintlabind)
+            cmd.ExecuteNonQuery()
         Else
             cmd = New OleDbCommand("select count(*) from Lab_DemoAnswers where labind=?", conn)
             cmd.Parameters.AddWithValue("@labind", gintlabind)

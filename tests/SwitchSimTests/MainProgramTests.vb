@@ -254,6 +254,19 @@ Public Class MainProgramTests
         Assert.Equal("ios_hostname", CType(lf.Panel2.Controls(0), AxAcroPDFLib.AxAcroPDF).NamedDest)
     End Sub
 
+    ' Rule of job 5: leaving a reset lab clears only that lab's reset flag.
+    <Fact>
+    Public Sub LeavingAResetLabClearsOnlyItsOwnResetFlag()
+        Dim lf = OpenConsoleManual()
+        WithDialog(Of frmviewandloadlab)(Sub() Click(lf, Node(lf, CiscoRoot, CiscoLab), MouseButtons.Left),
+                                         Sub(dlg) TestSupport.Messages(MsgBoxResult.Ok, Sub() dlg.butloadlab.PerformClick()))
+        Sql("switch_simulator_db", "insert into Lab_DemoExercises (labind, labname, labfile, labdesc) values (2, 'Other', '\labs\other.exp', 'Other')")
+        Sql("switch_simulator_db", "update Lab_DemoExercises set lab_reset=1")
+        Click(lf, Node(lf, CiscoRoot, CiscoLab), MouseButtons.Right)
+        lf.mnuviewlab.PerformClick()
+        Assert.Equal("0,1", Sql("switch_simulator_db", "select group_concat(lab_reset) from (select lab_reset from Lab_DemoExercises order by labind)"))
+    End Sub
+
     ' Rule of job 5: the lab list decides; a lab it does not name is not in the demo.
     <Fact>
     Public Sub LabNotInTheDemoListIsRefused()
