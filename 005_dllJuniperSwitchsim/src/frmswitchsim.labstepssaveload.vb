@@ -89,9 +89,10 @@ Partial Public Class frmswitchsim
                     If gintlabcomplete = 1 Then
                         ProgressBar1.Value = ProgressBar1.Maximum
                         procto_increment_labprogresstext_forcompletion()
-                        ' This update has no WHERE clause, so lab_reset becomes no on every row of
-                        ' Lab_DemoExercises.
-                        Call New OleDb.OleDbCommand("update Lab_DemoExercises set lab_reset=no", con).ExecuteNonQuery()
+                        ' lab_reset becomes no on this lab's row of Lab_DemoExercises only.
+                        Dim cmdreset As New OleDb.OleDbCommand("update Lab_DemoExercises set lab_reset=no where labind=?", con)
+                        cmdreset.Parameters.AddWithValue("@labind", gintlabind)
+                        cmdreset.ExecuteNonQuery()
                         save_labcompleted()
                         ' Clears the per-attempt console state once the lab is recorded as
                         ' completed.

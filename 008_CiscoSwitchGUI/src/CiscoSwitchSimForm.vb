@@ -169,9 +169,9 @@ Partial Public Class CiscoSwitchSimForm
                     If gintlabcomplete = 1 Then
                         procto_increment_labprogresstext_forcompletion()
                         gblnlabsuccess = False
-                        ' This statement has no where clause, so it clears lab_reset on every row
-                        ' of the table.
-                        Dim cmdobj1 As New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no", con)
+                        ' Clears lab_reset on this lab's row only.
+                        Dim cmdobj1 As New OleDbCommand("update Lab_DemoGUIExercises set lab_reset=no where labind=?", con)
+                        cmdobj1.Parameters.AddWithValue("@labind", gintlabind)
                         cmdobj1.ExecuteNonQuery()
                         save_labcompleted()
 

@@ -419,6 +419,17 @@ Public Class CiscoSwitchGUITests
     End Sub
 
     <Fact>
+    Public Sub CompletingAResetLabClearsOnlyItsOwnResetFlag()
+        Dim f = OpenGui(True)
+        Scalar("insert into Lab_DemoGUIExercises (labind, labname, labfile, labdesc) values (2, 'Other', '\labs\other.exp', 'Other')")
+        Scalar("update Lab_DemoGUIExercises set lab_reset=1")
+        Scalar("update Lab_DemoGUIAnswers set labsuccess=1")
+        Activate(f)
+        Assert.Equal("0,1", Scalar("select group_concat(lab_reset) from (select lab_reset from Lab_DemoGUIExercises order by labind)"))
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub ASavedLabConfigurationLoadsBack()
         Dim f = OpenGui(True)
         Scalar("update switchvariables set SW1='Saved' where Config_Variable='hostname'")

@@ -369,6 +369,23 @@ Public Class DllJuniperSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub CompletingAResetLabClearsOnlyItsOwnResetFlag()
+        Dim f = OpenConsole()
+        Try
+            Dim lab As New clsjuniperswitchsim
+            lab.getdatabase_path = TestSupport.AppDir
+            lab.loadthelab("\labs\junos_hostname.jcf", "Setting the Host name")
+            TestSupport.Sql("junos_switchsim", "insert into Lab_DemoExercises (labind, labname, labfile, labdesc) values (2, 'Other', '\labs\other.jcf', 'Other')")
+            TestSupport.Sql("junos_switchsim", "update Lab_DemoExercises set lab_reset=1")
+            TestSupport.Sql("junos_switchsim", "update Lab_DemoAnswers set labsuccess=1")
+            GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})
+            Assert.Equal("0,1", TestSupport.Sql("junos_switchsim", "select group_concat(lab_reset) from (select lab_reset from Lab_DemoExercises order by labind)"))
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PrefixesMatchAndAShortPrefixIsAmbiguous()
         Dim f = OpenConsole()
         Try
