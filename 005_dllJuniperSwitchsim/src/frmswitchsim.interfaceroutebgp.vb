@@ -98,25 +98,25 @@ Partial Public Class frmswitchsim
             Exit Sub
         ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) <> "neighbor" Then
             'Insert area numbers to the area table
-            insert_area_number(commands(3))
-            insert_ospf_interfaces((commands(3)), commands(5))
+            insert_area_number(Mid(commands(3), InStrRev(commands(3), ".") + 1))
+            insert_ospf_interfaces(Mid(commands(3), InStrRev(commands(3), ".") + 1), commands(5))
             Exit Sub
         ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) = "neighbor" Then
             'Insert area numbers to the area table
-            insert_area_number(commands(3))
-            insert_ospf_interfaces((commands(3)), commands(5))
-            insert_ospf_neighbors((commands(3)), commands(5), commands(7))
+            insert_area_number(Mid(commands(3), InStrRev(commands(3), ".") + 1))
+            insert_ospf_interfaces(Mid(commands(3), InStrRev(commands(3), ".") + 1), commands(5))
+            insert_ospf_neighbors(Mid(commands(3), InStrRev(commands(3), ".") + 1), commands(5), commands(7))
             Exit Sub
         ElseIf commands(2) = "area" And commands(4) = "stub" Then
             'Insert area numbers to the area table
-            insert_area_number(commands(3))
+            insert_area_number(Mid(commands(3), InStrRev(commands(3), ".") + 1))
 
             ' "no-summaries" selects "T" and any other word selects "S". A non-empty return is
             ' kept as the error text in cmd_status and clears the path flag.
             If commands(5) = "no-summaries" Then
-                cmd_status = CreateStubArea(commands(3), "T")
+                cmd_status = CreateStubArea(Mid(commands(3), InStrRev(commands(3), ".") + 1), "T")
             Else
-                cmd_status = CreateStubArea(commands(3), "S")
+                cmd_status = CreateStubArea(Mid(commands(3), InStrRev(commands(3), ".") + 1), "S")
             End If
             If cmd_status <> "" Then
                 statementpathcheck = False
@@ -124,10 +124,10 @@ Partial Public Class frmswitchsim
             End If
         ElseIf commands(2) = "area" And commands(4) = "virtual-link" Then
             'Insert area numbers to the area table
-            insert_area_number(commands(3))
+            insert_area_number(Mid(commands(3), InStrRev(commands(3), ".") + 1))
             ' The area's eighth word goes first and the sixth word second, matching
             ' CreateVirtualLink's parameter order.
-            cmd_status = CreateVirtualLink(commands(8), commands(6))
+            cmd_status = CreateVirtualLink(Mid(commands(8), InStrRev(commands(8), ".") + 1), commands(6))
             If cmd_status <> "" Then
                 statementpathcheck = False
                 Exit Sub

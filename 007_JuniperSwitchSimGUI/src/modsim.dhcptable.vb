@@ -78,29 +78,29 @@ Partial Module modsim
 		ElseIf commands(4) = "neighbor" Then 
 			add_group_name(commands(3), commands(5))
 		ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) <> "neighbor" Then 
-			' CInt throws if the area token is not numeric.
-			insert_area_number(CInt(commands(3)))
-			insert_ospf_interfaces(CInt(commands(3)), commands(5))
+			' The area id passes the check as N or 0.0.0.N; its last part N is the area number.
+			insert_area_number(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)))
+			insert_ospf_interfaces(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)), commands(5))
 			proctostore_ospfdettofile()
 		ElseIf commands(2) = "area" And commands(4) = "interface" And commands(6) = "neighbor" Then 
-			insert_area_number(CInt(commands(3)))
-			insert_ospf_interfaces(CInt(commands(3)), commands(5))
-			insert_ospf_neighbors(CInt(commands(3)), commands(5), commands(7))
+			insert_area_number(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)))
+			insert_ospf_interfaces(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)), commands(5))
+			insert_ospf_neighbors(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)), commands(5), commands(7))
 			proctostore_ospfdettofile()
 		ElseIf commands(2) = "area" And commands(4) = "stub" Then 
-			insert_area_number(CInt(commands(3)))
+			insert_area_number(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)))
 			If commands(5) = "no-summaries" Then
-				cmd_status = CreateStubArea(CInt(commands(3)), "T")
+				cmd_status = CreateStubArea(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)), "T")
 			Else
-				cmd_status = CreateStubArea(CInt(commands(3)), "S")
+				cmd_status = CreateStubArea(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)), "S")
 			End If
 			' A non-empty status means the area step failed, and it clears statementpathcheck.
 			If cmd_status <> "" Then
 				statementpathcheck = False
 			End If
 		ElseIf commands(2) = "area" And commands(4) = "virtual-link" Then 
-			insert_area_number(CInt(commands(3)))
-			cmd_status = CreateVirtualLink(CInt(commands(8)), commands(6))
+			insert_area_number(CInt(Mid(commands(3), InStrRev(commands(3), ".") + 1)))
+			cmd_status = CreateVirtualLink(CInt(Mid(commands(8), InStrRev(commands(8), ".") + 1)), commands(6))
 			If cmd_status <> "" Then
 				statementpathcheck = False
 			End If
