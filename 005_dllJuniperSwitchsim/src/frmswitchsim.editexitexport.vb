@@ -19,11 +19,15 @@ Partial Public Class frmswitchsim
             Dim del_ncrp6 As New OleDbCommand("delete * from BGP_negdetails_temp where dev_num=" & dev_num, con)
             del_ncrp6.ExecuteNonQuery()
         ElseIf InStr(search_string, "ospf") > 0 Then
-            ' OSPF and NAT tables are keyed by ref, the others by dev_num.
-            Dim del_ocpr6 As New OleDbCommand("delete * from OSPF_interfaces_temp where ref=" & dev_num, con)
-            del_ocpr6.ExecuteNonQuery()
-            Dim del_onrp6 As New OleDbCommand("delete * from OSPF_neighbors_temp where ref=" & dev_num, con)
+            ' NAT tables are keyed by ref, the others by dev_num. An OSPF interface's ref is its
+            ' area's area_index and a neighbor's ref is its interface's ospf_index, so the device's
+            ' rows are found through area_temp.
+            Dim del_onrp6 As New OleDbCommand("delete * from OSPF_neighbors_temp where ref in (select ospf_index from OSPF_interfaces_temp where ref in (select area_index from area_temp where dev_num=?))", con)
+            del_onrp6.Parameters.AddWithValue("@dev_num", dev_num)
             del_onrp6.ExecuteNonQuery()
+            Dim del_ocpr6 As New OleDbCommand("delete * from OSPF_interfaces_temp where ref in (select area_index from area_temp where dev_num=?)", con)
+            del_ocpr6.Parameters.AddWithValue("@dev_num", dev_num)
+            del_ocpr6.ExecuteNonQuery()
         ElseIf InStr(search_string, "mpls") > 0 Or InStr(search_string, "ldp") > 0 Then
             Dim del_mpcp6 As New OleDbCommand("delete * from MPLS_det_temp where dev_num=" & dev_num, con)
             del_mpcp6.ExecuteNonQuery()

@@ -411,9 +411,13 @@ Partial Module modsim
             tempcomm = New OleDb.OleDbCommand("delete * from BGP_negdetails_temp where dev_num=" & dev_num, Connection)
             tempcomm.ExecuteNonQuery()
         ElseIf InStr(search_string, "ospf") > 0 Then
-            tempcomm = New OleDb.OleDbCommand("delete * from OSPF_interfaces_temp where ref=" & dev_num, Connection)
+            ' An OSPF interface's ref is its area's area_index and a neighbor's ref is its
+            ' interface's ospf_index, so the device's rows are found through area_temp.
+            tempcomm = New OleDb.OleDbCommand("delete * from OSPF_neighbors_temp where ref in (select ospf_index from OSPF_interfaces_temp where ref in (select area_index from area_temp where dev_num=?))", Connection)
+            tempcomm.Parameters.AddWithValue("?", dev_num)
             tempcomm.ExecuteNonQuery()
-            tempcomm = New OleDb.OleDbCommand("delete * from OSPF_neighbors_temp where ref=" & dev_num, Connection)
+            tempcomm = New OleDb.OleDbCommand("delete * from OSPF_interfaces_temp where ref in (select area_index from area_temp where dev_num=?)", Connection)
+            tempcomm.Parameters.AddWithValue("?", dev_num)
             tempcomm.ExecuteNonQuery()
         ElseIf (InStr(search_string, "mpls") > 0) Or (InStr(search_string, "ldp") > 0) Then
             tempcomm = New OleDb.OleDbCommand("delete * from MPLS_det_temp where dev_num=" & dev_num, Connection)
