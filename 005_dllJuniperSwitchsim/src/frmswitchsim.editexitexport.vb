@@ -39,7 +39,7 @@ Partial Public Class frmswitchsim
         ElseIf InStr(search_string, "source") > 0 Then
             Dim del_sc As New OleDbCommand("delete * from sourcenat_temp where ref=" & dev_num, con)
             del_sc.ExecuteNonQuery()
-        ElseIf InStr(search_string, "static") > 0 Then
+        ElseIf InStr(search_string, "nat static") > 0 Then
             Dim del_static As New OleDbCommand("delete * from staticnat_temp where ref=" & dev_num, con)
             del_static.ExecuteNonQuery()
         ElseIf InStr(search_string, "stp") > 0 And InStr(search_string, "vstp") = 0 Then

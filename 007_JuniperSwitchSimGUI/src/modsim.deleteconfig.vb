@@ -430,7 +430,7 @@ Partial Module modsim
         ElseIf InStr(search_string, "source") > 0 Then
             tempcomm = New OleDb.OleDbCommand("delete * from sourcenat_temp where ref=" & dev_num, Connection)
             tempcomm.ExecuteNonQuery()
-        ElseIf InStr(search_string, "static") > 0 Then
+        ElseIf InStr(search_string, "nat static") > 0 Then
             tempcomm = New OleDb.OleDbCommand("delete * from staticnat_temp where ref=" & dev_num, Connection)
             tempcomm.ExecuteNonQuery()
         ElseIf (InStr(search_string, "stp") > 0) And (InStr(search_string, "vstp") = 0) Then
