@@ -514,7 +514,7 @@ Partial Module modswitchsim
 
             For k = all_paths_ind(0) To (all_paths_ind(1) - 1) Step 2
                 path_met = all_paths(k)
-                cmd = New OleDbCommand("SELECT metric from switch_ip where ip = ? ", Connection)
+                cmd = New OleDbCommand("SELECT metric from " + rout_tabl + " where ip = ? ", Connection)
                 cmd.Parameters.AddWithValue("?", If(path_met, ""))
                 rd = cmd.ExecuteReader()
                 rd.Read()

@@ -368,8 +368,7 @@ Partial Module modswitchsim
 
             ' The next-hop address of Ethernet0 is looked up in swiptbl, then osiptbl, then
             ' EigrpIpTable. The first table whose nw_protocol is not "d" sets src_prot and
-            ' rout_tabl, so this order decides which metrics find_shortpath uses for all paths but
-            ' the first.
+            ' rout_tabl, so this order decides which metrics find_shortpath uses for every path.
             cmdtable1 = New OleDbCommand("SELECT nw_protocol from " & swiptbl & " where ip = ? ", Connection)
             cmdtable1.Parameters.AddWithValue("?", If(int_ip, ""))
             dt = cmdtable1.ExecuteReader()
@@ -459,7 +458,7 @@ Partial Module modswitchsim
             Dim tmp_metric, k As Integer
             For k = all_paths_ind(0) To all_paths_ind(1) - 1 Step 2
                 tmp_path = all_paths(k)
-                Dim cmddt2 As New OleDbCommand("SELECT metric from switch_ip where ip = ? ", Connection)
+                Dim cmddt2 As New OleDbCommand("SELECT metric from " & rout_tabl & " where ip = ? ", Connection)
                 cmddt2.Parameters.AddWithValue("?", If(tmp_path, ""))
                 dt = cmddt2.ExecuteReader()
                 ' Every address at these offsets needs a metric row. Read is not checked, so a

@@ -407,6 +407,27 @@ Public Class DllCiscoSwitchsimTests
     End Sub
 
     <Fact>
+    Public Sub AnOspfTraceTakesThePathWithTheLowerOspfMetric()
+        ' R1 reaches R3 directly over 10.0.6.0 (OSPF metric 10) and through R2 (metrics 50 + 50).
+        Sql("insert into device values (1, '2621XM', 'R2'), (1, '2621XM', 'R3')")
+        Sql("insert into switch_dev values (5, 'R2'), (6, 'R3')")
+        Sql("insert into switch_ip (int_name, ip, mask, next_hop_devname, next_hop_intname, next_hopip, next_hopmask, int_status, ref) values " &
+            "('Serial0/0', '10.0.0.1', '255.255.255.0', 'R2', 'Serial0/0', '10.0.0.2', '255.255.255.0', 1, 4), " &
+            "('Serial0/0', '10.0.0.2', '255.255.255.0', 'R1', 'Serial0/0', '10.0.0.1', '255.255.255.0', 1, 5), " &
+            "('Serial0/1', '10.0.4.1', '255.255.255.0', 'R3', 'Serial0/0', '10.0.4.2', '255.255.255.0', 1, 5), " &
+            "('Serial0/0', '10.0.4.2', '255.255.255.0', 'R2', 'Serial0/1', '10.0.4.1', '255.255.255.0', 1, 6), " &
+            "('Serial0/1', '10.0.6.1', '255.255.255.0', 'R3', 'Serial0/1', '10.0.6.2', '255.255.255.0', 1, 4), " &
+            "('Serial0/1', '10.0.6.2', '255.255.255.0', 'R1', 'Serial0/1', '10.0.6.1', '255.255.255.0', 1, 6)")
+        Sql("update switch_ip set nw_protocol='d' where ref >= 4")
+        Sql("insert into ospf_dev (dev_no, dev_name, virtual_link) select dev_no, dev_name, '0' from switch_dev where dev_no >= 4")
+        Sql("insert into ospf_ip (int_name, ip, mask, next_hop_devname, next_hop_intname, next_hopip, next_hopmask, int_status, nw_protocol, ref, metric) " &
+            "select int_name, ip, mask, next_hop_devname, next_hop_intname, next_hopip, next_hopmask, int_status, 'o', ref, case ip when '10.0.6.1' then 10 else 50 end from switch_ip where ref >= 4")
+        ChooseInDiagram("R1")
+        Typed("enable")
+        Assert.Contains("Tracing route to  10.0.6.1 ", Typed("traceroute 10.0.4.2"))
+    End Sub
+
+    <Fact>
     Public Sub ARouterCommandOutsideItsTreeIsInvalidInput()
         ChooseInDiagram("R1")
         Typed("enable")
