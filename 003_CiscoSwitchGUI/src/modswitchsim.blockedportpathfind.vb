@@ -45,8 +45,11 @@ Partial Module modswitchsim
                 Else
                     no_blockports = no_blockports + 1
                 End If
+                nesteddatareader.Close()
             End If
+            infundatareader.Close()
         End While
+        fundatareader.Close()
 
         Dim ret_valu As String = noofports & "#" & no_blockports
         Return ret_valu
@@ -161,6 +164,7 @@ Partial Module modswitchsim
             End If
 
         End If
+        fundatareader.Close()
 
         retvalue = up_fast & "#" & bkbn_fast & "#" & port_fast
 
