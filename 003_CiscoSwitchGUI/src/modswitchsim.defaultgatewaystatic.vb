@@ -523,9 +523,8 @@ Partial Module modswitchsim
 
 
         ipadd3 = Split(dip, ".")
-        ' The destination side is masked with the module-level nexthop_mask, not with stdmask, so
-        ' nexthop_mask has to hold a dotted mask before this is called.
-        ipadd4 = Split(nexthop_mask, ".")
+        ' The destination side is masked with the same route mask stdmask.
+        ipadd4 = Split(stdmask, ".")
         networkid = CStr((ipadd3(0) And (ipadd4(0))))
         For i = 1 To 3
             networkid = networkid + "." + (CStr((ipadd3(i) And ipadd4(i))))
