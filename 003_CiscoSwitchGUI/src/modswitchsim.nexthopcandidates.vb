@@ -6,7 +6,7 @@ Partial Module modswitchsim
     ''' destination, and otherwise collects onward candidates. The result is "k#ip" from
     ''' condfor_l_check2.
     ''' </summary>
-    Private Function fetch_therecords_for_otherip(ByVal nexthop_ip1 As String, nexthop_dev1 As String, ByVal l2_route As Boolean, used_ip() As String, ipaddress() As String, ByVal k As Integer, ByVal nexthop_mask1 As String, ByVal uip_index As Integer, ByVal protocol As String) As String
+    Private Function fetch_therecords_for_otherip(ByVal nexthop_ip1 As String, nexthop_dev1 As String, ByVal l2_route As Boolean, used_ip() As String, ByRef ipaddress() As String, ByVal k As Integer, ByVal nexthop_mask1 As String, ByVal uip_index As Integer, ByVal protocol As String) As String
         Dim dr As OleDbDataReader
         Dim dcmd As OleDbCommand
         Dim strsql As String
@@ -224,7 +224,7 @@ Partial Module modswitchsim
     ''' With l &gt; 0 the candidates are appended to ipaddress. With l = 0 a separate handler runs.
     ''' Otherwise the default gateway or a backtrack is tried.
     ''' </summary>
-    Private Function condfor_l_check2(ByVal l As Integer, ByVal strsql As String, ByVal ipaddress() As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal k As Integer, nexthop_dev1 As String, ByVal nexthop_mask1 As String,
+    Private Function condfor_l_check2(ByVal l As Integer, ByVal strsql As String, ByRef ipaddress() As String, ByVal nexthop_ip1 As String, ByVal used_ip() As String, ByVal k As Integer, nexthop_dev1 As String, ByVal nexthop_mask1 As String,
                           ByVal def_gate As Boolean, ByVal uip_index As Integer, ByVal protocol As String) As String
         Dim l_empty As Boolean
         Dim dr As OleDbDataReader

@@ -150,7 +150,7 @@ Partial Module modswitchsim
     ''' following that hop.
     ''' </summary>
     Private Function fetch_therecords_forsrc1_ip(ByVal src1_ip As String, ByVal eiasnum As Integer, ByVal used_ip() As String, _
-                                                 ByVal uip_index As Integer, ByVal k As Integer, ByVal ipaddress() As String) As String
+                                                 ByVal uip_index As Integer, ByVal k As Integer, ByRef ipaddress() As String) As String
 
         Dim command As OleDbCommand
         Dim SQL1 As String = ""

@@ -260,6 +260,30 @@ Public Class CiscoSwitchGUITests
     End Sub
 
     <Fact>
+    Public Sub APingFromARouterTriesEachOnwardInterfaceOfAFartherRouter()
+        Dim f = OpenGui()
+        ' R1 - R2 - R3. R3 goes on to R4, which holds 10.0.9.1, and to 10.0.3.2, which no device holds.
+        Scalar("insert into device values (1, '2621XM', 'R2'), (1, '2621XM', 'R3'), (1, '2621XM', 'R4')")
+        Scalar("insert into switch_dev values (5, 'R2'), (6, 'R3'), (7, 'R4')")
+        Scalar("update switch_ip set nw_protocol='r' where ref=4")
+        Scalar("insert into switch_ip (int_name, ip, mask, next_hop_devname, next_hop_intname, next_hopip, next_hopmask, int_status, nw_protocol, ref) values " &
+               "('Serial0/0', '10.0.0.1', '255.255.255.0', 'R2', 'Serial0/0', '10.0.0.2', '255.255.255.0', 1, 'r', 4), " &
+               "('Serial0/0', '10.0.0.2', '255.255.255.0', 'R1', 'Serial0/0', '10.0.0.1', '255.255.255.0', 1, 'r', 5), " &
+               "('Serial0/1', '10.0.1.1', '255.255.255.0', 'R3', 'Serial0/0', '10.0.1.2', '255.255.255.0', 1, 'r', 5), " &
+               "('Serial0/0', '10.0.1.2', '255.255.255.0', 'R2', 'Serial0/1', '10.0.1.1', '255.255.255.0', 1, 'r', 6), " &
+               "('Serial0/1', '10.0.2.1', '255.255.255.0', 'R4', 'Serial0/0', '10.0.2.2', '255.255.255.0', 1, 'r', 6), " &
+               "('Serial0/2', '10.0.3.1', '255.255.255.0', 'R5', 'Serial0/0', '10.0.3.2', '255.255.255.0', 1, 'r', 6), " &
+               "('Serial0/0', '10.0.2.2', '255.255.255.0', 'R3', 'Serial0/1', '10.0.2.1', '255.255.255.0', 1, 'r', 7), " &
+               "('FastEthernet0/0', '10.0.9.1', '255.255.255.0', 'UA', 'UA', 'UA', 'UA', 1, 'r', 7)")
+        ChooseDevice(f, "R1")
+        Dim p = CType(ClickTask(f, "Ping and Traceroute"), frmtestconnectivity)
+        p.txtdestination.Text = "10.0.9.1"
+        TestSupport.Messages(MsgBoxResult.Ok, Sub() p.butping.PerformClick())
+        Assert.Contains("Success rate is 100 percent", p.txtpingresponse.Text)
+        CloseAll()
+    End Sub
+
+    <Fact>
     Public Sub TheRouterAnswersEnableShowVersionAndPing()
         Dim f = OpenGui()
         ChooseDevice(f, "R1")
